@@ -1,0 +1,10 @@
+Option Compare Text
+
+Namespace SolneviaRibbon
+''' <summary>
+''' Declares no members; it provides only the namespace and type name.
+''' </summary>
+Public Class sample
+
+End Class
+End Namespace
