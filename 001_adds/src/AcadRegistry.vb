@@ -2,7 +2,7 @@ Option Compare Text
 Imports Microsoft.Win32
 Imports System
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports IxveNia.AeckEditorInput.AeckMessage
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports System.IO
 
 Public Class AcadRegistry

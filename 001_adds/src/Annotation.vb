@@ -54,7 +54,7 @@ Public Class Annotation
                 DimS = dimStTbl.Annotative
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 myT.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
             Finally
                 myT.Dispose()
             End Try
@@ -108,7 +108,7 @@ Public Class Annotation
                 annoScaleList.Sort(AddressOf CompareByScale)
                 Return annoScaleList
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
                 ' Callers get Nothing, not an empty list, after an AutoCAD exception.
                 Return Nothing
             Finally
@@ -143,7 +143,7 @@ Public Class Annotation
             contextColl.Dispose()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
 
         Finally
             objectContextManager.Dispose()
@@ -165,12 +165,12 @@ Public Class Annotation
                 ' disposed.
                 contextColl.RemoveContext(ScaleName)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                IxveNia.AeckEditorInput.AeckMessage.CriticalMessage(ScaleName + " は使用中などの理由で削除できません")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.CriticalMessage(ScaleName + " は使用中などの理由で削除できません")
             End Try
             contextColl.Dispose()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
 
         Finally
             objectContextManager.Dispose()
@@ -192,7 +192,7 @@ Public Class Annotation
 
             '削除完了
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
             '失敗
         End Try
 
@@ -228,7 +228,7 @@ Public Class Annotation
                     RegKey.SetValue(iAccm.ToString("00") & ".ScalePerUnits", AddScale.DrawingUnits.ToString("0.00000000"), RegistryValueKind.String)
                     iAccm += 1
                     If iAccm = 100 Then
-                        IxveNia.AeckEditorInput.AeckMessage.AcadMessage("登録できる縮尺は 100 個までです")
+                        IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("登録できる縮尺は 100 個までです")
                         Exit For
                     End If
                 End If
@@ -237,7 +237,7 @@ Public Class Annotation
 
             '削除完了
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
             '失敗
         End Try
 
@@ -289,14 +289,14 @@ Public Class Annotation
                 RegKey.SetValue(iAccm.ToString("00") & ".ScalePerUnits", AddScale.DrawingUnits.ToString("0.00000000"), RegistryValueKind.String)
                 iAccm += 1
                 If iAccm = 100 Then
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("登録できる縮尺は 100 個までです")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("登録できる縮尺は 100 個までです")
                     Exit For
                 End If
             Next
             RegKey.Close()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
             '失敗
         End Try
     End Function
@@ -335,7 +335,7 @@ Public Class Annotation
             contextColl.Dispose()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
 
         Finally
             objectContextManager.Dispose()
@@ -361,7 +361,7 @@ Public Class Annotation
             Next
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
 
         Finally
             objectContextManager.Dispose()
@@ -382,7 +382,7 @@ Public Class Annotation
                 End If
             Next
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
         End Try
     End Function
 
@@ -417,14 +417,14 @@ Public Class Annotation
                 ' Capping at 100 keeps every index at two digits (00 to 99). Scales after the
                 ' hundredth are not written.
                 If iAccm = 100 Then
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("登録できる縮尺は 100 個までです")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("登録できる縮尺は 100 個までです")
                     Exit For
                 End If
 
             Next
             RegKey.Close()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
         End Try
     End Sub
 
@@ -463,7 +463,7 @@ Public Class Annotation
                             ScaleList.Add(AddScale)
                         End If
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                        IxveNia.AeckEditorInput.AeckMessage.AcadMessage("レジストリに正しくない縮尺が登録されています")
+                        IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("レジストリに正しくない縮尺が登録されています")
                     End Try
                 Next
                 ScaleList.Sort(AddressOf CompareByScale)
@@ -493,7 +493,7 @@ Public Class Annotation
             GetRegistAnnoScaleS = ScaleList
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
         End Try
 
     End Function
@@ -545,7 +545,7 @@ Public Class Annotation
                 myT.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 myT.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
                 AnnoState = AnnotativeStates.NotApplicable
             Finally
                 myT.Dispose()
@@ -654,10 +654,10 @@ Public Class Annotation
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
         Catch ex As System.Exception
             myT.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage()
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage()
         Finally
             InsertAnnoBlk = EntID
             myT.Dispose()

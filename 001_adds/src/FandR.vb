@@ -3,7 +3,7 @@ Option Compare Text
 Imports System.Runtime.InteropServices
 Imports acAppApp = Autodesk.AutoCAD.ApplicationServices.Application
 Imports aesl = Autodesk.AutoCAD.EditorInput
-Imports Ae = IxveNia.AeckEditorInput.AeckMessage
+Imports Ae = IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports adsx = Autodesk.AutoCAD.DatabaseServices
 
 ''' <summary>

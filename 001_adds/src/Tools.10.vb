@@ -7,7 +7,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports IxveNia
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Partial Public Class Tools
 
@@ -42,9 +42,9 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Catch ex As Exception
-            AeckMessage.ErrMessage("")
+            SolneviaMessage.ErrMessage("")
         Finally
             myT.Dispose()
         End Try
@@ -68,9 +68,9 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Catch ex As Exception
-            AeckMessage.ErrMessage("")
+            SolneviaMessage.ErrMessage("")
         Finally
             myT.Dispose()
         End Try
@@ -114,9 +114,9 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Catch ex As Exception
-            AeckMessage.ErrMessage("")
+            SolneviaMessage.ErrMessage("")
         Finally
             myT.Dispose()
         End Try
@@ -155,9 +155,9 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Catch ex As Exception
-            AeckMessage.ErrMessage("")
+            SolneviaMessage.ErrMessage("")
         Finally
             myT.Dispose()
         End Try
@@ -176,7 +176,7 @@ Partial Public Class Tools
             If Not BlockOid.IsNull Then
                 Dim oBlockRef As BlockReference = CType(tm.GetObject(BlockOid, OpenMode.ForWrite), BlockReference)
                 If Not oBlockRef.IsDynamicBlock Then
-                    AeckMessage.AcadMessage("ダイナミックブロックではありません")
+                    SolneviaMessage.AcadMessage("ダイナミックブロックではありません")
                     Exit Try
                 End If
                 Dim oDBRProp As DynamicBlockReferenceProperty
@@ -210,15 +210,15 @@ Partial Public Class Tools
                     End If
                 Next
             Else
-                AeckMessage.AcadMessage("ブロックではありません")
+                SolneviaMessage.AcadMessage("ブロックではありません")
             End If
             ' Commit also runs when the block was not dynamic. In that case nothing was changed.
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Catch ex As Exception
-            AeckMessage.ErrMessage("")
+            SolneviaMessage.ErrMessage("")
         Finally
             myT.Dispose()
         End Try
@@ -246,7 +246,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             ' Only AutoCAD exceptions are caught here. Any other exception propagates after
             ' Finally disposes the transaction.
             result = Nothing
@@ -288,7 +288,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -344,7 +344,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -401,7 +401,7 @@ Partial Public Class Tools
                 result = AddEntityOnP(oPt)
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         End Try
         Return result
     End Function
@@ -431,7 +431,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -449,7 +449,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try

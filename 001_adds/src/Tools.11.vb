@@ -8,7 +8,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Colors
 Imports IxveNia
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.AeckTransactionGate
 
 Partial Public Class Tools
@@ -51,7 +51,7 @@ Partial Public Class Tools
             ' Abort discards every change made in this transaction; Dispose in Finally runs on
             ' both the success and failure paths.
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -90,7 +90,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -125,7 +125,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
         End Try
@@ -158,7 +158,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -193,7 +193,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -228,7 +228,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -264,7 +264,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -299,7 +299,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -359,7 +359,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             trn.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             trn.Dispose()
@@ -404,7 +404,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             trn.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             trn.Dispose()
@@ -454,7 +454,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -490,7 +490,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -526,7 +526,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -563,7 +563,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -606,7 +606,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -661,7 +661,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -702,7 +702,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()
@@ -737,7 +737,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             tr.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()

@@ -33,7 +33,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
         End Try
@@ -61,7 +61,7 @@ Partial Public Class Tools
                 Application.UpdateScreen()
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
         End Try
         Return bResult
@@ -97,14 +97,14 @@ Partial Public Class Tools
 
                 oId = ucsTbl.Add(NewUcs)
                 tm.AddNewlyCreatedDBObject(NewUcs, True)
-                IxveNia.AeckEditorInput.AeckMessage.AcadMessage("UCS '" & UcsName & "' を作成しました")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("UCS '" & UcsName & "' を作成しました")
             End If
 
             tr.Commit()
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
             ' Assigning the result in Finally returns it on every path. After an exception thrown
@@ -152,7 +152,7 @@ Partial Public Class Tools
                 If ucsTbl.Has(UcsName) = False Then
                     bResult = True
                     ucsTbl = Nothing
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("UCS '" & UcsName & "' を削除しました")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("UCS '" & UcsName & "' を削除しました")
                 End If
 
 
@@ -162,10 +162,10 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ' Only AutoCAD exceptions reach this message. Other exceptions leave the method after
             ' the transaction is disposed in Finally.
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("UCS '" & UcsName & "' の削除に失敗しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("UCS '" & UcsName & "' の削除に失敗しました")
         Finally
             tr.Dispose()
         End Try
@@ -195,7 +195,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
             getUcsXaxis = v3d
@@ -236,7 +236,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
         End Try
@@ -272,7 +272,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             tr.Dispose()
         End Try
@@ -307,12 +307,12 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
 
         Catch ex As System.Exception
             ' This branch catches non-AutoCAD exceptions such as cast failures. The name then
             ' stays empty.
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage("")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("")
 
         Finally
             tr.Dispose()
@@ -344,7 +344,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             tr.Abort()
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             tr.Dispose()

@@ -147,7 +147,7 @@ Partial Public Class Tools
             Application.DocumentManager.MdiActiveDocument.SendStringToExecute(Cmd & vbLf, False, True, False)
             SendCommand = True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         End Try
     End Function
     Public Shared Function SendCancel() As Boolean
@@ -158,7 +158,7 @@ Partial Public Class Tools
             Application.DocumentManager.MdiActiveDocument.SendStringToExecute(ChrW(27), False, True, False)
             SendCancel = True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         End Try
     End Function
 
@@ -524,7 +524,7 @@ Partial Public Class Tools
 
             Return System.Drawing.Color.FromArgb(ccRed, ccGreen, ccBlue)
         Catch ex As Exception
-            AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return System.Drawing.Color.FromArgb(255, 255, 255)
         End Try
     End Function

@@ -40,7 +40,7 @@ Partial Public Class Tools
             'ｷｰﾜｰﾄﾞ入力ステータス判定
             Select Case kwRes.Status
                 Case PromptStatus.Cancel    'ｷｬﾝｾﾙ
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("*キャンセル*")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("*キャンセル*")
                     Return False
 
                 Case PromptStatus.Error     'ｸﾞﾘｯﾌﾟ以外での未定義値入力 or なにも入力しないでENTER
@@ -63,7 +63,7 @@ Partial Public Class Tools
             End Select
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return False
 
         End Try
@@ -110,7 +110,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return Nothing
 
         Finally
@@ -179,7 +179,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return Nothing
 
         Finally
@@ -229,7 +229,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return Nothing
 
         Finally
@@ -308,7 +308,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return Nothing
 
         Finally
@@ -352,7 +352,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ObjIDArray = Nothing
 
         Finally
@@ -414,7 +414,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ObjIDArray = Nothing
 
         Finally
@@ -450,7 +450,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ObjID = Nothing
 
         Finally
@@ -512,7 +512,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ObjIDArray = Nothing
 
         Finally
@@ -566,7 +566,7 @@ Partial Public Class Tools
             End Try
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             ObjIDArray = Nothing
 
         Finally

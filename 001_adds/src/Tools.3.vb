@@ -7,7 +7,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports Autodesk.AutoCAD.Runtime
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.aeck_BlockLibrary
 Imports IxveNia.aeck_BlockOperation
 
@@ -116,7 +116,7 @@ Partial Public Class Tools
 
             End Try
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             ObjID = Nothing
         Finally
             ' Assigning the result in Finally returns the same variable on every path. The outer
@@ -206,7 +206,7 @@ Partial Public Class Tools
 
             End Try
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             ObjID = Nothing
         Finally
             SelectPolygon = ObjID
@@ -316,7 +316,7 @@ Partial Public Class Tools
 
             End Try
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             ObjID = Nothing
         Finally
             SelectPolygonDB = ObjID

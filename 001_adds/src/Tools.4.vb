@@ -16,7 +16,7 @@ Imports IxveNia
 Imports IxveNia.AeckConst
 Imports IxveNia.AeckArrayOprator
 Imports IxveNia.AeckGeometOperator
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.AeckFileIO
 Imports IxveNia.AeckStrOperator
 Imports IxveNia.AeckDataConverter
@@ -95,7 +95,7 @@ Partial Public Class Tools
             ' Switching the new layer off and then on leaves it on.
             ltr.IsOff = True
             ltr.IsOff = False
-            AeckMessage.AcadMessage("画層 '" + LayerName + "' を作成しました。" +
+            SolneviaMessage.AcadMessage("画層 '" + LayerName + "' を作成しました。" +
                                     "色 " + LayerColor.ToString + "：線種" + LayerLinetype)
             myT.Commit()
             Return True
@@ -152,7 +152,7 @@ Partial Public Class Tools
 
             ltr.IsOff = True
             ltr.IsOff = False
-            AeckMessage.AcadMessage("画層 '" + LayerName + "' を作成しました。" +
+            SolneviaMessage.AcadMessage("画層 '" + LayerName + "' を作成しました。" +
                                     "色番号" + CStr(LayerColorIndex) + "：線種" + LayerLinetype)
             myT.Commit()
             Return True
@@ -385,7 +385,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -432,7 +432,7 @@ Partial Public Class Tools
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
             ' The result is assigned in Finally, so every path returns resultId: the found or

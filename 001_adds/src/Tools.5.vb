@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Colors
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Imports adsApp = Autodesk.AutoCAD.ApplicationServices.Application
 
@@ -435,7 +435,7 @@ Partial Public Class Tools
                 ' On an AutoCAD error the null id is returned and the exception is passed to
                 ' AeckMessage.ErrMessage.
                 GetTextStyle = New ObjectId
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
     End Function

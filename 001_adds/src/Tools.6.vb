@@ -45,7 +45,7 @@ Partial Public Class Tools
             ' still returns True.
             GetTextJustify = True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         End Try
     End Function
 
@@ -233,7 +233,7 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                 getTableStyle = False
             End Try
         End Using
@@ -265,7 +265,7 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                 setTableStyle = False
             End Try
         End Using

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
 Imports System.Data.OleDb
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
@@ -43,7 +43,7 @@ Partial Public Class Tools
 
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -85,7 +85,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
 
         Finally
             myT.Dispose()
@@ -210,7 +210,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -292,7 +292,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -339,7 +339,7 @@ Partial Public Class Tools
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -366,7 +366,7 @@ Partial Public Class Tools
             bRet = True
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -440,7 +440,7 @@ Partial Public Class Tools
                 bRet = True
             Catch ex As Exception
                 myT.Abort()
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
 
         Finally
@@ -465,7 +465,7 @@ Partial Public Class Tools
             bRet = True
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -488,7 +488,7 @@ Partial Public Class Tools
             bRet = True
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -534,7 +534,7 @@ Partial Public Class Tools
 
             Catch ex As Exception
                 myT.Abort()
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
 
@@ -558,7 +558,7 @@ Partial Public Class Tools
             bRet = True
         Catch ex As Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try

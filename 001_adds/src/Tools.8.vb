@@ -10,7 +10,7 @@ Imports Autodesk.AutoCAD.Geometry
 Imports System.Runtime.InteropServices
 Imports System.IO
 
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.AeckCadInput
 
 Partial Public Class Tools
@@ -34,11 +34,11 @@ Partial Public Class Tools
                 EntLayer = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
                 ' Other exceptions skip Abort. Disposing tr at End Using rolls back the
                 ' uncommitted transaction, and False is returned.
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -60,9 +60,9 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -128,9 +128,9 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -159,9 +159,9 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -188,9 +188,9 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -227,9 +227,9 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             Catch
-                Call AeckMessage.ErrMessage("")
+                Call SolneviaMessage.ErrMessage("")
             End Try
         End Using
     End Function
@@ -282,7 +282,7 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             End Try
             Return BlkId
         End Using
@@ -318,7 +318,7 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
     End Function
@@ -368,7 +368,7 @@ Partial Public Class Tools
                         ' so an existing definition is never replaced.
                         If bt1.Has(Bname) = True Then
                             CopyBlk2Dwg = False
-                            Call AeckMessage.AcadMessage(DwgName & " 上に '" & Bname & "' ブロックがすでに登録されています")
+                            Call SolneviaMessage.AcadMessage(DwgName & " 上に '" & Bname & "' ブロックがすでに登録されています")
                         Else
                             '-------------------------------------------------------------------
                             ' インサートするDBへブロックテーブルレコードをWBlock
@@ -389,7 +389,7 @@ Partial Public Class Tools
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         CopyBlk2Dwg = False
                         tr1.Abort()
-                        Call AeckMessage.ErrMessage(ex, "")
+                        Call SolneviaMessage.ErrMessage(ex, "")
                     Finally
                         tr1.Dispose()
                         '  ドキュメントのロック解除
@@ -399,10 +399,10 @@ Partial Public Class Tools
                 Else
                     ' When both the block and the file are missing, both messages are shown.
                     If (bt.Has(Bname) = False) = True Then
-                        Call AeckMessage.AcadMessage("図面上に " & Bname & " ブロックが見つかりません")
+                        Call SolneviaMessage.AcadMessage("図面上に " & Bname & " ブロックが見つかりません")
                     End If
                     If File.Exists(DwgName) = False Then
-                        Call AeckMessage.AcadMessage("図面ファイル " & DwgName & " ブロックが見つかりません")
+                        Call SolneviaMessage.AcadMessage("図面ファイル " & DwgName & " ブロックが見つかりません")
                     End If
                     CopyBlk2Dwg = False
                 End If
@@ -411,7 +411,7 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
-                Call AeckMessage.ErrMessage(ex, "")
+                Call SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
     End Function
@@ -436,7 +436,7 @@ Partial Public Class Tools
             End Using
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             ' No value is returned on this path, so the caller gets a Null ObjectId.
-            Call AeckMessage.ErrMessage(ex, "")
+            Call SolneviaMessage.ErrMessage(ex, "")
         Finally
 
         End Try

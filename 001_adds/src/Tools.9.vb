@@ -4,7 +4,7 @@ Imports Application = Autodesk.AutoCAD.ApplicationServices.Application
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
-Imports IxveNia.AeckEditorInput.AeckMessage
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 Partial Public Class Tools
 

@@ -33,7 +33,7 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                 Return Nothing
             End Try
         End Using
@@ -60,7 +60,7 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                 Return Nothing
             End Try
         End Using
@@ -83,7 +83,7 @@ Partial Public Class Tools
                         Dim oId As ObjectId = AddEntity(Ent)
                         Ret.Add(oId)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                        IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                        IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                     Finally
                         ' This runs whether or not the add worked, so the caller must not use any
                         ' entity of Ents after this call.
@@ -93,7 +93,7 @@ Partial Public Class Tools
             Next
             Return Ret
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             Return Nothing
         End Try
 
@@ -204,7 +204,7 @@ Partial Public Class Tools
                 Return oId
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             End Try
             ' When an error occurs before the leader is added, this returns ObjectId.Null.
             Return oId
@@ -257,7 +257,7 @@ Partial Public Class Tools
             End If
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         End Try
 
         Return oId
@@ -305,7 +305,7 @@ Partial Public Class Tools
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
                 oId = Nothing
             End Try
         End Using
@@ -341,7 +341,7 @@ Partial Public Class Tools
             Cn.Add(New Point2d(Width / 2, -Height / 2))
             Cn.Add(New Point2d(Width / 2, Height / 2))
             Cn.Add(New Point2d(-Width / 2, Height / 2))
-            Dim oId As ObjectId = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(Cn, True, "", Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+            Dim oId As ObjectId = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Cn, True, "", Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
 
             ReDim oIds(0)
             oIds(0) = oId
@@ -367,7 +367,7 @@ Partial Public Class Tools
             flg = True
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             flg = False
         End Try
 
@@ -399,12 +399,12 @@ Partial Public Class Tools
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Ret = Nothing
                 Tr.Abort()
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
 
             Catch ex As System.Exception
                 ' Disposing the uncommitted transaction at End Using aborts it, so this branch
                 ' needs no explicit Abort.
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage("")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("")
             End Try
 
         End Using
@@ -440,7 +440,7 @@ Partial Public Class Tools
             Select Case Pt.Status
                 'ESC キー
                 Case PromptStatus.Cancel
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("*キャンセル*")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("*キャンセル*")
                     flg = False
                     '入力値エラー
                 Case PromptStatus.Error
@@ -453,7 +453,7 @@ Partial Public Class Tools
             End Select
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             flg = False
         End Try
         Return flg
@@ -480,7 +480,7 @@ Partial Public Class Tools
             Select Case Pt.Status
                 'ESC キー
                 Case PromptStatus.Cancel
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("*キャンセル*")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("*キャンセル*")
                     flg = False
                     '入力値エラー
                 Case PromptStatus.Error
@@ -493,7 +493,7 @@ Partial Public Class Tools
             End Select
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             flg = False
         End Try
         Return flg
@@ -518,7 +518,7 @@ Partial Public Class Tools
             Select Case Pt.Status
                 'ESC キー
                 Case PromptStatus.Cancel
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("*キャンセル*")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("*キャンセル*")
                     flg = False
                     '入力値エラー
                 Case PromptStatus.Error
@@ -531,7 +531,7 @@ Partial Public Class Tools
             End Select
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             flg = False
         End Try
         Return flg
@@ -552,7 +552,7 @@ Partial Public Class Tools
             Select Case Pt.Status
                 'ESC キー
                 Case PromptStatus.Cancel
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("*キャンセル*")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("*キャンセル*")
                     flg = False
                     '入力値エラー
                 Case PromptStatus.Error
@@ -565,7 +565,7 @@ Partial Public Class Tools
             End Select
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
             flg = False
         End Try
         Return flg

@@ -80,7 +80,7 @@ Public Class Views
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -121,14 +121,14 @@ Public Class Views
                 If acViewTbl.Has(ViewName) = False Then
                     DelView = True
                     acViewTbl = Nothing
-                    IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' を削除しました")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' を削除しました")
                 End If
             End If
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
-            IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' の削除に失敗しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' の削除に失敗しました")
         Finally
             myT.Dispose()
         End Try
@@ -169,7 +169,7 @@ Public Class Views
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -229,14 +229,14 @@ Public Class Views
                            UCSTblRec.Origin, UCSTblRec.XAxis, UCSTblRec.YAxis, UCSTblRec.XAxis.CrossProduct(UCSTblRec.YAxis))
                 ed.CurrentUserCoordinateSystem = ucs
             Else
-                IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' には名前の付いたUCSが登録されていません。UCSの変更に失敗しました")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' には名前の付いたUCSが登録されていません。UCSの変更に失敗しました")
             End If
             ' Returns True once the view is set, even when no named UCS is attached.
             SetView = True
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -297,14 +297,14 @@ Public Class Views
                     CreateViewNow = CreateView(ViewName, VCwpnt, vHW, vsize, Upnt, Uxv, Uyv, IsUcsName, True)
                 End If
             Else
-                IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
             End If
             ' CreateView runs a transaction nested in this one, so the new view is only kept once
             ' this outer transaction commits.
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -331,10 +331,10 @@ Public Class Views
                 ' of 0.5625 give a height of 5.625 and a center of (5, 2.8125).
                 CreateView = CreateView(ViewName, wpnt, width, height, wPnt1, XV, YV, IsUcsName, True)
             Else
-                IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
             End If
         Catch ex As Exception
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
         End Try
     End Function
@@ -357,10 +357,10 @@ Public Class Views
                 wpnt = New Point2d(width / 2.0, height / 2.0)
                 CreateView = CreateView(ViewName, wpnt, width, height, wPnt1, XV, YV, IsUcsName, True)
             Else
-                IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
             End If
         Catch ex As Exception
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
         End Try
     End Function
@@ -409,11 +409,11 @@ Public Class Views
             tm.AddNewlyCreatedDBObject(ViewTblRec, True)
             'ビューIDを生成する
             CreateView = ViewTblRec.ObjectId
-            IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' を作成しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' を作成しました")
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -469,11 +469,11 @@ Public Class Views
             tm.AddNewlyCreatedDBObject(ViewTblRec, True)
             'ビューIDを生成する
             CreateView = ViewTblRec.ObjectId
-            IxveNia.aeckEditorInput.AeckMessage.AcadMessage("ビュー '" & ViewName & "' を作成しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' を作成しました")
             myT.Commit()
         Catch ex As Exception
             myT.Abort()
-            IxveNia.aeckEditorInput.AeckMessage.ErrMessage(ex, "")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try

@@ -1,7 +1,7 @@
 Imports System.Xml
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 
 Public Class XMLadds
@@ -43,7 +43,7 @@ Public Class XMLadds
             ' previous load.
             _rootXmlNode = XmlDoc.DocumentElement
         Catch ex As System.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             blnret = False
         End Try
         Return blnret
@@ -55,7 +55,7 @@ Public Class XMLadds
             _xmlDoc.LoadXml(XmlString)
             _rootXmlNode = XmlDoc.DocumentElement
         Catch ex As System.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             blnret = False
         End Try
         Return blnret

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Xml
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 ''' <summary>
 ''' Class for single DocMng xml file, good best than xmladds(with singleton pattern)
@@ -65,7 +65,7 @@ Public Class XMLadds2
             _xmlDoc.Load(FileName)
             _rootXmlNode = XmlDoc.DocumentElement
         Catch ex As System.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             blnret = False
         End Try
         Return blnret
@@ -77,7 +77,7 @@ Public Class XMLadds2
             _xmlDoc.LoadXml(XmlString)
             _rootXmlNode = XmlDoc.DocumentElement
         Catch ex As System.Exception
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
             blnret = False
         End Try
         Return blnret

@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.Runtime
 
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 ''' <summary>
 ''' Wraps each read and write in its own transaction or COM helper, so every call stands alone;
@@ -30,7 +30,7 @@ Public Class Xdata
                 blnret = objTools.SetXdata(_ObjectId, AppName, vntData)
                 blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
         Return blnret
@@ -43,7 +43,7 @@ Public Class Xdata
                 blnret = objTools.SetXdata(_ObjectId, xDataType, xDataValue)
                 blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
         Return blnret
@@ -58,7 +58,7 @@ Public Class Xdata
                 ' strData holds whatever the call left in it.
                 If Not IsNothing(strData) Then blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
         Return blnret
@@ -70,7 +70,7 @@ Public Class Xdata
                 blnret = objTools.GetXdata(_ObjectId, AppName, xDataType, xDataValue)
                 If Not (IsNothing(xDataValue)) Then blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "")
+                SolneviaMessage.ErrMessage(ex, "")
             End Try
         End Using
         Return blnret
@@ -118,7 +118,7 @@ Public Class Xdata
             ' Aborting also undoes a RegApp record added above, so a failed write leaves no new
             ' name behind.
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -160,7 +160,7 @@ Public Class Xdata
             myT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             myT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             myT.Dispose()
         End Try
@@ -208,7 +208,7 @@ Public Class Xdata
             blnret = True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             MyT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             recxd.Dispose()
             MyT.Dispose()
@@ -268,7 +268,7 @@ Public Class Xdata
             MyT.Commit()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             MyT.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             MyT.Dispose()
         End Try

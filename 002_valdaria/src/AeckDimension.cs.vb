@@ -11,8 +11,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Colors
 
 Imports IxveNia
-Imports IxveNia.AeckLibrary
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaLibrary
+Imports IxveNia.SolneviaEditorInput
 
 Imports adds
 Imports adds.Tools
@@ -38,8 +38,8 @@ Module AeckDimension
 			Dim IsGuramu As Boolean = False
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 
 			Else
 				' 選択
@@ -62,7 +62,7 @@ Module AeckDimension
 						LO_List.Add(LO_Dim.XLine1Point)
 						LO_List.Add(LO_Dim.XLine2Point)
 					Else
-						AeckMessage.AcadMessage("[長さ寸法] ではない図形があります")
+						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
 				' Nothing is written here. The transaction ends before the command is sent, and
@@ -96,11 +96,11 @@ Module AeckDimension
 				SendCommand(LO_Cmd)
 
 			Else
-				AeckMessage.AcadMessage("対象になる２つ以上の [長さ寸法] がありません")
+				SolneviaMessage.AcadMessage("対象になる２つ以上の [長さ寸法] がありません")
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()	'トランザクションを中止
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -155,7 +155,7 @@ Module AeckDimension
 					Dim LO_Pnt As Point3d = Nothing
 					Dim RetState As Boolean = False
 					If RetState = False Then
-						RetState = AeckPrompt.GetPointRubberBandArea("追加する起点を指定", WcsToUcs(LO_XLine1Point), LO_Pnt)
+						RetState = SolneviaPrompt.GetPointRubberBandArea("追加する起点を指定", WcsToUcs(LO_XLine1Point), LO_Pnt)
 					End If
 					' Only a picked point leads to the original being erased. On cancel the
 					' selected dimension is left as it was.
@@ -173,7 +173,7 @@ Module AeckDimension
 						' The first part runs from extension point 1 to the picked point, and the
 						' second part runs from the picked point to extension point 2. Both use
 						' the original dimension line position, so they stay in line.
-						Dim id As ObjectId = AeckAddRotateDimension(LO_XLine1Point, LO_Pnt, LO_DimLinePoint, _
+						Dim id As ObjectId = SolneviaAddRotateDimension(LO_XLine1Point, LO_Pnt, LO_DimLinePoint, _
 						 LD_DimScale, LO_DimStyleName, "", LO_Rotation, LO_Layer, LO_Color, _
 						 LO_Linetype, LD_LinetypeScale, LO_LineWeight, AnnoType, _
 						 False, False, 1)
@@ -189,7 +189,7 @@ Module AeckDimension
 						LO_Entity.Dimsah = Dimsah
 						LO_Entity.Dimasz = Dimasz
 
-						id = AeckAddRotateDimension(LO_Pnt, LO_XLine2Point, LO_DimLinePoint, _
+						id = SolneviaAddRotateDimension(LO_Pnt, LO_XLine2Point, LO_DimLinePoint, _
 						 LD_DimScale, LO_DimStyleName, "", LO_Rotation, LO_Layer, LO_Color, _
 						 LO_Linetype, LD_LinetypeScale, LO_LineWeight, AnnoType, False, False, 1)
 
@@ -203,16 +203,16 @@ Module AeckDimension
 						LO_Entity.Dimasz = Dimasz
 					End If
 				Else
-					AeckMessage.AcadMessage("[長さ寸法] ではありません")
+					SolneviaMessage.AcadMessage("[長さ寸法] ではありません")
 				End If
 				' This is reached whether or not a dimension was replaced.
 				LO_TR.Commit()	'トランザクションを終了
 			Else
-				AeckMessage.AcadMessage("対象になる [長さ寸法] がありません")
+				SolneviaMessage.AcadMessage("対象になる [長さ寸法] がありません")
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()	'トランザクションを中止
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -260,8 +260,8 @@ Module AeckDimension
 
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 
 			Else
 				' 選択
@@ -303,7 +303,7 @@ Module AeckDimension
 						' Each source dimension is erased as soon as its points have been read.
 						EntDel(id)
 					Else
-						AeckMessage.AcadMessage("[長さ寸法] ではない図形があります")
+						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
 				LO_TR.Commit()	'トランザクションを終了
@@ -326,7 +326,7 @@ Module AeckDimension
 				End If
 
 				' The new dimension spans the two outermost extension points after sorting.
-				Dim id As ObjectId = AeckAddRotateDimension(LO_List(0), LO_List.Last, LO_List_dim(0), LD_DimScale, LO_DimStyleName, "", LO_Rotation, LO_Layer, LO_Color, LO_Linetype, LD_LinetypeScale, LO_LineWeight, AnnoType, False, False, 1)
+				Dim id As ObjectId = SolneviaAddRotateDimension(LO_List(0), LO_List.Last, LO_List_dim(0), LD_DimScale, LO_DimStyleName, "", LO_Rotation, LO_Layer, LO_Color, LO_Linetype, LD_LinetypeScale, LO_LineWeight, AnnoType, False, False, 1)
 
 				Dim LO_Entity As RotatedDimension = LO_TR.GetObject(id, OpenMode.ForWrite)
 				LO_Entity.Dimblk = DimBlk
@@ -338,11 +338,11 @@ Module AeckDimension
 				LO_Entity.Dimasz = LD_Dimasz
 
 			Else
-				AeckMessage.AcadMessage("対象になる２つ以上の [長さ寸法] がありません")
+				SolneviaMessage.AcadMessage("対象になる２つ以上の [長さ寸法] がありません")
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()	'トランザクションを中止
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -366,8 +366,8 @@ Module AeckDimension
 			Dim SS_Select As ObjectId() = Nothing
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 			Else
 				' 選択
 				SS_Select = SelectOnScreen(LO_SS_FType, "寸法を選択")
@@ -377,7 +377,7 @@ Module AeckDimension
 				Dim StrAdd As String = Nothing
 				' If the string prompt is cancelled, the transaction is still committed with no
 				' changes.
-				If AeckPrompt.GetString("追加する文字列", StrAdd, "") Then
+				If SolneviaPrompt.GetString("追加する文字列", StrAdd, "") Then
 					' 選択した寸法がある場合、
 					Dim id As ObjectId
 					For Each id In SS_Select
@@ -403,7 +403,7 @@ Module AeckDimension
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -427,8 +427,8 @@ Module AeckDimension
 			Dim SS_Select As ObjectId() = Nothing
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 			Else
 				' 選択
 				SS_Select = SelectOnScreen(LO_SS_FType, "寸法を選択")
@@ -457,7 +457,7 @@ Module AeckDimension
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()	'トランザクションを中止
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -482,8 +482,8 @@ Module AeckDimension
 			Dim LO_List As New System.Collections.Generic.List(Of ObjectId)
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 
 			Else
 				' 選択
@@ -504,7 +504,7 @@ Module AeckDimension
 						' The length is asked for only once, at the first rotated dimension, and
 						' that one distance is applied to every selected dimension.
 						If IsDimExt = False Then
-							If AeckPrompt.GetPointRubberBandArea("寸法補助線長さを指示 ", WcsToUcs(LO_Dim.DimLinePoint), LO_Pnt) Then
+							If SolneviaPrompt.GetPointRubberBandArea("寸法補助線長さを指示 ", WcsToUcs(LO_Dim.DimLinePoint), LO_Pnt) Then
 								' This builds a second point 100 units along the dimension
 								' rotation, so the picked point's distance is taken relative to
 								' the line through DimLinePoint in that direction. The 100 only
@@ -516,7 +516,7 @@ Module AeckDimension
 								IsDimExt = True
 
 							Else
-								AeckMessage.AcadMessage("コマンドを中止しました")
+								SolneviaMessage.AcadMessage("コマンドを中止しました")
 								' Leaving here skips Commit, so the Finally block disposes the
 								' transaction and none of the dimensions change.
 								Exit Sub
@@ -526,7 +526,7 @@ Module AeckDimension
 
 						LO_List.Add(id)
 					Else
-						AeckMessage.AcadMessage("[長さ寸法] ではない図形があります")
+						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
 
@@ -552,7 +552,7 @@ Module AeckDimension
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -576,8 +576,8 @@ Module AeckDimension
 			Dim SS_Select As ObjectId() = Nothing
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 
 			Else
 				' 選択
@@ -589,17 +589,17 @@ Module AeckDimension
 				i_CountSelect = 1
 				' The preselection is cleared so that the single-pick prompt below asks for a new
 				' pick.
-				AeckClearSelectionSet(i_CountSelect)
+				SolneviaClearSelectionSet(i_CountSelect)
 				' 選択する
 				Dim Id_Dim_Move As ObjectId = SelectOnScreenSingle(LO_SS_FType, "基準となる寸法を選択")
 				If Id_Dim_Move.IsNull Then
-					AeckMessage.AcadMessage("コマンドを中止しました")
+					SolneviaMessage.AcadMessage("コマンドを中止しました")
 					' Leaving here skips Commit, so none of the selected dimensions are changed.
 					Exit Sub
 				End If
 				Dim LO_Enti_Move As Entity = LO_TR.GetObject(Id_Dim_Move, OpenMode.ForWrite)	' 基準となる寸法を取得
 				If Not TypeOf LO_Enti_Move Is RotatedDimension Then
-					AeckMessage.AcadMessage("この図形は [長さ寸法] ではありません")
+					SolneviaMessage.AcadMessage("この図形は [長さ寸法] ではありません")
 					Exit Sub
 				End If
 				Dim LO_Dim_Move As RotatedDimension = LO_Enti_Move
@@ -612,14 +612,14 @@ Module AeckDimension
 						' points and measured value.
 						LO_Dim_Chg.DimLinePoint = LO_Dim_Move.DimLinePoint
 					Else
-						AeckMessage.AcadMessage("[長さ寸法] ではない図形があります")
+						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
 				LO_TR.Commit()	'トランザクションを終了
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()	'トランザクションを中止
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()
@@ -647,8 +647,8 @@ Module AeckDimension
 			Dim SS_Select As ObjectId() = Nothing
 			Dim i_CountSelect As Integer
 			i_CountSelect = 1
-			If AeckGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
-				AeckMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
+			If SolneviaGetSelectedSSet(SS_Select, i_CountSelect) > 0 Then
+				SolneviaMessage.AcadMessage("認識された数: " & SS_Select.Count & vbCr)
 
 			Else
 				' 選択
@@ -658,7 +658,7 @@ Module AeckDimension
 			If Not IsNothing(SS_Select) Then
 				i_CountSelect = 1
 				' The preselection is cleared before the keyword prompt.
-				AeckClearSelectionSet(i_CountSelect)
+				SolneviaClearSelectionSet(i_CountSelect)
 
 				' キーワードオプション
 				Dim Keyword_Move As String = Nothing
@@ -674,7 +674,7 @@ Module AeckDimension
 				KeywordOpts.Keywords.Add("RD", "RightDn", "右下(RD)")
 				' On cancel, Keyword_Move stays Nothing.
 				If GetKeywords(KeywordOpts, Keyword_Move, "") Then
-					AeckMessage.AcadMessage(Keyword_Move)
+					SolneviaMessage.AcadMessage(Keyword_Move)
 				End If
 
 				For Each id As ObjectId In SS_Select
@@ -747,7 +747,7 @@ Module AeckDimension
 								LO_Dim.TextPosition = LO_TextPos_R
 						End Select
 					Else
-						AeckMessage.AcadMessage("[長さ寸法] ではない図形があります")
+						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
 				LO_TR.Commit()
@@ -755,7 +755,7 @@ Module AeckDimension
 			End If
 		Catch ex As System.Exception
 			LO_TR.Abort()
-			AeckMessage.ErrMessage(ex, "")
+			SolneviaMessage.ErrMessage(ex, "")
 		Finally
 			If Not LO_TR Is Nothing Then
 				LO_TR.Dispose()

@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.Windows
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports adds
 
 
@@ -79,7 +79,7 @@ Public Class AppPane
 
             End With
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "AppPane.Refresh でエラー")
+            SolneviaMessage.ErrMessage(ex, "AppPane.Refresh でエラー")
         End Try
     End Sub
 
@@ -91,7 +91,7 @@ Public Class AppPane
             ' コールバックを解除する
             RemoveHandler _pane.MouseDown, AddressOf callback_MouseDown
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "AppPane.Remove でエラー")
+            SolneviaMessage.ErrMessage(ex, "AppPane.Remove でエラー")
         End Try
     End Sub
 
@@ -113,7 +113,7 @@ Public Class AppPane
             Refresh()
             Tools.UpdateCommandPrompt()
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "AppPane.callback_MouseDown でエラー")
+            SolneviaMessage.ErrMessage(ex, "AppPane.callback_MouseDown でエラー")
         End Try
     End Sub
 

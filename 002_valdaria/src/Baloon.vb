@@ -9,7 +9,7 @@ Imports acDB = Autodesk.AutoCAD.DatabaseServices
 Imports acEd = Autodesk.AutoCAD.EditorInput
 Imports acGe = Autodesk.AutoCAD.Geometry
 
-Imports aeck = IxveNia.AeckEditorInput
+Imports aeck = IxveNia.SolneviaEditorInput
 Imports INumber = valdaria.adds.Number
 
 Module Baloon
@@ -31,14 +31,14 @@ Module Baloon
             Dim NumberString As String = ""
             Dim Bool As Boolean = True
             Do While Bool
-                Bool = aeck.AeckPrompt.GetPoint("矢印の位置を指定(Enterで終了)", Pnt1)
+                Bool = aeck.SolneviaPrompt.GetPoint("矢印の位置を指定(Enterで終了)", Pnt1)
                 If Bool Then
-                    Bool = aeck.AeckPrompt.GetPointRubberBandArea("風船記号中心の位置を指定", Pnt1, Pnt2)
+                    Bool = aeck.SolneviaPrompt.GetPointRubberBandArea("風船記号中心の位置を指定", Pnt1, Pnt2)
                     If Bool Then
                         If NumberString = "" Then
-                            Bool = aeck.AeckPrompt.GetString("番号", NumberString, "")
+                            Bool = aeck.SolneviaPrompt.GetString("番号", NumberString, "")
                         Else
-                            Bool = aeck.AeckPrompt.GetString("番号", NumberString, INumber.GetNextNumber(NumberString))
+                            Bool = aeck.SolneviaPrompt.GetString("番号", NumberString, INumber.GetNextNumber(NumberString))
                         End If
                         InsertBaloon(Pnt1, Pnt2, Rotation, NumberString)
                     End If
@@ -47,7 +47,7 @@ Module Baloon
             acApp.UpdateScreen()
 
         Catch myErr As System.Exception
-            aeck.AeckMessage.AcadMessage("「風船記号」を挿入できません")
+            aeck.SolneviaMessage.AcadMessage("「風船記号」を挿入できません")
         Finally
 
         End Try
@@ -88,11 +88,11 @@ Module Baloon
             '読み込み
             Dim strResult As String = FindFile(strBlockName & ".DWG")
             If IsNothing(strResult) Then
-                aeck.AeckMessage.AcadMessage("「断面記号」のファイルが見つかりません")
+                aeck.SolneviaMessage.AcadMessage("「断面記号」のファイルが見つかりません")
                 Exit Sub
             End If
             Call InsertDWG(strResult)
-            aeck.AeckMessage.AcadMessage("「断面記号」ブロック定義をファイルから読み込みました")
+            aeck.SolneviaMessage.AcadMessage("「断面記号」ブロック定義をファイルから読み込みました")
 
             'オブジェクトハンドル取得
             nEntId = InsertBlk(strBlockName, Pnt1, IsPaperSpace(), "", nDIMSCALE, Rotation)
@@ -122,7 +122,7 @@ Module Baloon
 
 
         Catch myErr As System.Exception
-            aeck.AeckMessage.AcadMessage("「風船記号」を挿入できません")
+            aeck.SolneviaMessage.AcadMessage("「風船記号」を挿入できません")
         End Try
 
     End Sub

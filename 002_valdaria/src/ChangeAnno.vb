@@ -21,22 +21,22 @@ Module ChangeAnno
                 If (adds.Tools.SetDimStyleAnno(strDimStyleName, True)) Then
                     adds.Tools.setDimAnno(strDimStyleName, True)
                 Else
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("寸法スタイル " & strDimStyleName & " の異尺度対応への変更に失敗しました")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("寸法スタイル " & strDimStyleName & " の異尺度対応への変更に失敗しました")
                 End If
             Next
             ' This completion message appears even when some styles failed.
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("寸法の異尺度対応への変更が完了しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("寸法の異尺度対応への変更が完了しました")
         Else
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("寸法スタイル名の取得に失敗しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("寸法スタイル名の取得に失敗しました")
         End If
 
         ' All multileader styles are converted in one call, and multileaders are converted only if
         ' that call succeeds.
         If (adds.Tools.setMLeaderStylesAnno(True)) Then
             adds.Tools.setMLeaderAnno(True)
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("マルチ引出線の異尺度対応への変更が完了しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("マルチ引出線の異尺度対応への変更が完了しました")
         Else
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("マルチ引出線スタイルの異尺度対応への変更に失敗しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("マルチ引出線スタイルの異尺度対応への変更に失敗しました")
         End If
 
         Dim aTextStyleNames As ArrayList = New ArrayList
@@ -46,12 +46,12 @@ Module ChangeAnno
                 If (adds.Tools.SetTextStyleAnno(strTextStyleName, True)) Then
                     adds.Tools.setTextAnno(strTextStyleName, True)
                 Else
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("文字スタイル " & strTextStyleName & " の異尺度対応への変更に失敗しました")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("文字スタイル " & strTextStyleName & " の異尺度対応への変更に失敗しました")
                 End If
             Next
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("文字の異尺度対応への変更が完了しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("文字の異尺度対応への変更が完了しました")
         Else
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("文字スタイル名の取得に失敗しました")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("文字スタイル名の取得に失敗しました")
         End If
 
     End Sub

@@ -10,7 +10,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports actr = Autodesk.AutoCAD.GraphicsInterface.TransientManager
 Imports adds
 Imports actw = Autodesk.AutoCAD.Windows
-Imports IxveNia.AeckEditorInput.AeckMessage
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports System.IO
 
 #End Region

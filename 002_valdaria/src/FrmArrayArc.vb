@@ -7,8 +7,8 @@ Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports acadApp = Autodesk.AutoCAD.ApplicationServices.Application
-Imports IxveNia.AeckEditorInput.AeckMessage
-Imports IxveNia.AeckLibrary.AeckLibrary
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
+Imports IxveNia.SolneviaLibrary.SolneviaLibrary
 Imports adds
 Imports adds.Tools
 
@@ -71,7 +71,7 @@ Public Class FrmArrayArc
         End If
         dim nSelectionSet as integer
         nSelectionSet=1
-        AeckClearSelectionSet(nSelectionSet)
+        SolneviaClearSelectionSet(nSelectionSet)
         ''基準点の座標を求める
         Dim Circle As Double = iD * Math.PI
 
@@ -145,7 +145,7 @@ Public Class FrmArrayArc
     End If
     dim nSelectionSet as integer
     nSelectionSet=1
-    AeckClearSelectionSet(nSelectionSet)
+    SolneviaClearSelectionSet(nSelectionSet)
 
     ' OK is enabled only when a base circle is chosen and at least one object is selected.
     If Me.Label2.Text = "基準円 : 選択済" And Not IsNothing(Me.oIds) Then

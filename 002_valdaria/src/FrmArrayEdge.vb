@@ -6,7 +6,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.EditorInput
 Imports adds
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Public Class FrmArrayEdge
     'フォームロード時
@@ -63,7 +63,7 @@ Public Class FrmArrayEdge
 
                 ' Keeps xn - 2 at least 1 for the second array.
                 If (xn < 3) Or (yn < 3) Then
-                    AeckMessage.CriticalMessage("個数は 3 以上の整数、距離は数値を入力してください")
+                    SolneviaMessage.CriticalMessage("個数は 3 以上の整数、距離は数値を入力してください")
                     ' Exit Sub still runs Finally, so the values are saved and the dialog is shown
                     ' again.
                     Exit Sub
@@ -84,8 +84,8 @@ Public Class FrmArrayEdge
                 Dim selSS As ObjectId()
                 selSS = Nothing
                 Dim i1 As Integer = 1
-                If IxveNia.AeckLibrary.AeckLibrary.AeckGetSelectedSSet(selSS, i1) > 0 Then
-                    AeckMessage.AcadMessage(String.Concat("認識された数: ", CStr(selSS.Count()), vbCr))
+                If IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaGetSelectedSSet(selSS, i1) > 0 Then
+                    SolneviaMessage.AcadMessage(String.Concat("認識された数: ", CStr(selSS.Count()), vbCr))
                 Else
                     selSS = Tools.SelectOnScreen(Nothing, "オブジェクトを選択")
                 End If
@@ -112,9 +112,9 @@ Public Class FrmArrayEdge
                 Autodesk.AutoCAD.ApplicationServices.Application.UpdateScreen()
 
             Catch ex As System.Exception
-                AeckMessage.CriticalMessage("個数は整数、距離は数値を入力してください")
+                SolneviaMessage.CriticalMessage("個数は整数、距離は数値を入力してください")
                 aTrans.Abort()
-                AeckMessage.ErrMessage(ex, "") '警告メッセージ
+                SolneviaMessage.ErrMessage(ex, "") '警告メッセージ
             Finally
                 'レジストリー関連
                 Dim reg As AcadRegistry

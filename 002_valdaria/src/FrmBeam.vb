@@ -4,8 +4,8 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports IxveNia
-Imports IxveNia.AeckLibrary
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaLibrary
+Imports IxveNia.SolneviaEditorInput
 Imports adds.SysVar
 
 Public Class FrmBeam
@@ -92,7 +92,7 @@ Public Class FrmBeam
             inputMessage = "梁の中心からの距離を入力してください"
         End If
         If inputMessage <> String.Empty Then
-            IxveNia.AeckEditorInput.AeckMessage.InformationMessage(inputMessage)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.InformationMessage(inputMessage)
             Exit Sub
         End If
 
@@ -116,7 +116,7 @@ Public Class FrmBeam
             End If
         End If
         If inputMessage <> String.Empty Then
-            IxveNia.AeckEditorInput.AeckMessage.InformationMessage(inputMessage)
+            IxveNia.SolneviaEditorInput.SolneviaMessage.InformationMessage(inputMessage)
             Exit Sub
         End If
         '作図処理
@@ -171,7 +171,7 @@ Public Class FrmBeam
             ' copied from the left. A zero thickness gets a notice but is still drawn.
             Slab_Thic2 = Slab_Thic
             If Slab_Thic2 = 0 Then
-                IxveNia.AeckEditorInput.AeckMessage.InformationMessage("スラブ厚=0 の閉じたポリラインを作図します")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.InformationMessage("スラブ厚=0 の閉じたポリラインを作図します")
             End If
         End If
         '------寸法設定の有無チェック------
@@ -194,7 +194,7 @@ Public Class FrmBeam
         '作図
         Dim stPt As Point3d
         ' Stops when point input is cancelled. In single mode it also stops after the first beam.
-        Do While IxveNia.AeckEditorInput.AeckPrompt.GetPoint("梁の基準点を指定", stPt) = True
+        Do While IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPoint("梁の基準点を指定", stPt) = True
             'オフセットを適用した基準点を作成
             Dim offsetPt As Point3d = New Point3d(stPt.X - Slab_M + (Beam_W / 2), stPt.Y, stPt.Z)
             '開始点、終了点を取得
@@ -213,11 +213,11 @@ Public Class FrmBeam
                     Dim dimPtHP As New Point3d(dimPtHL.X, dimPtHL.Y - sunpo, dimPtHL.Z)
                     Dim dimPtHP2 As New Point3d(dimPtHL.X, dimPtHL.Y - (sunpo * 2), dimPtHL.Z)
                     'Ｆ寸 幅（左）
-                    AeckAddRotateDimension(dimPtHL, dimPtHLO, dimPtHP, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
+                    SolneviaAddRotateDimension(dimPtHL, dimPtHLO, dimPtHP, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
                     'Ｆ寸 幅（右）
-                    AeckAddRotateDimension(dimPtHLO, dimPtHR, dimPtHP, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
+                    SolneviaAddRotateDimension(dimPtHLO, dimPtHR, dimPtHP, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
                     '外幅
-                    AeckAddRotateDimension(dimPtHL, dimPtHR, dimPtHP2, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
+                    SolneviaAddRotateDimension(dimPtHL, dimPtHR, dimPtHP2, -1, "", "", 0, stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
                 End If
                 If CheckDimL.Checked = True Then
                     'ポイントを定義
@@ -225,7 +225,7 @@ Public Class FrmBeam
                     Dim dimPtVTL2 As New Point3d(offsetPt.X - (Beam_W / 2), offsetPt.Y - Beam_H, offsetPt.Z)
                     Dim dimPtVTLP As New Point3d(dimPtVTL.X - sunpo, dimPtVTL.Y, dimPtVTL.Z)
                     '左側高さ
-                    AeckAddRotateDimension(dimPtVTL, dimPtVTL2, dimPtVTLP, -1, "", "", (Math.PI * 3 / 2), stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
+                    SolneviaAddRotateDimension(dimPtVTL, dimPtVTL2, dimPtVTLP, -1, "", "", (Math.PI * 3 / 2), stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
                 End If
                 If CheckDimR.Checked = True Then
                     'ポイントを定義
@@ -233,7 +233,7 @@ Public Class FrmBeam
                     Dim dimPtVTR2 As New Point3d(offsetPt.X + (Beam_W / 2), offsetPt.Y - Beam_H, offsetPt.Z)
                     Dim dimPtVTRP As New Point3d(dimPtVTR.X + sunpo, dimPtVTR.Y, dimPtVTR.Z)
                     '右側高さ
-                    AeckAddRotateDimension(dimPtVTR, dimPtVTR2, dimPtVTRP, -1, "", "", (Math.PI / 2), stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
+                    SolneviaAddRotateDimension(dimPtVTR, dimPtVTR2, dimPtVTRP, -1, "", "", (Math.PI / 2), stSunpo, Nothing, "", 1, LineWeight.ByLayer, annoScale, False, False, 1)
                 End If
             End If
             'グラフィック再描画

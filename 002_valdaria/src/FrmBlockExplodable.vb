@@ -1,7 +1,7 @@
 Option Compare Text
 Imports adds.Tools
 Imports System.IO
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Public Class FrmBlockExplodable
 #Region "フォルダ選択ボタン"
@@ -25,7 +25,7 @@ Public Class FrmBlockExplodable
                         Me.CheckedListBox1.SetItemChecked(Me.CheckedListBox1.Items.Count - 1, True)
                     Next
                 Else
-                    AeckMessage.CriticalMessage("ブロックフォルダ名の取得に失敗しました。")
+                    SolneviaMessage.CriticalMessage("ブロックフォルダ名の取得に失敗しました。")
                     Exit Sub
                 End If
             End If
@@ -94,11 +94,11 @@ Public Class FrmBlockExplodable
                             ' file is reported and the loop moves on.
                             cnt += 1
                         Catch ex As Exception
-                            AeckMessage.ErrMessage(ex, "ファイル名：" & dwgFl)
+                            SolneviaMessage.ErrMessage(ex, "ファイル名：" & dwgFl)
                         End Try
                     End If
                 Next
-                AeckMessage.AcadMessage(d & " フォルダ内の " & cnt.ToString & " 個のファイルを処理しました")
+                SolneviaMessage.AcadMessage(d & " フォルダ内の " & cnt.ToString & " 個のファイルを処理しました")
             Next
         End If
 
@@ -137,11 +137,11 @@ Public Class FrmBlockExplodable
 
                             cnt += 1
                         Catch ex As Exception
-                            AeckMessage.ErrMessage(ex, "ファイル名：" & dwgFl)
+                            SolneviaMessage.ErrMessage(ex, "ファイル名：" & dwgFl)
                         End Try
                     End If
                 Next
-                AeckMessage.AcadMessage(d & " フォルダ内の " & cnt.ToString & " 個のファイルを処理しました")
+                SolneviaMessage.AcadMessage(d & " フォルダ内の " & cnt.ToString & " 個のファイルを処理しました")
             Next
         End If
 

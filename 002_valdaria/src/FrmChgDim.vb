@@ -5,7 +5,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Interop
 Imports System.Runtime.InteropServices
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports adds
 Public Class FrmChgDim
     Dim DIMSE1 As Integer
@@ -221,8 +221,8 @@ Public Class FrmChgDim
 
             ' An existing pickfirst set is used when present. It is not filtered, which is why
             ' each entity is type-checked below.
-            If IxveNia.AeckLibrary.AeckLibrary.AeckGetSelectedSSet(sSet, 1) > 0 Then
-                Call AeckMessage.AcadMessage("認識された数: " & sSet.Count & Chr(13))
+            If IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaGetSelectedSSet(sSet, 1) > 0 Then
+                Call SolneviaMessage.AcadMessage("認識された数: " & sSet.Count & Chr(13))
             Else
                 sSet = Tools.SelectOnScreen(oSelFilter, "寸法を選択")
             End If
@@ -355,7 +355,7 @@ Public Class FrmChgDim
         Catch ex As System.Exception
             ' Aborting rolls back every dimension in the set. Registry writes already made stay.
             acTrans.Abort()
-            AeckMessage.ErrMessage(ex, "")
+            SolneviaMessage.ErrMessage(ex, "")
         Finally
             If Not acTrans Is Nothing Then
                 acTrans.Dispose()
@@ -403,12 +403,12 @@ Public Class FrmChgDim
                 key.Close()
                 GetThousandSep = value
             Else
-                AeckMessage.ErrMessage("レジストリから sThousand を取得できません")
+                SolneviaMessage.ErrMessage("レジストリから sThousand を取得できません")
                 GetThousandSep = Nothing
             End If
 
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("レジストリから sThousand を取得できません")
+            SolneviaMessage.ErrMessage("レジストリから sThousand を取得できません")
             GetThousandSep = Nothing
         Finally
         End Try
@@ -423,10 +423,10 @@ Public Class FrmChgDim
                 key.SetValue("sThousand", ThousandSep)
                 key.Close()
             Else
-                AeckMessage.ErrMessage("レジストリ sThousand に書き込めません")
+                SolneviaMessage.ErrMessage("レジストリ sThousand に書き込めません")
             End If
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("レジストリ sThousand に書き込めません")
+            SolneviaMessage.ErrMessage("レジストリ sThousand に書き込めません")
         Finally
         End Try
     End Sub

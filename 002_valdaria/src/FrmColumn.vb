@@ -5,9 +5,9 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
-Imports IxveNia.AeckEditorInput.AeckPrompt
-Imports IxveNia.AeckEditorInput.AeckMessage
-Imports IxveNia.AeckLibrary.AeckLibrary
+Imports IxveNia.SolneviaEditorInput.SolneviaPrompt
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
+Imports IxveNia.SolneviaLibrary.SolneviaLibrary
 Imports adds.AcadRegistry
 Imports adds.SysVar
 Imports adds.Tools
@@ -312,9 +312,9 @@ Public Class FrmColumn
 
                         dpt2 = New Point3d(pt1.X, pt1.Y + (dim_offset * 2), pt1.Z)
 
-                        AeckAddRotateDimension(pt1, xk, dpt1, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
-                        AeckAddRotateDimension(xk, pt2, dpt1, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
-                        AeckAddRotateDimension(pt1, pt2, dpt2, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
+                        SolneviaAddRotateDimension(pt1, xk, dpt1, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
+                        SolneviaAddRotateDimension(xk, pt2, dpt1, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
+                        SolneviaAddRotateDimension(pt1, pt2, dpt2, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, True, False, 1)
 
                     End If
 
@@ -341,11 +341,11 @@ Public Class FrmColumn
 
                         dxd = New Point3d(xs.X, xs.Y - (dim_offset * 2), xs.Z)
 
-                        AeckAddRotateDimension(xs, xk, dxs, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(xs, xk, dxs, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
-                        AeckAddRotateDimension(xk, xd, dxs, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(xk, xd, dxs, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
-                        AeckAddRotateDimension(xs, xd, dxd, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(xs, xd, dxd, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -372,9 +372,9 @@ Public Class FrmColumn
 
                         ' 3π/2 makes the dimension vertical, and the right side uses π/2 for the
                         ' same purpose.
-                        AeckAddRotateDimension(sp, ep1, spd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
-                        AeckAddRotateDimension(ep1, ep, spd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
-                        AeckAddRotateDimension(sp, ep, epd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(sp, ep1, spd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(ep1, ep, spd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(sp, ep, epd, -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -400,9 +400,9 @@ Public Class FrmColumn
 
                         ep2d = UcsToWcs(New Point3d(sp2.X + (dim_offset * 2), sp2.Y, sp2.Z))
 
-                        AeckAddRotateDimension(sp2, ep3, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
-                        AeckAddRotateDimension(ep3, ep2, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
-                        AeckAddRotateDimension(sp2, ep2, ep2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(sp2, ep3, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(ep3, ep2, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(sp2, ep2, ep2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -431,7 +431,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X, pt.Y + dim_offset + CDbl(TextBoxY2.Text), pt.Z)
 
                         ' 寸法の記入
-                        AeckAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -444,7 +444,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X, pt.Y - dim_offset - CDbl(TextBoxY1.Text), pt.Z)
 
                         ' 寸法の記入
-                        AeckAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -457,7 +457,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X - dim_offset - CDbl(TextBoxX1.Text), pt.Y, pt.Z)
 
                         ' 寸法の記入
-                        AeckAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -470,7 +470,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X + dim_offset + CDbl(TextBoxX2.Text), pt.Y, pt.Z)
 
                         ' 寸法の記入
-                        AeckAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
                     End If
 
 
@@ -486,7 +486,7 @@ Public Class FrmColumn
                     p3 = UcsToWcs(New Point3d(pt.X - dim_offset - CDbl(TextBoxX1.Text), pt.Y, pt.Z))
                     ' The diameter dimension spans the horizontal diameter through the centre and
                     ' is then turned 45 degrees about pt.
-                    x1 = AeckAddDiametricDimension(p1, p2, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                    x1 = SolneviaAddDiametricDimension(p1, p2, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     '文字回転・水平
                     EntRotate(x1, pt, Math.PI / 4)

@@ -11,7 +11,7 @@ Public Class FrmCreateView
                     ComboBoxView.Items.Add(viewName)
                 Next
             Else
-                IxveNia.AeckEditorInput.AeckMessage.ErrMessage("ビュー一覧の読込みに失敗しました")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビュー一覧の読込みに失敗しました")
             End If
         Catch ex As Exception
         End Try
@@ -23,7 +23,7 @@ Public Class FrmCreateView
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         'ビュー名
         If ComboBoxView.Text = String.Empty Then
-            IxveNia.AeckEditorInput.AeckMessage.CriticalMessage("ビュー名を選択してください")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.CriticalMessage("ビュー名を選択してください")
             Exit Sub
         End If
 
@@ -59,20 +59,20 @@ Public Class FrmCreateView
         Dim lowerRight As New Autodesk.AutoCAD.Geometry.Point3d
         Dim upperLeft As New Autodesk.AutoCAD.Geometry.Point3d
 
-        If IxveNia.AeckEditorInput.AeckPrompt.GetPoint("ビューの左下点を指定", lowerLeft) = False Then
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage("ビューの左下点の指定に失敗しました。")
+        If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPoint("ビューの左下点を指定", lowerLeft) = False Then
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビューの左下点の指定に失敗しました。")
             Exit Sub
         End If
 
         ' Both rubber bands start at the lower-left point, so the second and third picks are shown
         ' relative to it.
-        If IxveNia.AeckEditorInput.AeckPrompt.GetPointRubberBandArea("ビューの右下点を指定", lowerLeft, lowerRight) = False Then
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage("ビューの右下点の指定に失敗しました。")
+        If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPointRubberBandArea("ビューの右下点を指定", lowerLeft, lowerRight) = False Then
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビューの右下点の指定に失敗しました。")
             Exit Sub
         End If
 
-        If IxveNia.AeckEditorInput.AeckPrompt.GetPointRubberBandArea("ビューの左上点を指定", lowerLeft, upperLeft) = False Then
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage("ビューの左上点の指定に失敗しました。")
+        If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPointRubberBandArea("ビューの左上点を指定", lowerLeft, upperLeft) = False Then
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビューの左上点の指定に失敗しました。")
             Exit Sub
         End If
 

@@ -25,7 +25,7 @@ Public Class FrmDanmenKigo
             Me.ComboBoxLyr.SelectedItem = AdsReg.GetEnv("DKigo_Layer")
 
         Catch ex As Exception
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("［断面記号］ダイアログボックスでエラー")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("［断面記号］ダイアログボックスでエラー")
         End Try
 
     End Sub
@@ -204,7 +204,7 @@ Public Class FrmDanmenKigo
 
         ' The dialog stays open so the user can change the choice.
         If Type = "" And Type2 = "" Then
-            IxveNia.AeckEditorInput.AeckMessage.CriticalMessage("記号が一つも選択されていません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.CriticalMessage("記号が一つも選択されていません")
             Exit Sub
         End If
 
@@ -246,7 +246,7 @@ Public Class FrmDanmenKigo
             ' gives the single code. For example, "" & "LB" gives "LB", and only one point is
             ' asked for.
             If Type = "" Or Type2 = "" Then
-                If IxveNia.AeckEditorInput.AeckPrompt.GetPoint("記号 1 の挿入点を指定", Pnt) = True Then
+                If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPoint("記号 1 の挿入点を指定", Pnt) = True Then
                     InsertKigo(Type & Type2, Pnt, LayerName, Rotation, Kigo, WithCircle)
                 End If
             End If
@@ -254,9 +254,9 @@ Public Class FrmDanmenKigo
             ' With both boxes checked, the second point is picked with a rubber band from the
             ' first. Cancelling the second pick leaves the first marker already inserted.
             If Type <> "" And Type2 <> "" Then
-                If IxveNia.AeckEditorInput.AeckPrompt.GetPoint("記号 1 の挿入点を指定", Pnt) = True Then
+                If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPoint("記号 1 の挿入点を指定", Pnt) = True Then
                     InsertKigo(Type, Pnt, LayerName, Rotation, Kigo, WithCircle)
-                    If IxveNia.AeckEditorInput.AeckPrompt.GetPointRubberBandArea("記号 2 の挿入点を指定", Pnt, Pnt2) = True Then
+                    If IxveNia.SolneviaEditorInput.SolneviaPrompt.GetPointRubberBandArea("記号 2 の挿入点を指定", Pnt, Pnt2) = True Then
                         InsertKigo(Type2, Pnt2, LayerName, Rotation, Kigo, WithCircle)
                     End If
                 End If
@@ -270,7 +270,7 @@ Public Class FrmDanmenKigo
             AdsReg.SetEnv("DKigo_Layer", ComboBoxLyr.SelectedText)
 
         Catch ex As Exception
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("「断面記号」を挿入できません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("「断面記号」を挿入できません")
         Finally
             Me.Show()
         End Try
@@ -341,7 +341,7 @@ Public Class FrmDanmenKigo
         If adds.Tools.GetBlockId(Block).IsNull = True Then
             Block = adds.Tools.FindFile(Block & ".DWG")
             If IsNothing(Block) = True Then
-                IxveNia.AeckEditorInput.AeckMessage.AcadMessage("「断面記号」のファイルが見つかりません")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("「断面記号」のファイルが見つかりません")
                 Exit Sub
             End If
         End If
@@ -371,7 +371,7 @@ Public Class FrmDanmenKigo
             If Invert2 = True Then adds.Tools.SetPara(Id, "反転2", 1)
 
         Catch ex As Exception
-            IxveNia.AeckEditorInput.AeckMessage.AcadMessage("「断面記号」を挿入できません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("「断面記号」を挿入できません")
         End Try
 
     End Sub

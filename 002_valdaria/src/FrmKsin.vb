@@ -3,8 +3,8 @@ Imports System.Math
 Imports Autodesk.AutoCAD.Colors
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
-Imports IxveNia.AeckEditorInput
-Imports IxveNia.AeckLibrary.AeckLibrary
+Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaLibrary.SolneviaLibrary
 Imports adds
 Imports adds.Tools
 ''' <summary>
@@ -28,7 +28,7 @@ Public Class FrmKsin
 
         ' A TILEMODE of 1 means model space is active.
         If SysVar.SysVarInteger("TILEMODE") <> 1 Then
-            AeckMessage.ErrMessage("ペーパー空間では使えません")
+            SolneviaMessage.ErrMessage("ペーパー空間では使えません")
             Me.Close()
         End If
 
@@ -250,7 +250,7 @@ Public Class FrmKsin
             dblLL5 = CDbl(TextBoxL5.Text) * dblDimScale
             dblLL6 = CDbl(TextBoxL6.Text) * dblDimScale
         Catch ex As System.Exception
-            AeckMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
+            SolneviaMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
             Exit Sub
         End Try
 
@@ -319,7 +319,7 @@ Public Class FrmKsin
             p = Tools.UcsToWcs(p)
             pto = Tools.UcsToWcs(pto)
 
-            oid(intC) = AeckAddLine(p, pto, strTsin)
+            oid(intC) = SolneviaAddLine(p, pto, strTsin)
             Call EntMove(oid(intC), ptStartPointUcs, ptCenterto)
         Next
 
@@ -334,7 +334,7 @@ Public Class FrmKsin
             p2 = Tools.UcsToWcs(p2)
             pto2 = Tools.UcsToWcs(pto2)
 
-            oid2(intD) = AeckAddLine(p2, pto2, strTsin)
+            oid2(intD) = SolneviaAddLine(p2, pto2, strTsin)
             Call EntMove(oid2(intD), ptStartPointUcs, ptCenterto)
         Next
 
@@ -468,7 +468,7 @@ Public Class FrmKsin
             ptLine1Pnt2 = Tools.UcsToWcs(ptLine1Pnt2)
 
             Dim Line1oid As ObjectId
-            Line1oid = AeckAddLine(ptLine1Pnt, ptLine1Pnt2, "")
+            Line1oid = SolneviaAddLine(ptLine1Pnt, ptLine1Pnt2, "")
             Call EntMove(Line1oid, ptStartPointUcs, ptCenterto)
 
             For j As Integer = 0 To intTt
@@ -494,7 +494,7 @@ Public Class FrmKsin
             pt2Pnto = Tools.UcsToWcs(pt2Pnto)
 
             Dim Line2oid As ObjectId
-            Line2oid = AeckAddLine(pt2Pnt, pt2Pnto, "")
+            Line2oid = SolneviaAddLine(pt2Pnt, pt2Pnto, "")
             Call EntMove(Line2oid, ptStartPointUcs, ptCenterto)
 
             ' Both side offsets point back toward the grid along the line: negative for the right
@@ -525,7 +525,7 @@ Public Class FrmKsin
             pt3Pnt = Tools.UcsToWcs(pt3Pnt)
 
             Dim Line3oid As ObjectId
-            Line3oid = AeckAddLine(pt3Pnto, pt3Pnt, "")
+            Line3oid = SolneviaAddLine(pt3Pnto, pt3Pnt, "")
             Call EntMove(Line3oid, ptStartPointUcs, ptCenterto)
 
             Dim dblAngle3 As Double = 1.5 * dblDimScale
@@ -666,7 +666,7 @@ Public Class FrmKsin
         ptCen2 = PolarPoint(New Point2d(ptApp1.X, ptApp1.Y), Line1.Angle, dblLL1 * Scl)
         ptCen = New Point3d(ptCen2.X, ptCen2.Y, 0)
 
-        AeckAddRotateDimension(ptApp1, ptApp2, ptCen, -1, "", "", Line1.Angle - PI / 2, strSunpo, Nothing, , , , Annoat)
+        SolneviaAddRotateDimension(ptApp1, ptApp2, ptCen, -1, "", "", Line1.Angle - PI / 2, strSunpo, Nothing, , , , Annoat)
 
     End Sub
 
@@ -889,20 +889,20 @@ Public Class FrmKsin
         If CheckBoxTsin.Checked = True Then
             '★画層名入力チェック　重複した場合条件分岐
             If TextBoxTsin.Text = "" Then
-                AeckMessage.InformationMessage("新規作成する寸法用画層の画層名を入力してください。")
+                SolneviaMessage.InformationMessage("新規作成する寸法用画層の画層名を入力してください。")
                 TextBoxTsin.Focus()
                 Lyr_Error = False
 
             ElseIf TextBoxTsinC.Text = "" Then
-                AeckMessage.InformationMessage("新規作成する寸法用画層の色番号を指定してください。")
+                SolneviaMessage.InformationMessage("新規作成する寸法用画層の色番号を指定してください。")
                 TextBoxTsinC.Focus()
                 Lyr_Error = False
 
             ElseIf Check_LayerName(TextBoxTsin.Text) = True Then
-                AeckMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & TextBoxTsin.Text & " 画層の設定は変更されません。")
+                SolneviaMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & TextBoxTsin.Text & " 画層の設定は変更されません。")
 
             ElseIf CInt(TextBoxTsinC.Text) = 0 Then
-                AeckMessage.InformationMessage("1～255までの色番号を指定してください。")
+                SolneviaMessage.InformationMessage("1～255までの色番号を指定してください。")
                 TextBoxTsinC.Text = ""
                 TextBoxTsinC.Focus()
                 Lyr_Error = False
@@ -1192,15 +1192,15 @@ Public Class FrmKsin
                 ' back to layer 0.
                 If blnDim = False Then
                     If TextBoxDIM.Text <> "" Then
-                        AeckMessage.ErrMessage("指定された寸法用の画層 " & strSunpo & " がありません。" & vbCrLf & "寸法用の画層 " & strSunpo & " (色=White)を作成します。")
+                        SolneviaMessage.ErrMessage("指定された寸法用の画層 " & strSunpo & " がありません。" & vbCrLf & "寸法用の画層 " & strSunpo & " (色=White)を作成します。")
                     ElseIf strSunpo = "" Then
-                        AeckMessage.ErrMessage("寸法用の画層が設定されていません。" & vbCrLf & "寸法は 0 画層で作成されます" & vbCrLf & vbCrLf & "寸法用画層の設定は、｢モデル－図面設定｣でおこなってください。")
+                        SolneviaMessage.ErrMessage("寸法用の画層が設定されていません。" & vbCrLf & "寸法は 0 画層で作成されます" & vbCrLf & vbCrLf & "寸法用画層の設定は、｢モデル－図面設定｣でおこなってください。")
                         TextBoxDIM.Text = "0"
                     End If
                 End If
             End If
         Catch exp As Exception
-            AeckMessage.ErrMessage(exp, "画層名の取得 に失敗しました")
+            SolneviaMessage.ErrMessage(exp, "画層名の取得 に失敗しました")
             Exit Sub
         End Try
     End Sub
@@ -1237,7 +1237,7 @@ Public Class FrmKsin
         EndAnswer = ChooseColor(LyrColor, acadColor)
 
         If EndAnswer = False Or acadColor.IsByLayer Or acadColor.IsByBlock Then
-            AeckMessage.CriticalMessage("作成する画層の色を設定してください。" & vbCrLf & "ByLayer/ByBlock は設定できません。")
+            SolneviaMessage.CriticalMessage("作成する画層の色を設定してください。" & vbCrLf & "ByLayer/ByBlock は設定できません。")
             Exit Sub
         End If
 
@@ -1279,7 +1279,7 @@ Public Class FrmKsin
                 ChooseColor = True
             End If
         Catch exp As Exception
-            AeckMessage.ErrMessage(exp, "色番号の取得 に失敗しました")
+            SolneviaMessage.ErrMessage(exp, "色番号の取得 に失敗しました")
             Exit Function
         Finally
             Me.Show()

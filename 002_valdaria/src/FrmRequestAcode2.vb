@@ -1,7 +1,7 @@
 Option Compare Text
 
 Imports System.IO
-Imports IxveNia.AeckEditorInput.AeckMessage
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports adds
 
 Public Class FrmRequestAcode2

@@ -13,7 +13,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports adds.Tools
 Imports adds.Math
 Imports adds.Annotation
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 ''' <summary>
 ''' Sets the scale and lock state of the active layout viewport. The combo lists the drawing's
@@ -46,7 +46,7 @@ Public Class FrmSetScaleViewports
 
             'モデル空間で実行しようとした場合
             If (CurrentLayout = "Model") Then
-                AeckMessage.CriticalMessage("｢ビューポート尺度設定｣はモデルタブでは使えません" & vbCr & _
+                SolneviaMessage.CriticalMessage("｢ビューポート尺度設定｣はモデルタブでは使えません" & vbCr & _
                              "レイアウトタブに切り替えてから、実行してください")
                 Me.Close()
             End If
@@ -95,7 +95,7 @@ Public Class FrmSetScaleViewports
 
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "「ビューポート尺度設定」ダイアログボックスでエラー")
+            SolneviaMessage.ErrMessage(ex, "「ビューポート尺度設定」ダイアログボックスでエラー")
         End Try
     End Sub
 
@@ -142,7 +142,7 @@ Public Class FrmSetScaleViewports
                 adds.Tools.SetActivePViewport(id)
                 CheckCurrentViewport()
             Else
-                AeckMessage.AcadMessage("[ビューポート] ではありません")
+                SolneviaMessage.AcadMessage("[ビューポート] ではありません")
             End If
         Catch ex As Exception
 
@@ -155,7 +155,7 @@ Public Class FrmSetScaleViewports
     Private Sub ButtonOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         ' Runs only from model space inside a viewport. Otherwise the dialog stays open.
         If IsPaperSpace() Then
-            AeckMessage.AcadMessage("ビューポート内のモデル空間に移動してから［OK］ボタンで実行してください")
+            SolneviaMessage.AcadMessage("ビューポート内のモデル空間に移動してから［OK］ボタンで実行してください")
             Exit Sub
         End If
         Try
@@ -182,10 +182,10 @@ Public Class FrmSetScaleViewports
                 ' 画面の更新
                 SetViewPortUpdateDisplay(activeViewport)
             Else
-                AeckMessage.AcadMessage("設定対象のビューポートがありません")
+                SolneviaMessage.AcadMessage("設定対象のビューポートがありません")
             End If
         Catch ex As System.Exception
-            AeckMessage.AcadMessage("このビューポートに設定できませんでした")
+            SolneviaMessage.AcadMessage("このビューポートに設定できませんでした")
         Finally
             ' The dialog closes after success, failure or no viewport.
             Me.Close()

@@ -10,7 +10,7 @@ Imports adds.Tools
 Imports adds.Views
 Imports adds.SysVar
 
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 
 ''' <summary>
@@ -50,7 +50,7 @@ Public Class FrmSetView
     Private Sub ButtonOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         ' With nothing selected, the dialog stays open.
         If IsNothing(ListBoxView.SelectedItem) Then
-            AeckMessage.ErrMessage("ビュー名が指定されていません")
+            SolneviaMessage.ErrMessage("ビュー名が指定されていません")
             Exit Sub
         End If
         Dim vname As String = ListBoxView.SelectedItem.ToString
@@ -58,7 +58,7 @@ Public Class FrmSetView
         ' Nonzero TILEMODE means the Model tab.
         If vtilemode Then ' モデル空間の場合はそのまま切り替える
             If Not SetView(vname) Then
-                AeckMessage.ErrMessage("ビューの切り替えに失敗しました")
+                SolneviaMessage.ErrMessage("ビューの切り替えに失敗しました")
             End If
         Else ' ペーパー空間の場合は選択したビューポートのビューを切り替える
             If IsPaperSpace() Then
@@ -68,12 +68,12 @@ Public Class FrmSetView
                 ' If activation fails, nothing is switched and no message is shown.
                 If SetActivePViewport(vport) Then
                     If Not SetView(vname) Then
-                        AeckMessage.ErrMessage("ビューの切り替えに失敗しました")
+                        SolneviaMessage.ErrMessage("ビューの切り替えに失敗しました")
                     End If
                 End If
             Else
                 If Not SetView(vname) Then
-                    AeckMessage.ErrMessage("ビューの切り替えに失敗しました")
+                    SolneviaMessage.ErrMessage("ビューの切り替えに失敗しました")
                 End If
             End If
         End If

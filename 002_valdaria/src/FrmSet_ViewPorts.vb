@@ -2,7 +2,7 @@ Option Compare Text
 
 Imports System.Windows.Forms
 
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.AeckEditorOutput
 
 Imports Autodesk.AutoCAD.DatabaseServices
@@ -68,7 +68,7 @@ Public Class FrmSet_ViewPorts
 
             ' Option Compare Text makes this comparison case-insensitive.
             If (CrntLayout = "Model") Then
-                AeckMessage.CriticalMessage("｢ビューポート設定｣はモデルタブでは使えません")
+                SolneviaMessage.CriticalMessage("｢ビューポート設定｣はモデルタブでは使えません")
                 Me.Close()
             End If
 
@@ -239,7 +239,7 @@ Public Class FrmSet_ViewPorts
             ReDim strVFLyrName5(0)
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "「レイアウト－ビューポート設定」ダイアログボックスでエラー")
+            SolneviaMessage.ErrMessage(ex, "「レイアウト－ビューポート設定」ダイアログボックスでエラー")
         End Try
     End Sub
 
@@ -368,7 +368,7 @@ Public Class FrmSet_ViewPorts
 
             Catch ex As Exception
                 Trans.Abort()
-                AeckMessage.ErrMessage(ex, "ビューポート設定 でエラー")
+                SolneviaMessage.ErrMessage(ex, "ビューポート設定 でエラー")
             Finally
                 Trans.Dispose()
             End Try
@@ -464,7 +464,7 @@ Public Class FrmSet_ViewPorts
             Trans.Commit()
         Catch ex As Exception
             Trans.Abort()
-            AeckMessage.ErrMessage(ex, "ビューポート削除 でエラー")
+            SolneviaMessage.ErrMessage(ex, "ビューポート削除 でエラー")
 
         Finally
             Trans.Dispose()
@@ -1031,7 +1031,7 @@ Public Class FrmSet_ViewPorts
 
         Catch ex As Exception
             Trans.Abort()
-            AeckMessage.ErrMessage(ex, "ビューポート表示1 でエラー")
+            SolneviaMessage.ErrMessage(ex, "ビューポート表示1 でエラー")
 
         Finally
             Trans.Dispose()
@@ -1337,7 +1337,7 @@ Public Class FrmSet_ViewPorts
 
         Catch ex As Exception
             Trans.Abort()
-            AeckMessage.ErrMessage(ex, "ビューポート表示2 でエラー")
+            SolneviaMessage.ErrMessage(ex, "ビューポート表示2 でエラー")
 
         Finally
             Trans.Dispose()
@@ -1479,7 +1479,7 @@ Public Class FrmSet_ViewPorts
             tools.SetViewPortON(Pviewport, True)
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "ビューポート作成 でエラー")
+            SolneviaMessage.ErrMessage(ex, "ビューポート作成 でエラー")
 
         End Try
 
@@ -1564,7 +1564,7 @@ Public Class FrmSet_ViewPorts
             If Not STC = Nothing Then
                 tools.SetViewPortAnnotationScale(ViewportOid, STC)
             Else
-                AeckMessage.ErrMessage("注釈尺度 1:" & TextBoxScale.Text & "の登録に失敗しました")
+                SolneviaMessage.ErrMessage("注釈尺度 1:" & TextBoxScale.Text & "の登録に失敗しました")
             End If
         ElseIf ComboScale.Text = "自動尺度" Then
             tools.SetViewPortStandardScale(ViewportOid, StandardScaleType.ScaleToFit)
@@ -1625,7 +1625,7 @@ Public Class FrmSet_ViewPorts
             End Using
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "フリーズ画層の指定 に失敗しました")
+            SolneviaMessage.ErrMessage(ex, "フリーズ画層の指定 に失敗しました")
 
         Finally
             'フォームを表示

@@ -14,7 +14,7 @@ Imports Autodesk.AutoCAD.BoundaryRepresentation
 Imports Autodesk.AutoCAD.Interop
 Imports System.IO
 
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia
 
 ''' <summary>
@@ -110,12 +110,12 @@ Public Class FrmStamp
     Private Sub ButtonOK_Click(sender As System.Object, e As System.EventArgs) Handles ButtonOK.Click
         ' The height must be greater than zero.
         If CDbl(TextBoxH.Text) <= 0.0 Then
-            AeckMessage.CriticalMessage("文字高さは 0 より大きい数字を入れてください")
+            SolneviaMessage.CriticalMessage("文字高さは 0 より大きい数字を入れてください")
             Return
         End If
 
         If ComboBoxText.Text = String.Empty Then
-            AeckMessage.CriticalMessage("記入文字を選択してください")
+            SolneviaMessage.CriticalMessage("記入文字を選択してください")
             Return
         End If
 
@@ -142,7 +142,7 @@ Public Class FrmStamp
 
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
                 If Len(.FileName) = 0 Then
-                    Call AeckMessage.CriticalMessage("データファイル名の取得に失敗しました。")
+                    Call SolneviaMessage.CriticalMessage("データファイル名の取得に失敗しました。")
                     Exit Sub
                 Else
                     TextBoxDfile.Text = .FileName
@@ -282,7 +282,7 @@ Public Class FrmStamp
         ' prompt returns False, as on cancel.
         Do Until False
             ' 文字列の挿入位置
-            If AeckPrompt.GetPoint("文字挿入位置を指示", pt) = True Then
+            If SolneviaPrompt.GetPoint("文字挿入位置を指示", pt) = True Then
                 'UCSをWCSに変換
                 pt = adds.Tools.UcsToWcs(pt)
 
@@ -313,9 +313,9 @@ Public Class FrmStamp
 
                 ' The entered height is scaled by Dimscale_Set(). For example, 5.0 with a factor
                 ' of 100 gives a height of 500.
-                AeckLibrary.AeckLibrary.AeckAddText(pt, strText, tHight * Dimscale_Set(), ang, strLayer, strStyle, vertMode, horzMode, ptArray, ano, adds.Tools.IsPaperSpace, LineWeight.ByLayer, Nothing, 1)
+                SolneviaLibrary.SolneviaLibrary.SolneviaAddText(pt, strText, tHight * Dimscale_Set(), ang, strLayer, strStyle, vertMode, horzMode, ptArray, ano, adds.Tools.IsPaperSpace, LineWeight.ByLayer, Nothing, 1)
             Else
-                AeckMessage.AcadMessage("スタンプを終了")
+                SolneviaMessage.AcadMessage("スタンプを終了")
                 Exit Do
             End If
         Loop
@@ -404,10 +404,10 @@ Public Class FrmStamp
                 ' below reports a read failure.
                 ComboBoxText.SelectedIndex = 0  '先頭のものを選択状態に
             Else
-                AeckMessage.ErrMessage("データファイルの読込みに失敗しました")
+                SolneviaMessage.ErrMessage("データファイルの読込みに失敗しました")
             End If
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "データファイルの読込みに失敗しました")
+            SolneviaMessage.ErrMessage(ex, "データファイルの読込みに失敗しました")
         End Try
     End Sub
 

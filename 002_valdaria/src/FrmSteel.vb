@@ -9,7 +9,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 
 Imports IxveNia
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports adds
 Imports System.IO
 Imports System.Xml
@@ -217,12 +217,12 @@ Public Class FrmSteel
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
         If CheckInputData() = False Then
-            AeckMessage.CriticalMessage("パラメータは 0 より大きい数字を入れてください")
+            SolneviaMessage.CriticalMessage("パラメータは 0 より大きい数字を入れてください")
             Return
         End If
 
         If ComboBoxName.Text = String.Empty Then
-            AeckMessage.CriticalMessage("部材名を選択してください")
+            SolneviaMessage.CriticalMessage("部材名を選択してください")
             Return
         End If
         ' The dialog is hidden so points can be picked in the drawing; each draw routine loops
@@ -295,7 +295,7 @@ Public Class FrmSteel
 
             If OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 If Len(.FileName) = 0 Then
-                    AeckMessage.CriticalMessage("データファイル名の取得に失敗しました。")
+                    SolneviaMessage.CriticalMessage("データファイル名の取得に失敗しました。")
                     Exit Sub
                 End If
                 BoxDfile.Text = .FileName
@@ -311,11 +311,11 @@ Public Class FrmSteel
     'データファイル保存
     Private Sub ButtonSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSave1.Click
         If CheckName() = True Then
-            AeckMessage.CriticalMessage("部材名が重複しています。")
+            SolneviaMessage.CriticalMessage("部材名が重複しています。")
             Exit Sub
         End If
         If CheckInputData() = False Then
-            AeckMessage.CriticalMessage("パラメータは 0 より大きい数字を入れてください")
+            SolneviaMessage.CriticalMessage("パラメータは 0 より大きい数字を入れてください")
             Exit Sub
         End If
 
@@ -507,7 +507,7 @@ Public Class FrmSteel
             Next
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "部材名チェックに失敗しました")
+            SolneviaMessage.ErrMessage(ex, "部材名チェックに失敗しました")
         End Try
 
         Return bChk
@@ -541,8 +541,8 @@ Public Class FrmSteel
         ' Each pass draws one section at a new point; a failed or cancelled pick ends the loop.
         Dim BPnt3d As New Point3d(0, 0, 0)
         While True
-            If AeckPrompt.GetPoint("基準点を指示", BPnt3d) = False Then
-                AeckMessage.ErrMessage("基準点の取得に失敗しました。")
+            If SolneviaPrompt.GetPoint("基準点を指示", BPnt3d) = False Then
+                SolneviaMessage.ErrMessage("基準点の取得に失敗しました。")
                 Exit While
             End If
 
@@ -615,9 +615,9 @@ Public Class FrmSteel
                             DblColl.Add(0)
                         End If
                     Next
-                    cpline = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    cpline = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 Else
-                    cpline = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    cpline = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 End If
 
                 tPnt = New Point3d(BPnt3d.X, BPnt3d.Y + F / 2.0, BPnt3d.Z)
@@ -625,7 +625,7 @@ Public Class FrmSteel
                 ' outline so both move together.
                 txtlayer = "Defpoints"
                 adds.Tools.GetLayer(txtlayer, 7)
-                ctr = AeckLibrary.AeckLibrary.AeckAddPoint(tPnt, txtlayer, Nothing, False, 1)
+                ctr = SolneviaLibrary.SolneviaLibrary.SolneviaAddPoint(tPnt, txtlayer, Nothing, False, 1)
                 ' Moving from the reference to the pick puts the chosen corner on the picked
                 ' point. E.g. TR with E=200, F=400: the reference is (X+100, Y+400), so the
                 ' outline shifts by (-100, -400).
@@ -657,10 +657,10 @@ Public Class FrmSteel
                     TargetPnt = Me.GetTargetPoint(BPnt3d, O, O)
                     TargetPnt = New Point3d(TargetPnt.X, TargetPnt.Y - O / 2.0, TargetPnt.Z)
                 End If
-                CirO = AeckLibrary.AeckLibrary.AeckAddCircle(BPnt3d, O / 2.0, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 1)
+                CirO = SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(BPnt3d, O / 2.0, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 1)
                 ' Inner radius is O/2 - I, e.g. O=100, I=5 gives radii 50 and 45. A wall thicker
                 ' than O/2 gives a radius of zero or less.
-                CirI = AeckLibrary.AeckLibrary.AeckAddCircle(BPnt3d, O / 2.0 - I, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 1)
+                CirI = SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(BPnt3d, O / 2.0 - I, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 1)
                 adds.Tools.EntMove(CirO, TargetPnt, BPnt3d)
                 adds.Tools.EntMove(CirI, TargetPnt, BPnt3d)
 
@@ -740,9 +740,9 @@ Public Class FrmSteel
                             DblColl.Add(0)
                         End If
                     Next
-                    LineObj = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    LineObj = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 Else
-                    LineObj = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    LineObj = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 End If
                 adds.Tools.EntMove(LineObj, TargetPnt, BPnt3d)
                 Dim angle As Double = CDbl(TextBoxRotate.Text)
@@ -842,9 +842,9 @@ Public Class FrmSteel
                             DblColl.Add(0)
                         End If
                     Next
-                    LineObj = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    LineObj = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, DblColl, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 Else
-                    LineObj = AeckLibrary.AeckLibrary.AeckAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
+                    LineObj = SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(Pnts, True, lyrname, Nothing, "", 1, LineWeight.ByLayer, False, 0, 1)
                 End If
                 adds.Tools.EntMove(LineObj, TargetPnt, BPnt3d)
                 Dim angle As Double = CDbl(TextBoxRotate.Text)
@@ -916,12 +916,12 @@ Public Class FrmSteel
 
             While (1)
                 Pnt1 = New Point3d : Pnt = New Point3d
-                If AeckPrompt.GetPoint("始点を指示", Pnt1) = False Then
-                    AeckMessage.ErrMessage("始点の取得に失敗しました。")
+                If SolneviaPrompt.GetPoint("始点を指示", Pnt1) = False Then
+                    SolneviaMessage.ErrMessage("始点の取得に失敗しました。")
                     Return
                 End If
-                If AeckPrompt.GetPointRubberBandArea("終点を指示", Pnt1, Pnt) = False Then
-                    AeckMessage.ErrMessage("終点の取得に失敗しました。")
+                If SolneviaPrompt.GetPointRubberBandArea("終点を指示", Pnt1, Pnt) = False Then
+                    SolneviaMessage.ErrMessage("終点の取得に失敗しました。")
                     Return
                 End If
                 Dim vec As New Vector2d((Pnt.X - Pnt1.X), (Pnt.Y - Pnt1.Y))
@@ -932,7 +932,7 @@ Public Class FrmSteel
                 Pnt2 = New Point3d(Pnt1.X + (Pnt1.DistanceTo(Pnt)), Pnt1.Y, Pnt1.Z)
 
                 ObjL = New ObjectIdCollection
-                Line = AeckLibrary.AeckLibrary.AeckAddLine(Pnt1, Pnt2, Layer, Nothing, "", 1, LineWeight.ByLayer, False, 1)
+                Line = SolneviaLibrary.SolneviaLibrary.SolneviaAddLine(Pnt1, Pnt2, Layer, Nothing, "", 1, LineWeight.ByLayer, False, 1)
                 ObjL.Add(Line)
 
                 TargetPnt = New Point3d(Pnt1.X, Pnt1.Y + viewRad, Pnt1.Z)
@@ -1033,12 +1033,12 @@ Public Class FrmSteel
 
             While (1)
                 Pnt1 = New Point3d : Pnt = New Point3d
-                If AeckPrompt.GetPoint("始点を指示", Pnt1) = False Then
-                    AeckMessage.ErrMessage("始点の取得に失敗しました。")
+                If SolneviaPrompt.GetPoint("始点を指示", Pnt1) = False Then
+                    SolneviaMessage.ErrMessage("始点の取得に失敗しました。")
                     Return
                 End If
-                If AeckPrompt.GetPointRubberBandArea("終点を指示", Pnt1, Pnt) = False Then
-                    AeckMessage.ErrMessage("終点の取得に失敗しました。")
+                If SolneviaPrompt.GetPointRubberBandArea("終点を指示", Pnt1, Pnt) = False Then
+                    SolneviaMessage.ErrMessage("終点の取得に失敗しました。")
                     Return
                 End If
                 Dim vec As New Vector2d((Pnt.X - Pnt1.X), (Pnt.Y - Pnt1.Y))
@@ -1047,7 +1047,7 @@ Public Class FrmSteel
                 Pnt2 = New Point3d(Pnt1.X + (Pnt1.DistanceTo(Pnt)), Pnt1.Y, Pnt1.Z)
 
                 ObjL = New ObjectIdCollection
-                Line = AeckLibrary.AeckLibrary.AeckAddLine(Pnt1, Pnt2, Layer, Nothing, "", 1, LineWeight.ByLayer, False, 1)
+                Line = SolneviaLibrary.SolneviaLibrary.SolneviaAddLine(Pnt1, Pnt2, Layer, Nothing, "", 1, LineWeight.ByLayer, False, 1)
                 ObjL.Add(Line)
 
                 TargetPnt = New Point3d(Pnt1.X, Pnt1.Y + viewRad, Pnt1.Z)
@@ -1138,19 +1138,19 @@ Public Class FrmSteel
         End If
 
         While 1
-            If AeckPrompt.GetPoint("文字列の始点を指定", Pnt(0)) = False Then
-                AeckMessage.AcadMessage("文字列の始点が指定されませんでした")
+            If SolneviaPrompt.GetPoint("文字列の始点を指定", Pnt(0)) = False Then
+                SolneviaMessage.AcadMessage("文字列の始点が指定されませんでした")
                 Exit While
             End If
 
-            If AeckPrompt.GetPointRubberBandArea("文字列の角度を指定", Pnt(0), Pnt(1)) = False Then
-                AeckMessage.AcadMessage("文字列の角度が指定されませんでした")
+            If SolneviaPrompt.GetPointRubberBandArea("文字列の角度を指定", Pnt(0), Pnt(1)) = False Then
+                SolneviaMessage.AcadMessage("文字列の角度が指定されませんでした")
                 Exit While
             End If
             Dim Vec As New Vector2d(Pnt(1).X - Pnt(0).X, Pnt(1).Y - Pnt(0).Y)
             Dim Angle As Double = Vec.Angle
             ' The angle comes from the second pick, so text runs toward it from the first.
-            AeckLibrary.AeckLibrary.AeckAddText(Pnt(0), MyText, 0, Angle, txtLayer, Style, TextVerticalMode.TextBase, TextHorizontalMode.TextLeft, Nothing, annotative, False, LineWeight.ByLayer, Nothing, 1)
+            SolneviaLibrary.SolneviaLibrary.SolneviaAddText(Pnt(0), MyText, 0, Angle, txtLayer, Style, TextVerticalMode.TextBase, TextHorizontalMode.TextLeft, Nothing, annotative, False, LineWeight.ByLayer, Nothing, 1)
         End While
     End Sub
     '部材名引出
@@ -1303,7 +1303,7 @@ Public Class FrmSteel
             End If
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "データファイルの読込みに失敗しました")
+            SolneviaMessage.ErrMessage(ex, "データファイルの読込みに失敗しました")
         End Try
 
     End Sub
@@ -1323,7 +1323,7 @@ Public Class FrmSteel
             Me.TextBoxP6.Text = xElement.GetElementsByTagName("F")(0).InnerText
 
         Catch ex As Exception
-            AeckMessage.ErrMessage(ex, "パラメータの読込みに失敗しました")
+            SolneviaMessage.ErrMessage(ex, "パラメータの読込みに失敗しました")
         End Try
     End Sub
     '作図モード変更（コントロールの状態を変更）

@@ -2,8 +2,8 @@ Option Compare Text
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry : Imports adds
-Imports IxveNia.AeckEditorInput
-Imports IxveNia.AeckLibrary.AeckLibrary
+Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaLibrary.SolneviaLibrary
 Imports Oid = Autodesk.AutoCAD.DatabaseServices.ObjectId
 ''' <summary>
 ''' This dialog draws a grid of column lines from typed spacings, with optional numbered symbols and
@@ -21,7 +21,7 @@ Public Class FrmTsin
     Private Sub FrmTsin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' TILEMODE 1 is model space.
         If SysVar.SysVarInteger("TILEMODE") <> 1 Then
-            AeckMessage.ErrMessage("ペーパー空間では使えません")
+            SolneviaMessage.ErrMessage("ペーパー空間では使えません")
             Me.Close() : Exit Sub
         End If
 
@@ -148,7 +148,7 @@ Public Class FrmTsin
             dblDimL3 = CDbl(TextBoxL3.Text) * dblDimScale
             dblDimL4 = CDbl(TextBoxL4.Text) * dblDimScale
         Catch ex As Exception
-            AeckMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
+            SolneviaMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
             Exit Sub
         End Try
         ' This is the symbol block scale. L2 = 10 with DIMSCALE 100 gives 125.
@@ -208,7 +208,7 @@ Public Class FrmTsin
                 Dim pntE1 As New Point3d(RateX(i, 0), RateX(i, 1), RateX(i, 2))
                 pntS1 = UcsToWcs(pntS1) : pntE1 = UcsToWcs(pntE1)
 
-                objIdL(i) = AeckAddLine(pntS1, pntE1, strTsin)
+                objIdL(i) = SolneviaAddLine(pntS1, pntE1, strTsin)
                 EntMove(objIdL(i), OriginP, pntBasic)
             Next
 
@@ -218,7 +218,7 @@ Public Class FrmTsin
                 Dim pntE2 As New Point3d(Yrate(j, 0), Yrate(j, 1), Yrate(j, 2))
                 pntS2 = UcsToWcs(pntS2) : pntE2 = UcsToWcs(pntE2)
 
-                objIdT(j) = AeckAddLine(pntS2, pntE2, strTsin)
+                objIdT(j) = SolneviaAddLine(pntS2, pntE2, strTsin)
                 EntMove(objIdT(j), OriginP, pntBasic)
             Next
 
@@ -306,7 +306,7 @@ Public Class FrmTsin
                 Dim pntS1 As New Point3d(OP0.X, OP0.X + dblSumY + dblDimL1 * dblSconle, OP0.Z)
                 Dim pntE1 As New Point3d(OP0.X + dblDimL1, OP0.X + dblSumY + dblDimL1 * dblSconle, OP0.Z)
                 pntS1 = UcsToWcs(pntS1) : pntE1 = UcsToWcs(pntE1)
-                objOid1 = AeckAddLine(pntS1, pntE1)
+                objOid1 = SolneviaAddLine(pntS1, pntE1)
                 EntMove(objOid1, OriginP, pntBasic)
 
                 For intC As Integer = 0 To intj
@@ -323,7 +323,7 @@ Public Class FrmTsin
                 Dim pntS2 As New Point3d(OP0.X, (dblLL1 - dblDimL1) * dblSconle, OP0.Z)
                 Dim pntE2 As New Point3d(OP0.X + dblDimL1, (dblLL1 - dblDimL1) * dblSconle, OP0.Z)
                 pntS2 = UcsToWcs(pntS2) : pntE2 = UcsToWcs(pntE2)
-                objOid = AeckAddLine(pntS2, pntE2)
+                objOid = SolneviaAddLine(pntS2, pntE2)
                 EntMove(objOid, OriginP, pntBasic)
 
                 For intC As Integer = 0 To intj  '通芯間隔
@@ -338,7 +338,7 @@ Public Class FrmTsin
                 Dim pntS4 As New Point3d(OP0.X + dblSumX + dblDimL1 * dblSconle, OP0.Y, OP0.Z)
                 Dim pntE4 As New Point3d(OP0.X + dblSumX + dblDimL1 * dblSconle, OP0.Y + dblDimL1, OP0.Z)
                 pntS4 = UcsToWcs(pntS4) : pntE4 = UcsToWcs(pntE4)
-                objOid4 = AeckAddLine(pntS4, pntE4)
+                objOid4 = SolneviaAddLine(pntS4, pntE4)
                 EntMove(objOid4, OriginP, pntBasic)
                 For intC As Integer = 0 To intn
                     InsKigo(objIdT(intC), objOid4, dblDimL2 / 2, dblDimKH, strKigo, "RG")
@@ -355,7 +355,7 @@ Public Class FrmTsin
                 Dim pntE3 As New Point3d((dblLL2 - dblDimL1) * dblSconle, OP0.Y + dblDimL1, OP0.Z)
                 pntS3 = UcsToWcs(pntS3)
                 pntE3 = UcsToWcs(pntE3)
-                objOid1 = AeckAddLine(pntS3, pntE3)
+                objOid1 = SolneviaAddLine(pntS3, pntE3)
                 EntMove(objOid1, OriginP, pntBasic)
                 For intC As Integer = 0 To intn
                     InsKigo(objIdT(intC), objOid1, -dblDimL2 / 2, dblDimKH, strKigo, "LF")
@@ -447,7 +447,7 @@ Public Class FrmTsin
         Dim dblR As Double = objLine.Angle - Math.PI / 2
         Dim dMeas As Double = -1
 
-        objLineTo = AeckAddRotateDimension(objDimPoint2, objDimPoint4, _
+        objLineTo = SolneviaAddRotateDimension(objDimPoint2, objDimPoint4, _
                                            objDimPoint22, _
                                            dMeas, "", "", dblR, _
                                            strSunpo, , "", , , annoState, _
@@ -569,20 +569,20 @@ Public Class FrmTsin
 
         If CheckBoxTsin.Checked Then
             If TextBoxTsin.Text = "" Then
-                AeckMessage.InformationMessage("新規作成する寸法用画層の画層名を入力してください。")
+                SolneviaMessage.InformationMessage("新規作成する寸法用画層の画層名を入力してください。")
                 TextBoxTsin.Focus() : mRet = False
             ElseIf TextBoxTsinC.Text = "" Then
-                AeckMessage.InformationMessage("新規作成する寸法用画層の色番号を指定してください。")
+                SolneviaMessage.InformationMessage("新規作成する寸法用画層の色番号を指定してください。")
                 TextBoxTsinC.Focus() : mRet = False
 
             ElseIf Check_LayerName(TextBoxTsin.Text) = True Then
                 ' A duplicate name only warns. mRet stays True and the existing layer is used.
-                AeckMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & _
+                SolneviaMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & _
                         TextBoxTsin.Text & " 画層の設定は変更されません。")
 
             ElseIf CInt(TextBoxTsinC.Text) = 0 Then
                 ' Colour 0 is refused; valid numbers are 1 to 255.
-                AeckMessage.InformationMessage("1～255までの色番号を指定してください。")
+                SolneviaMessage.InformationMessage("1～255までの色番号を指定してください。")
                 TextBoxTsinC.Text = "" : TextBoxTsinC.Focus() : mRet = False
             End If
         End If
@@ -779,10 +779,10 @@ Public Class FrmTsin
             End If
             If blnDim = False Then
                 If TextBoxDIM.Text <> "" Then
-                    AeckMessage.ErrMessage("指定された寸法用の画層 " & strSunpo & " がありません。" & vbNewLine & _
+                    SolneviaMessage.ErrMessage("指定された寸法用の画層 " & strSunpo & " がありません。" & vbNewLine & _
                                            "寸法用の画層 " & strSunpo & " (色=White)を作成します。")
                 ElseIf strSunpo = "" Then
-                    AeckMessage.ErrMessage("寸法用の画層が設定されていません。" & vbNewLine & _
+                    SolneviaMessage.ErrMessage("寸法用の画層が設定されていません。" & vbNewLine & _
                                            "寸法は 0 画層で作成されます" & vbNewLine & vbNewLine & _
                                            "寸法用画層の設定は、｢モデル－図面設定｣でおこなってください。")
                     ' With no layer configured, dimensions fall back to layer "0".
@@ -791,7 +791,7 @@ Public Class FrmTsin
             End If
 
         Catch ex As Exception
-            Call AeckMessage.ErrMessage(ex, "画層名の取得 に失敗しました")
+            Call SolneviaMessage.ErrMessage(ex, "画層名の取得 に失敗しました")
         End Try
     End Sub
 #End Region
@@ -818,7 +818,7 @@ Public Class FrmTsin
         If Result = False Or _
                 acadColor.IsByLayer = True Or _
                 acadColor.IsByBlock = True Then
-            AeckMessage.CriticalMessage("作成する画層の色を設定してください。" & vbNewLine & _
+            SolneviaMessage.CriticalMessage("作成する画層の色を設定してください。" & vbNewLine & _
                                         "ByLayer/ByBlock は設定できません。")
         Else
             Dim endcColor As System.Drawing.Color = acadColor.ColorValue
@@ -849,7 +849,7 @@ Public Class FrmTsin
                 acadColor = dlg.Color : ChooseColor = True
             End If
         Catch ex As Exception
-            Call AeckMessage.ErrMessage(ex, "色番号の取得 に失敗しました")
+            Call SolneviaMessage.ErrMessage(ex, "色番号の取得 に失敗しました")
         Finally
             Me.Show()
         End Try

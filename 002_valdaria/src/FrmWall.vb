@@ -10,8 +10,8 @@ Imports Autodesk.AutoCAD.GraphicsInterface
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 
-Imports IxveNia.AeckEditorInput
-Imports IxveNia.AeckLibrary
+Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaLibrary
 
 Public Class FrmWall
     Private AcadReg As adds.AcadRegistry = adds.AcadRegistry.GetInstance()
@@ -92,7 +92,7 @@ Public Class FrmWall
         End If
 
         If ChkMsg <> String.Empty Then
-            AeckMessage.InformationMessage(ChkMsg)
+            SolneviaMessage.InformationMessage(ChkMsg)
             Exit Sub
         End If
 
@@ -147,14 +147,14 @@ Public Class FrmWall
         ' and only then does ButtonOK_Click go on to save the settings.
         Do
             ' 始点取り
-            If Not AeckPrompt.GetPoint("壁の始点を指示", stPt) Then
-                AeckMessage.ErrMessage("壁の始点の取得に失敗しました。")
+            If Not SolneviaPrompt.GetPoint("壁の始点を指示", stPt) Then
+                SolneviaMessage.ErrMessage("壁の始点の取得に失敗しました。")
                 Exit Sub
             End If
 
             ' 終点取り
-            If Not AeckPrompt.GetPointRubberBandArea("壁の終点を指示", stPt, endPt) Then
-                AeckMessage.ErrMessage("壁の終点の取得に失敗しました。")
+            If Not SolneviaPrompt.GetPointRubberBandArea("壁の終点を指示", stPt, endPt) Then
+                SolneviaMessage.ErrMessage("壁の終点の取得に失敗しました。")
                 Exit Sub
             End If
 
@@ -169,7 +169,7 @@ Public Class FrmWall
 
             ' This centre line is the base for every offset of this pass and is deleted at the end
             ' of it.
-            Dim layer_lin As ObjectId = AeckAddLine(stPt, endPt, layn1, Nothing, "", 1, LineWeight.ByLayer, False, 1)
+            Dim layer_lin As ObjectId = SolneviaAddLine(stPt, endPt, layn1, Nothing, "", 1, LineWeight.ByLayer, False, 1)
             Dim angle, angleP As Double
 
             ' Offset outward by core plus finish (WU + Wh1) and inward by core plus base (Wd +
@@ -210,7 +210,7 @@ Public Class FrmWall
                 Dim Obl = WU + Wh1 + 100
                 insPt = PolarPoint(GetPtWall, angleP, Obl)
                 insPt1 = New Double() {insPt.X, insPt.Y, insPt.Z}
-                AeckAddText(insPt, TextBoxKigo.Text, 0, angle, "", "", TextVerticalMode.TextBase, TextHorizontalMode.TextCenter, insPt1, CType(-1, AnnotativeStates), False, LineWeight.ByLayer, Nothing, 1)
+                SolneviaAddText(insPt, TextBoxKigo.Text, 0, angle, "", "", TextVerticalMode.TextBase, TextHorizontalMode.TextCenter, insPt1, CType(-1, AnnotativeStates), False, LineWeight.ByLayer, Nothing, 1)
             End If
 
             ' 寸法記入
@@ -240,20 +240,20 @@ Public Class FrmWall
                 Dim TextMidPt2 As Point3d = PolarPoint(TextMidPt, angle, Dx)
 
                 ' 外面
-                AeckAddRotateDimension(GetPtWall, offsetpt, TextMidPt, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
-                AeckAddRotateDimension(GetPtWall, offsetpt2, TextMidPt, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
-                AeckAddRotateDimension(offsetpt, offsetpt2, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
+                SolneviaAddRotateDimension(GetPtWall, offsetpt, TextMidPt, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
+                SolneviaAddRotateDimension(GetPtWall, offsetpt2, TextMidPt, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
+                SolneviaAddRotateDimension(offsetpt, offsetpt2, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
 
                 If Wh1 > 0 Then
                     Dim offsetpt3 As Point3d = PolarPoint(offsetpt, angleP, Wh1)
-                    AeckAddRotateDimension(offsetpt, offsetpt3, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
+                    SolneviaAddRotateDimension(offsetpt, offsetpt3, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
                 End If
 
                 If Wh2 > 0 Then
                     ' The base thickness is measured further inward from the inner core face,
                     ' hence the negative distance.
                     Dim offsetpt3 As Point3d = PolarPoint(offsetpt2, angleP, Wh2 * -1)
-                    AeckAddRotateDimension(offsetpt2, offsetpt3, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
+                    SolneviaAddRotateDimension(offsetpt2, offsetpt3, TextMidPt2, -1, "", "", angleP, sunpo, Nothing, "", 1, LineWeight.ByLayer, Dimassoc, False, False, 1)
 
                 End If
 

@@ -158,7 +158,7 @@ Public Class LorreLio
                         End If
                     End If
                 Catch ex As Exception
-                    IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, _
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, _
                                                         "リクエストコードの生成に失敗しました")
                 End Try
             Next

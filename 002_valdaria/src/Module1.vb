@@ -10,7 +10,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.PlottingServices
 Imports System.IO
 Imports adds
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 
 Public Module Module1
 
@@ -75,7 +75,7 @@ Public Module Module1
                     ' When FindFile gives Nothing, GetDirectoryName also gives Nothing. Exit
                     ' Function then returns False.
                     If IsNothing(strAddsPath) Then
-                        AeckMessage.CriticalMessage("アドメニューをインストールした場所がみつかりません")
+                        SolneviaMessage.CriticalMessage("アドメニューをインストールした場所がみつかりません")
                         Exit Function
                     End If
                     ' The trailing backslash is required because CopyDataFiles joins names
@@ -83,7 +83,7 @@ Public Module Module1
                     ' location has just been found here, no data files are copied on this call.
                     AcadReg.AddsLocation = strAddsPath & "\"
                 ElseIf Len(strAppData) = 0 Then
-                    AeckMessage.CriticalMessage("アドメニューのアプリケーションデータの場所がみつかりません")
+                    SolneviaMessage.CriticalMessage("アドメニューのアプリケーションデータの場所がみつかりません")
                     Exit Function
                 End If
 
@@ -105,9 +105,9 @@ Public Module Module1
                 '.Acadのシステムディレクトリを確認
                 Dim ss As String = Tools.Bs2S(Tools.AcadPath)
                 If Not IsNothing(ss) Then
-                    AeckMessage.AcadMessage("AutoCAD のシステムディレクトリは " & ss)
+                    SolneviaMessage.AcadMessage("AutoCAD のシステムディレクトリは " & ss)
                 Else
-                    AeckMessage.ErrMessage("AutoCAD のシステムディレクトリが見つかりません")
+                    SolneviaMessage.ErrMessage("AutoCAD のシステムディレクトリが見つかりません")
                 End If
 
                 '.アドメニューのシステムディレクトリを確認
@@ -115,21 +115,21 @@ Public Module Module1
                 AddsDir = Path.GetDirectoryName(Tools.FindFile("add.ver"))
                 ss = AddsDir
                 If Not IsNothing(ss) Then
-                    AeckMessage.AcadMessage("アドメニュー のシステムディレクトリは " & ss)
+                    SolneviaMessage.AcadMessage("アドメニュー のシステムディレクトリは " & ss)
                 Else
-                    AeckMessage.ErrMessage("アドメニュー のシステムディレクトリが見つかりません")
+                    SolneviaMessage.ErrMessage("アドメニュー のシステムディレクトリが見つかりません")
                 End If
 
                 ss = Path.GetDirectoryName(Tools.FindFile("add.lsp"))
                 If Not IsNothing(ss) Then
-                    AeckMessage.AcadMessage("アドメニュー プログラムのディレクトリは " & ss)
+                    SolneviaMessage.AcadMessage("アドメニュー プログラムのディレクトリは " & ss)
                 ElseIf Directory.Exists(System.IO.Path.Combine(AddsDir, "LISP")) Then
                     Tools.AcadSupportPathAdd(System.IO.Path.Combine(AddsDir, "LISP"))
                     ss = Path.GetDirectoryName(Tools.FindFile("add.lsp"))
                     If Not IsNothing(ss) Then
-                        AeckMessage.AcadMessage("アドメニュー プログラムのディレクトリは " & ss)
+                        SolneviaMessage.AcadMessage("アドメニュー プログラムのディレクトリは " & ss)
                     Else
-                        AeckMessage.ErrMessage("アドメニュー プログラムのディレクトリが見つかりません")
+                        SolneviaMessage.ErrMessage("アドメニュー プログラムのディレクトリが見つかりません")
                     End If
                 End If
 
@@ -172,9 +172,9 @@ Public Module Module1
                     Directory.CreateDirectory(pss)
                     If Not Directory.Exists(pss) Then
                         blnPss = False
-                        AeckMessage.ErrMessage("［印刷スタイル］フォルダの作成に失敗しました")
+                        SolneviaMessage.ErrMessage("［印刷スタイル］フォルダの作成に失敗しました")
                     Else ''追加
-                        AeckMessage.AcadMessage("［印刷スタイル］フォルダ '" & pss & "' を作成しました")
+                        SolneviaMessage.AcadMessage("［印刷スタイル］フォルダ '" & pss & "' を作成しました")
 
                     End If
                 End If
@@ -188,7 +188,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("A1.ctb のコピーができません")
+                            SolneviaMessage.ErrMessage("A1.ctb のコピーができません")
 
                         End Try
                     End If
@@ -199,7 +199,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("A3.ctb のコピーができません" & vbCrLf _
+                            SolneviaMessage.ErrMessage("A3.ctb のコピーができません" & vbCrLf _
                                           & "AutoCAD の「印刷スタイル テーブル検索パス」の設定を確認してください")
                         End Try
                     End If
@@ -212,9 +212,9 @@ Public Module Module1
                     Directory.CreateDirectory(ss2)
                     If Not Directory.Exists(ss2) Then
                         blnAdds = False
-                        AeckMessage.ErrMessage("［テンプレート］フォルダの作成に失敗しました")
+                        SolneviaMessage.ErrMessage("［テンプレート］フォルダの作成に失敗しました")
                     Else ''追加
-                        AeckMessage.AcadMessage("［テンプレート］フォルダ '" & ss2 & "' を作成しました")
+                        SolneviaMessage.AcadMessage("［テンプレート］フォルダ '" & ss2 & "' を作成しました")
                     End If
                 End If
                 If blnAdds = True Then
@@ -225,7 +225,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("adds.dwt のコピーができません")
+                            SolneviaMessage.ErrMessage("adds.dwt のコピーができません")
                         End Try
                     End If
                     fnsrc = Path.Combine(strAddsPath, "UserDataCache\Template\adds_A.dwt")
@@ -234,7 +234,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("adds_A.dwt のコピーができません")
+                            SolneviaMessage.ErrMessage("adds_A.dwt のコピーができません")
                         End Try
                     End If
                     fnsrc = Path.Combine(strAddsPath, "UserDataCache\Template\adds3D.dwt")
@@ -243,7 +243,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("adds3D.dwt のコピーができません")
+                            SolneviaMessage.ErrMessage("adds3D.dwt のコピーができません")
                         End Try
                     End If
                     fnsrc = Path.Combine(strAddsPath, "UserDataCache\Template\adds3D_A.dwt")
@@ -252,7 +252,7 @@ Public Module Module1
                         Try
                             File.Copy(fnsrc, fndst)
                         Catch
-                            AeckMessage.ErrMessage("adds3D_A.dwt のコピーができません" & vbCrLf _
+                            SolneviaMessage.ErrMessage("adds3D_A.dwt のコピーができません" & vbCrLf _
                                                    & "AutoCAD の「図面テンプレート ファイルの場所」の設定を確認してください")
                         End Try
                     End If
@@ -415,9 +415,9 @@ Public Module Module1
             ' falls through to Return ret, which is False.
             Return True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "メニューの設定ができません")
+            SolneviaMessage.ErrMessage(ex, "メニューの設定ができません")
         Catch
-            AeckMessage.ErrMessage("メニューの設定ができません")
+            SolneviaMessage.ErrMessage("メニューの設定ができません")
         Finally
         End Try
         Return ret
@@ -520,10 +520,10 @@ Public Module Module1
                     File.Copy(sFile, fn, True)
                 Next
 
-                AeckMessage.AcadMessage("""" & DestPath & """ にファイルをコピーしました")
+                SolneviaMessage.AcadMessage("""" & DestPath & """ にファイルをコピーしました")
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "error")
+            SolneviaMessage.ErrMessage(ex, "error")
         End Try
 
     End Sub
@@ -559,7 +559,7 @@ Public Module Module1
             End Select
 
         Catch
-            AeckMessage.ErrMessage("尺度の取得、設定に失敗しました)")
+            SolneviaMessage.ErrMessage("尺度の取得、設定に失敗しました)")
         End Try
 
     End Function
@@ -625,7 +625,7 @@ Public Module Module1
             PntColl.Add(New Point2d(pnt3.X, pnt3.Y))
             PntColl.Add(New Point2d(pnt4.X, pnt4.Y))
 
-            id = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, True, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+            id = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, True, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
             ' On an AutoCAD exception, the collection returned holds only the ids added up to that
             ' point.
             DrawingColumnR.Add(id)
@@ -649,7 +649,7 @@ Public Module Module1
                 PntColl.Add(New Point2d(pnt4.X, pnt4.Y))
 
                 Dim id2 As ObjectId
-                id2 = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, True, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+                id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, True, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
                 DrawingColumnR.Add(id2)
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -669,12 +669,12 @@ Public Module Module1
             Dim id As ObjectId = New ObjectId
             Dim id2 As ObjectId
 
-            id = IxveNia.AeckLibrary.AeckLibrary.AeckAddCircle(CPnt, dblX / 2, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
+            id = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(CPnt, dblX / 2, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
             DrawingColumnC.Add(id)
 
             If blnHasen Then
                 Tools.EntLayer(id, LyrHasen)
-                id2 = IxveNia.AeckLibrary.AeckLibrary.AeckAddCircle(CPnt, dblX / 2 + dblXL, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
+                id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(CPnt, dblX / 2 + dblXL, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
                 DrawingColumnC.Add(id2)
             End If
 
@@ -722,7 +722,7 @@ Public Module Module1
                 blnflg = True
             End If
 
-            id = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, blnflg, LyrBeam, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+            id = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, blnflg, LyrBeam, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
             DrawingBeam.Add(id)
 
 
@@ -742,7 +742,7 @@ Public Module Module1
 
                     ' This vertical line on LyrHasen runs from CPnt.Y down to the right end of the
                     ' profile.
-                    id2 = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, False, LyrHasen, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+                    id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, False, LyrHasen, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
                     DrawingBeam.Add(id2)
                 End If
 
@@ -759,7 +759,7 @@ Public Module Module1
                     PntColl.Add(New Point2d(pnt1.X, pnt1.Y))
                     PntColl.Add(New Point2d(pnt2.X, pnt2.Y))
 
-                    id2 = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, False, LyrHasen, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+                    id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, False, LyrHasen, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
                     DrawingBeam.Add(id2)
                 End If
 
@@ -771,7 +771,7 @@ Public Module Module1
                 PntColl.Add(New Point2d(pnt1.X, pnt1.Y))
                 PntColl.Add(New Point2d(pnt2.X, pnt2.Y))
 
-                id2 = IxveNia.AeckLibrary.AeckLibrary.AeckAddPolyline(PntColl, False, LyrBeam, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
+                id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddPolyline(PntColl, False, LyrBeam, Nothing, "", 1.0, LineWeight.ByLayer, False, 0, 1)
                 DrawingBeam.Add(id2)
 
             End If

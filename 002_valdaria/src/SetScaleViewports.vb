@@ -15,7 +15,7 @@ Imports Exception = System.Exception
 Imports RXClass = Autodesk.AutoCAD.Runtime.RXClass
 
 Imports IxveNia.AeckVariableType
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports adds
 
 Module SetScaleViewports
@@ -37,14 +37,14 @@ Module SetScaleViewports
                 ' Option Compare Text makes this match case-insensitive, so "MODEL" also
                 ' counts as the model tab.
                 If layoutname = "Model" Then
-                    AeckMessage.CriticalMessage(
+                    SolneviaMessage.CriticalMessage(
                         "｢ビューポートのロック切り替え｣ はモデルタブでは使えません" & vbCr &
                         "レイアウトタブに切り替えてから、実行してください")
                 End If
                 ' Exit Sub here leaves the Using block, so the transaction is disposed without
                 ' a commit.
                 If IsNothing(Tools.GetViewPorts) Then
-                    AeckMessage.AcadMessage("このレイアウトにはビューポートがありません")
+                    SolneviaMessage.AcadMessage("このレイアウトにはビューポートがありません")
                     Exit Sub
                 End If
 
@@ -81,14 +81,14 @@ Module SetScaleViewports
                             ' islocked holds the state before the toggle, so True means the
                             ' viewport was just unlocked.
                             If islocked Then
-                                AeckMessage.AcadMessage(viewNo.ToString & " 番目のビューポートのロックを解除しました")
+                                SolneviaMessage.AcadMessage(viewNo.ToString & " 番目のビューポートのロックを解除しました")
                             Else
-                                AeckMessage.AcadMessage(viewNo.ToString & " 番目のビューポートをロックしました")
+                                SolneviaMessage.AcadMessage(viewNo.ToString & " 番目のビューポートをロックしました")
                             End If
                             viewNo = viewNo + 1
 
                         Else
-                            AeckMessage.AcadMessage("[ビューポート] ではない図形があります")
+                            SolneviaMessage.AcadMessage("[ビューポート] ではない図形があります")
                         End If
 
                     Next
@@ -98,7 +98,7 @@ Module SetScaleViewports
                 End If
 
             Catch ex As Exception
-                AeckMessage.ErrMessage(ex, "「ビューポートのロック切り替え」コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "「ビューポートのロック切り替え」コマンドでエラー")
             End Try
         End Using
     End Sub

@@ -7,7 +7,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.DatabaseServices
 
-Imports AeckEditorInput = IxveNia.AeckEditorInput
+Imports SolneviaEditorInput = IxveNia.SolneviaEditorInput
 Imports AeckDatabase = IxveNia.AeckDatabase
 
 #End Region
@@ -37,11 +37,11 @@ Namespace Valdaria
                 ' Autodesk.AutoCAD.Runtime.Exception derives from System.Exception, so this catch
                 ' must stay first; if the order were swapped it would never be reached. Only this
                 ' branch passes the exception itself to ErrMessage.
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_AREATXT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_AREATXT コマンドでエラー")
             Catch ex As System.Exception
                 ' Every other exception is reported by command name alone; its type and message
                 ' are not passed on.
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_AREATXT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_AREATXT コマンドでエラー")
             Finally
             End Try
         End Sub
@@ -60,9 +60,9 @@ Namespace Valdaria
                 ' text. A copied command needs both of them changed.
                 adds.Tools.SendCommand("ADD_ARROW")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_ARROW コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_ARROW コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_ARROW コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_ARROW コマンドでエラー")
             Finally
 
             End Try
@@ -78,9 +78,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_AZIMUTH")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_AZIMUTH コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_AZIMUTH コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_AZIMUTH コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_AZIMUTH コマンドでエラー")
             Finally
 
             End Try
@@ -97,9 +97,9 @@ Namespace Valdaria
                 ' ADDS_BLOCKA and ADDS_BLOCKU are separate commands, each sending its own name.
                 adds.Tools.SendCommand("ADD_BLOCKA")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_BLOCKA コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_BLOCKA コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_BLOCKA コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_BLOCKA コマンドでエラー")
             Finally
 
             End Try
@@ -117,9 +117,9 @@ Namespace Valdaria
                 ' names without regard to case.
                 adds.Tools.SendCommand("ADD_BlockU")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_BLOCKU コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_BLOCKU コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_BLOCKU コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_BLOCKU コマンドでエラー")
             Finally
 
             End Try
@@ -135,9 +135,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_TRMEXT")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_TRMEXT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_TRMEXT コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_TRMEXT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_TRMEXT コマンドでエラー")
             Finally
 
             End Try
@@ -153,9 +153,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_CLINE")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_CLINE コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_CLINE コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_CLINE コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_CLINE コマンドでエラー")
             Finally
 
             End Try
@@ -171,9 +171,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_COPYA")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_COPYA コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_COPYA コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_COPYA コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_COPYA コマンドでエラー")
             Finally
 
             End Try
@@ -189,9 +189,9 @@ Namespace Valdaria
                 ' names are case-insensitive.
                 adds.Tools.SendCommand("Add_dimarc")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMARC コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMARC コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMARC コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMARC コマンドでエラー")
             Finally
 
             End Try
@@ -208,9 +208,9 @@ Namespace Valdaria
                 ' message matches what the user typed.
                 adds.Tools.SendCommand("ADD_DIMALL")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMALL コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMALL コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMALL コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMALL コマンドでエラー")
             Finally
 
             End Try
@@ -228,9 +228,9 @@ Namespace Valdaria
                 ' as coming from this ADDS_ command.
                 adds.Tools.SendCommand("ADD_DIMATOTAL")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMATOTAL コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMATOTAL コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMATOTAL コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMATOTAL コマンドでエラー")
             Finally
 
             End Try
@@ -246,9 +246,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMDOT")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMDOT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMDOT コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMDOT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMDOT コマンドでエラー")
             Finally
 
             End Try
@@ -264,9 +264,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMLF")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMLF コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMLF コマンドでエラー")
             Finally
 
             End Try
@@ -282,9 +282,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMRG")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMRG コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMRG コマンドでエラー")
             Finally
 
             End Try
@@ -300,9 +300,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMUPLF")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMUPLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMUPLF コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMUPLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMUPLF コマンドでエラー")
             Finally
 
             End Try
@@ -320,9 +320,9 @@ Namespace Valdaria
                 ' message points the user at a command that does not exist.
                 adds.Tools.SendCommand("ADD_DIMUPRG")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMUPRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMUPRG コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMUPRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMUPRG コマンドでエラー")
             Finally
 
             End Try
@@ -338,9 +338,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMDWLF")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMDWLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMDWLF コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMDWLF コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMDWLF コマンドでエラー")
             Finally
 
             End Try
@@ -356,9 +356,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMDWRG")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMDWRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMDWRG コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMDWRG コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMDWRG コマンドでエラー")
             Finally
 
             End Try
@@ -376,9 +376,9 @@ Namespace Valdaria
                 ' exception; the second does not.
                 adds.Tools.SendCommand("ADD_DIMFLIPARROW")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMFLIPARROW コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMFLIPARROW コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMFLIPARROW コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMFLIPARROW コマンドでエラー")
             Finally
 
             End Try
@@ -394,9 +394,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMHOM")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMHOM コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMHOM コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMHOM コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMHOM コマンドでエラー")
             Finally
 
             End Try
@@ -412,9 +412,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIML1")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIML1 コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIML1 コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIML1 コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIML1 コマンドでエラー")
             Finally
 
             End Try
@@ -430,9 +430,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMLA1")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMLA1 コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMLA1 コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMLA1 コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMLA1 コマンドでエラー")
             Finally
 
             End Try
@@ -449,9 +449,9 @@ Namespace Valdaria
                 ' ADDS_QDIMH and ADDS_QDIMV are separate entry points with the same structure.
                 adds.Tools.SendCommand("ADD_QDIMH")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_QDIMH コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_QDIMH コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_QDIMH コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_QDIMH コマンドでエラー")
             Finally
 
             End Try
@@ -467,9 +467,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_QDIMV")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_QDIMV コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_QDIMV コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_QDIMV コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_QDIMV コマンドでエラー")
             Finally
 
             End Try
@@ -488,9 +488,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 adds.Tools.SendCommand("ADD_DIMT")
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckEditorInput.AeckMessage.ErrMessage(ex, "ADDS_DIMT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "ADDS_DIMT コマンドでエラー")
             Catch ex As System.Exception
-                AeckEditorInput.AeckMessage.ErrMessage("ADDS_DIMT コマンドでエラー")
+                SolneviaEditorInput.SolneviaMessage.ErrMessage("ADDS_DIMT コマンドでエラー")
             Finally
 
             End Try

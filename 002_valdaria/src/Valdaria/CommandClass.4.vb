@@ -6,8 +6,8 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.ApplicationServices
-Imports IxveNia.AeckEditorInput
-Imports IxveNia.AeckEditorInput.Common
+Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.Common
 Imports IxveNia.AeckGeometry
 Imports IxveNia.AeckGeometry.Common
 Imports IxveNia.AeckPallet.Pallet
@@ -43,11 +43,11 @@ Partial Public Class CommandClass
             ' This catch must stay before the System.Exception one.
             ' Autodesk.AutoCAD.Runtime.Exception derives from System.Exception, so the general
             ' catch would take it first and the exception details passed here would be lost.
-            AeckMessage.ErrMessage(ex, "ADDS_LHOLE コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_LHOLE コマンドでエラー")
         Catch ex As System.Exception
             ' Any other failure is reported with the command name only, because the exception
             ' object is not passed on.
-            AeckMessage.ErrMessage("ADDS_LHOLE コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_LHOLE コマンドでエラー")
         Finally
 
         End Try
@@ -66,9 +66,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_LHOLE2")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_LHOLE2 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_LHOLE2 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_LHOLE2 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_LHOLE2 コマンドでエラー")
         Finally
 
         End Try
@@ -86,9 +86,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_LHOLEC")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_LHOLEC コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_LHOLEC コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_LHOLEC コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_LHOLEC コマンドでエラー")
         Finally
 
         End Try
@@ -106,9 +106,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_LINE")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_LINE コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_LINE コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_LINE コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_LINE コマンドでエラー")
         Finally
 
         End Try
@@ -126,9 +126,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_PCUT")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_PCUT コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_PCUT コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_PCUT コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_PCUT コマンドでエラー")
         Finally
 
         End Try
@@ -146,9 +146,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_PERLINES")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_PERLINES コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_PERLINES コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_PERLINES コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_PERLINES コマンドでエラー")
         Finally
 
         End Try
@@ -166,9 +166,9 @@ Partial Public Class CommandClass
             SendCommand("ADD_SECTION")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_SECTION コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_SECTION コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_SECTION コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_SECTION コマンドでエラー")
         Finally
 
         End Try
@@ -199,9 +199,9 @@ Partial Public Class CommandClass
             End Using
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STAMP1 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STAMP1 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STAMP1 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STAMP1 コマンドでエラー")
         Finally
 
         End Try
@@ -227,9 +227,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STAMP2 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STAMP2 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STAMP2 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STAMP2 コマンドでエラー")
         Finally
 
         End Try
@@ -255,9 +255,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STAMP3 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STAMP3 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STAMP3 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STAMP3 コマンドでエラー")
         Finally
 
         End Try
@@ -286,9 +286,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STAMPML コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STAMPML コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STAMPML コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STAMPML コマンドでエラー")
         Finally
 
         End Try
@@ -325,9 +325,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STLHA コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STLHA コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STLHA コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STLHA コマンドでエラー")
         Finally
 
         End Try
@@ -360,9 +360,9 @@ Partial Public Class CommandClass
             End Using
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STLHB コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STLHB コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STLHB コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STLHB コマンドでエラー")
         Finally
 
         End Try
@@ -388,9 +388,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STLP コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STLP コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STLP コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STLP コマンドでエラー")
         Finally
 
         End Try
@@ -419,9 +419,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STLL コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STLL コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STLL コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STLL コマンドでエラー")
         Finally
 
         End Try
@@ -451,9 +451,9 @@ Partial Public Class CommandClass
             End Using
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_STLM コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_STLM コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_STLM コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_STLM コマンドでエラー")
         Finally
 
         End Try
@@ -474,9 +474,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_DITXT コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_DITXT コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_DITXT コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_DITXT コマンドでエラー")
         Finally
 
         End Try
@@ -498,9 +498,9 @@ Partial Public Class CommandClass
             SendCommand("Add_Tategu1")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU1 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU1 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU1 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU1 コマンドでエラー")
         Finally
 
         End Try
@@ -519,9 +519,9 @@ Partial Public Class CommandClass
             SendCommand("Add_Tategu2")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU2 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU2 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU2 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU2 コマンドでエラー")
         Finally
 
         End Try
@@ -540,9 +540,9 @@ Partial Public Class CommandClass
             SendCommand("Add_Tategu3")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU3 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU3 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU3 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU3 コマンドでエラー")
         Finally
 
         End Try
@@ -562,9 +562,9 @@ Partial Public Class CommandClass
 
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU4 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU4 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU4 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU4 コマンドでエラー")
         Finally
 
         End Try
@@ -582,9 +582,9 @@ Partial Public Class CommandClass
 
             SendCommand("Add_Tategu5")
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU5 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU5 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU5 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU5 コマンドでエラー")
         Finally
 
         End Try
@@ -603,9 +603,9 @@ Partial Public Class CommandClass
             SendCommand("Add_Tategu6")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, "ADDS_TATEGU6 コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, "ADDS_TATEGU6 コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage("ADDS_TATEGU6 コマンドでエラー")
+            SolneviaMessage.ErrMessage("ADDS_TATEGU6 コマンドでエラー")
         Finally
 
         End Try
@@ -624,9 +624,9 @@ Partial Public Class CommandClass
             SendCommand("Add_Tategu7")
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
-            AeckMessage.ErrMessage(ex, " ADDS_TATEGU7コマンドでエラー")
+            SolneviaMessage.ErrMessage(ex, " ADDS_TATEGU7コマンドでエラー")
         Catch ex As System.Exception
-            AeckMessage.ErrMessage(" ADDS_TATEGU7コマンドでエラー")
+            SolneviaMessage.ErrMessage(" ADDS_TATEGU7コマンドでエラー")
         Finally
 
         End Try

@@ -5,11 +5,11 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Colors
 Imports Autodesk.AutoCAD.Geometry
-Imports IxveNia.AeckLibrary
+Imports IxveNia.SolneviaLibrary
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports Autodesk.AutoCAD.AeckMenuItems
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports valdaria.valdaria.Tools
 Imports System.Diagnostics
 Imports Autodesk.Windows
@@ -42,9 +42,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_TATEGU8 コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_TATEGU8 コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_TATEGU8 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_TATEGU8 コマンドでエラー")
             End Try
 
         End Sub
@@ -60,9 +60,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_TATEGU9 コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_TATEGU9 コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_TATEGU9 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_TATEGU9 コマンドでエラー")
             End Try
 
         End Sub
@@ -78,9 +78,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_TATEGU10 コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_TATEGU10 コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_TATEGU10 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_TATEGU10 コマンドでエラー")
             End Try
 
         End Sub
@@ -97,9 +97,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Window1 コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Window1 コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Window1 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Window1 コマンドでエラー")
             End Try
 
         End Sub
@@ -116,9 +116,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Window2 コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Window2 コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Window2 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Window2 コマンドでエラー")
             End Try
 
         End Sub
@@ -135,9 +135,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_WindowE コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_WindowE コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_WindowE コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_WindowE コマンドでエラー")
             End Try
 
         End Sub
@@ -154,9 +154,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Door コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Door コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Door コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Door コマンドでエラー")
             End Try
 
         End Sub
@@ -173,9 +173,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_DoorE コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_DoorE コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DoorE コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DoorE コマンドでエラー")
             End Try
 
         End Sub
@@ -192,9 +192,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Open コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Open コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Open コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Open コマンドでエラー")
             End Try
 
         End Sub
@@ -211,9 +211,9 @@ Namespace Valdaria
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_GL コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_GL コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_GL コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_GL コマンドでエラー")
             End Try
 
         End Sub
@@ -230,9 +230,9 @@ Public Sub ADDS_Rubble()
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Rubble コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Rubble コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Rubble コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Rubble コマンドでエラー")
             End Try
 
         End Sub
@@ -251,16 +251,16 @@ Public Sub ADDS_IsolateObjects()
                         Dim pane As AppPane = AppPane.GetInstance
                         pane.Refresh()
                     Else
-                        AeckMessage.ErrMessage("ADDS_IsolateObjects コマンドでエラー")
+                        SolneviaMessage.ErrMessage("ADDS_IsolateObjects コマンドでエラー")
                     End If
 
                 End If
 
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_IsolateObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_IsolateObjects コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_IsolateObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_IsolateObjects コマンドでエラー")
             End Try
 
         End Sub
@@ -276,15 +276,15 @@ Public Sub ADDS_HideObjects()
                         Dim pane As AppPane = AppPane.GetInstance
                         pane.Refresh()
                     Else
-                        AeckMessage.ErrMessage("ADDS_HideObjects コマンドでエラー")
+                        SolneviaMessage.ErrMessage("ADDS_HideObjects コマンドでエラー")
                     End If
 
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_HideObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_HideObjects コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_HideObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_HideObjects コマンドでエラー")
             End Try
 
         End Sub
@@ -299,15 +299,15 @@ Public Sub ADDS_UnIsolateObjects()
                         Dim pane As AppPane = AppPane.GetInstance
                         pane.Refresh()
                     Else
-                        AeckMessage.ErrMessage("ADDS_UnIsolateObjects コマンドでエラー")
+                        SolneviaMessage.ErrMessage("ADDS_UnIsolateObjects コマンドでエラー")
                     End If
 
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_UnIsolateObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_UnIsolateObjects コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_UnIsolateObjects コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_UnIsolateObjects コマンドでエラー")
             End Try
 
         End Sub
@@ -320,9 +320,9 @@ Public Sub ADDS_UnIsolateObjects()
                     ChangeAnno.AddsChangeAnno()
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "Adds_ChangeAnno コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "Adds_ChangeAnno コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("Adds_ChangeAnno コマンドでエラー")
+                SolneviaMessage.ErrMessage("Adds_ChangeAnno コマンドでエラー")
             End Try
         End Sub
 #End Region
@@ -352,9 +352,9 @@ Public Sub ADDS_UnIsolateObjects()
                             ' instead of the generic ADDS_Help error.
                             myProc = System.Diagnostics.Process.Start(AddsPdf)
                         Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                            AeckMessage.ErrMessage(Ex, "アドメニュー21ver10.pdf が開けません")
+                            SolneviaMessage.ErrMessage(Ex, "アドメニュー21ver10.pdf が開けません")
                         Catch Ex As System.Exception
-                            AeckMessage.ErrMessage("アドメニュー21ver10.pdf が開けません")
+                            SolneviaMessage.ErrMessage("アドメニュー21ver10.pdf が開けません")
                         End Try
                     Else
                         ' A missing manual is reported as not installed, which is kept distinct
@@ -365,9 +365,9 @@ Public Sub ADDS_UnIsolateObjects()
 
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_Help コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_Help コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_Help コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_Help コマンドでエラー")
             End Try
 
         End Sub
@@ -388,16 +388,16 @@ Public Sub ADDS_UnIsolateObjects()
                     ' of 0, so finding nothing to replace does not count as an error.
                     Dim ret As Long = FandR.ReplaceText(FandR.EntityTypes.AllEntities)
                     If ret >= 0 Then
-                        AeckMessage.AcadMessage(ret.ToString & " 個のオブジェクト中の文字を置換しました")
+                        SolneviaMessage.AcadMessage(ret.ToString & " 個のオブジェクト中の文字を置換しました")
                     Else
-                        AeckMessage.ErrMessage("文字列の検索・置換に失敗しました")
+                        SolneviaMessage.ErrMessage("文字列の検索・置換に失敗しました")
                     End If
 
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_FandR コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_FandR コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_FandR コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_FandR コマンドでエラー")
             End Try
 
         End Sub
@@ -415,16 +415,16 @@ Public Sub ADDS_UnIsolateObjects()
                     ' negative means failure.
                     Dim ret As Long = FandR.ReplaceText()
                     If ret >= 0 Then
-                        AeckMessage.AcadMessage(ret.ToString & " 個のオブジェクト中の文字を置換しました")
+                        SolneviaMessage.AcadMessage(ret.ToString & " 個のオブジェクト中の文字を置換しました")
                     Else
-                        AeckMessage.ErrMessage("文字列の検索・置換に失敗しました")
+                        SolneviaMessage.ErrMessage("文字列の検索・置換に失敗しました")
                     End If
 
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_FandR コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_FandR コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_FandR コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_FandR コマンドでエラー")
             End Try
 
         End Sub
@@ -446,9 +446,9 @@ Public Sub ADDS_UnIsolateObjects()
 
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_ScaleList コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_ScaleList コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_ScaleList コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_ScaleList コマンドでエラー")
             End Try
 
         End Sub
@@ -466,10 +466,10 @@ Public Sub ADDS_UnIsolateObjects()
                 End If
 
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_UseRibbon でエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_UseRibbon でエラー")
             Catch Ex As System.Exception
 
-                AeckMessage.ErrMessage("ADDS_UseRibbon でエラー")
+                SolneviaMessage.ErrMessage("ADDS_UseRibbon でエラー")
             End Try
 
         End Sub
@@ -504,9 +504,9 @@ Public Sub ADDS_UnIsolateObjects()
 
                 End If
             Catch Ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(Ex, "ADDS_test コマンドでエラー")
+                SolneviaMessage.ErrMessage(Ex, "ADDS_test コマンドでエラー")
             Catch Ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_test コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_test コマンドでエラー")
             End Try
 
         End Sub
@@ -524,11 +524,11 @@ Public Sub ADDS_UnIsolateObjects()
             Dim ret As Integer
             ' The line always runs from the origin to (100, 0, 0), 100 drawing units along X. The
             ' status comes back through ret, and 0 means the line was added.
-            AeckLibrary.AeckAddLine(P0, P1, "", Nothing, "", 1, LineWeight.ByLayer, False, ret)
+            AeckLibrary.SolneviaAddLine(P0, P1, "", Nothing, "", 1, LineWeight.ByLayer, False, ret)
             If ret = 0 Then
-                AeckLibrary.AeckAcadMessage("AECK_LINE: add AeckLine.")
+                AeckLibrary.SolneviaAcadMessage("AECK_LINE: add AeckLine.")
             Else
-                AeckLibrary.AeckErrMessage("AECK_LINE: AeckLine error.")
+                AeckLibrary.SolneviaErrMessage("AECK_LINE: AeckLine error.")
             End If
         End Sub
 #End Region

@@ -10,7 +10,7 @@ Imports OdbcDb
 Imports adds.Tools
 Imports IxveNia.AeckGlobalSymbol
 Imports IxveNia.AeckDrawingInteletect
-Imports IxveNia.AeckEditorInput
+Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.AeckWinForms
 Imports IxveNia.AeckEntityInlitetect
 Imports IxveNia.AeckLayerTableInlitetect
@@ -37,11 +37,11 @@ Namespace Valdaria
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ' The AutoCAD runtime exception derives from System.Exception, so it has to be
                 ' caught first or this block could never be reached.
-                AeckMessage.ErrMessage(ex, "ADDS_DIM_ADDCOMMA コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ADDCOMMA コマンドでエラー")
             Catch ex As System.Exception
                 ' Only the message text is passed here, so no exception detail is shown for
                 ' non-AutoCAD errors.
-                AeckMessage.ErrMessage("ADDS_DIM_ADDCOMMA コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIM_ADDCOMMA コマンドでエラー")
             Finally
                 ' This runs on every exit path, including a failed ProtectCheck and both Catch
                 ' blocks.
@@ -58,9 +58,9 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 Call IxveNia.AeckDimension.AECK_Dim_Comma(False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DIM_REMOVECOMMA コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIM_REMOVECOMMA コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DIM_REMOVECOMMA コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIM_REMOVECOMMA コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -73,9 +73,9 @@ Namespace Valdaria
                 ' No command in this file calls AECK_Dim_AddText with True.
                 Call IxveNia.AeckDimension.AECK_Dim_AddText(False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DIM_ADDBOTTOM コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ADDBOTTOM コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DIM_ADDBOTTOM コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIM_ADDBOTTOM コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -90,9 +90,9 @@ Namespace Valdaria
                 Call IxveNia.AeckDimension.AECK_DimExt_Chg()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DIMEXT_CHG コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIMEXT_CHG コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DIMEXT_CHG コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIMEXT_CHG コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -108,9 +108,9 @@ Namespace Valdaria
                 Call IxveNia.AeckDimension.AECK_Dim_Align()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DIM_ALIGN コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ALIGN コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DIM_ALIGN コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIM_ALIGN コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -124,9 +124,9 @@ Namespace Valdaria
                 Call IxveNia.AeckDimension.AECK_Dim_Arrange()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DIM_ARRANGE コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ARRANGE コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DIM_ARRANGE コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DIM_ARRANGE コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -143,9 +143,9 @@ Namespace Valdaria
                     Res = Application.ShowModalDialog(Frm)
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_ChgDim コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_ChgDim コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_ChgDim コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_ChgDim コマンドでエラー")
             Finally
                 SendCancel()
             End Try
@@ -164,9 +164,9 @@ Namespace Valdaria
                 Call EntEdit.AECK_CopyDev()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_CPYDV コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_CPYDV コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_CPYDV コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_CPYDV コマンドでエラー")
             Finally
             End Try
         End Sub
@@ -184,9 +184,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_DKIGO コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_DKIGO コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_DKIGO コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_DKIGO コマンドでエラー")
             Finally
             End Try
 
@@ -204,9 +204,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_KOUBAI コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_KOUBAI コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_KOUBAI コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_KOUBAI コマンドでエラー")
             Finally
             End Try
 
@@ -230,9 +230,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_RECTAN コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_RECTAN コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_RECTAN コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_RECTAN コマンドでエラー")
             Finally
             End Try
 
@@ -255,7 +255,7 @@ Namespace Valdaria
             Catch
                 ' The bare Catch takes every exception type, including AutoCAD runtime ones, and
                 ' shows one message with no exception detail.
-                AeckMessage.ErrMessage("ADDS_SQUARE コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_SQUARE コマンドでエラー")
             Finally
             End Try
 
@@ -274,9 +274,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_RECTANCM コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_RECTANCM コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_RECTANCM コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_RECTANCM コマンドでエラー")
             Finally
             End Try
 
@@ -294,9 +294,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_RECTANNC コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_RECTANNC コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_RECTANNC コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_RECTANNC コマンドでエラー")
             Finally
             End Try
 
@@ -314,9 +314,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_WALL コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_WALL コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_WALL コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_WALL コマンドでエラー")
             Finally
             End Try
 
@@ -339,9 +339,9 @@ Namespace Valdaria
 
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_RepBLK コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_RepBLK コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_RepBLK コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_RepBLK コマンドでエラー")
             Finally
             End Try
 
@@ -359,9 +359,9 @@ Namespace Valdaria
                     Res = Application.ShowModalDialog(Frm)
                 End Using
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_SETSCALE_VIEWPORTS コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_SETSCALE_VIEWPORTS コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_SETSCALE_VIEWPORTS コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_SETSCALE_VIEWPORTS コマンドでエラー")
             Finally
             End Try
 
@@ -378,9 +378,9 @@ Namespace Valdaria
                 Call SetScaleViewports.AECK_ChangeVPLocked()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_SETVPLOCKED コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_SETVPLOCKED コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_SETVPLOCKED コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_SETVPLOCKED コマンドでエラー")
             Finally
             End Try
         End Sub
@@ -400,9 +400,9 @@ Namespace Valdaria
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_TSIN コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_TSIN コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_TSIN コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_TSIN コマンドでエラー")
             Finally
 
             End Try
@@ -421,9 +421,9 @@ Namespace Valdaria
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_TSIN2 コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_TSIN2 コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_TSIN2 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_TSIN2 コマンドでエラー")
             Finally
 
             End Try
@@ -440,9 +440,9 @@ Namespace Valdaria
                 Call SendCommand("ADD_AERASE")
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_AERASE コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_AERASE コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_AERASE コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_AERASE コマンドでエラー")
             Finally
             End Try
         End Sub
@@ -458,9 +458,9 @@ Namespace Valdaria
                 Call SendCommand("ADD_AERASE2")
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_AERASE2 コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_AERASE2 コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_AERASE2 コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_AERASE2 コマンドでエラー")
             Finally
             End Try
         End Sub
@@ -476,9 +476,9 @@ Namespace Valdaria
                 Call SendCommand("ADD_AREALTXT")
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
-                AeckMessage.ErrMessage(ex, "ADDS_AREALTXT コマンドでエラー")
+                SolneviaMessage.ErrMessage(ex, "ADDS_AREALTXT コマンドでエラー")
             Catch ex As System.Exception
-                AeckMessage.ErrMessage("ADDS_AREALTXT コマンドでエラー")
+                SolneviaMessage.ErrMessage("ADDS_AREALTXT コマンドでエラー")
             Finally
             End Try
         End Sub

@@ -55,25 +55,25 @@ Public Class ExtensionApplication
             If addMenuUI Then
                 '初回アドメニュー設定
                 If CheckAddMenu(True) Then
-                    IxveNia.AeckEditorInput.AeckMessage.AcadMessage("アドメニューを設定しました")
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("アドメニューを設定しました")
                 End If
                 'ドキュメントアクティベート時処理
                 AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentActivated, _
                     AddressOf callback_DocumentActivated
                 'コントロールオプションパレットをタブに追加
                 ControlOptions.AddTabDialog()
-                IxveNia.AeckEditorInput.AeckMessage.AcadMessage("ControlOptions.AddTabDialog")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ControlOptions.AddTabDialog")
                 '初期化
                 Dim pane As AppPane = AppPane.GetInstance()
                 pane.Refresh()
-                IxveNia.AeckEditorInput.AeckMessage.AcadMessage("初期化しました")
+                IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("初期化しました")
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             ' AutoCAD exceptions must stay ahead of System.Exception, which they derive from.
             ' Otherwise this branch would never run.
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "初期化できません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "初期化できません")
         Catch ex As System.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage("初期化できません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("初期化できません")
         End Try
     End Sub
 
@@ -91,7 +91,7 @@ Public Class ExtensionApplication
             Dim pane As AppPane = AppPane.GetInstance()
             pane.Refresh()
         Catch ex As System.Exception
-            IxveNia.AeckEditorInput.AeckMessage.ErrMessage(ex, "DocumentActivated リアクターを設定できません")
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "DocumentActivated リアクターを設定できません")
         End Try
     End Sub
 
