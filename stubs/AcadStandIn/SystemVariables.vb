@@ -79,11 +79,12 @@ Namespace Autodesk.AutoCAD.LayerManager
 
     Public Class LayerGroup
         Inherits LayerFilter
-        Public ReadOnly Property LayerIds As New DatabaseServices.ObjectIdCollection()
+        Public ReadOnly Property LayerIds As New LayerCollection()
     End Class
 
+    ''' <summary>The layers of a layer group, by ObjectId.</summary>
     Public Class LayerCollection
-        Inherits List(Of LayerFilter)
+        Inherits DatabaseServices.ObjectIdCollection
     End Class
 
     Public Class LayerFilterCollection
