@@ -3,6 +3,7 @@ Option Compare Text
 #Region "Imports"
 
 Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports IxveNia.SolneviaDatabasServicesNonGraphical
 Imports IxveNia.SolneviaColors
 Imports IxveNia.SolneviaTransactionManager

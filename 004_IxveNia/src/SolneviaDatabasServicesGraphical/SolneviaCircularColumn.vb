@@ -65,6 +65,18 @@ Namespace SolneviaDatabasServicesGraphical
             End If
         End Sub
 
+        ''' <summary>
+        ''' As New(IsPaperSpace), then sets the position and the column's fields.
+        ''' </summary>
+        Public Sub New(ByVal Position As Point3d, ByVal Diameter As Double, ByVal Offset As Point2d, _
+                       ByVal ColumnStyleTable As SolneviaColumnStyleTable, ByVal Rotation As Double, _
+                       ByVal IsWall As Boolean, Optional ByVal IsPaperSpace As Boolean = False)
+            Me.New(IsPaperSpace)
+            Me.Position = Position
+            _diameter = Diameter : _offset = Offset
+            _columnStyleTable = ColumnStyleTable : _rotation = Rotation : _isWall = IsWall
+        End Sub
+
 
         Public Sub SolneviaDispose()
             ' Errors are ignored so each cleanup step runs. An open transaction is disposed

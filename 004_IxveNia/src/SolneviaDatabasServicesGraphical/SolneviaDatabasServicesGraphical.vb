@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports IxveNia.SolneviaColors.SolneviaColor
 Imports IxveNia.SolneviaDatabasServicesNonGraphical
 Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 Namespace SolneviaDatabasServicesGraphical
 
@@ -255,7 +256,7 @@ Namespace SolneviaDatabasServicesGraphical
                 '
                 '-- Adds a new MText object to the layout or modelspace.
                 '
-                _id = AddEntity(Me, IsPaperSpace, recID)   '(By Val)
+                _id = SolneviaTransactionManager.AddEntity(Me, IsPaperSpace, recID)   '(By Val)
                 ' AddEntity reports success with 0 in recID; any other value is treated as a
                 ' failed add and gives Err 4.
                 If recID = 0 Then
@@ -710,7 +711,7 @@ Namespace SolneviaDatabasServicesGraphical
                 ' Unlike SolneviaMText, the point is added before any transaction starts, and _tr
                 ' is started only after a successful add, so a failed add leaves no transaction
                 ' open.
-                _id = AddEntity(Me, IsPaperSpace, recID)    '(By Val)
+                _id = SolneviaTransactionManager.AddEntity(Me, IsPaperSpace, recID)    '(By Val)
                 '
                 If recID = 0 Then
                     '

@@ -186,7 +186,7 @@ Namespace SolneviaDatabasServicesGraphical
             ' The transaction is opened only when AddEntity reports 0. On any other result Err
             ' becomes 4 and _tr stays Nothing.
             Try
-                _id = AddEntity(Me, IsPaperSpace, Err)
+                _id = SolneviaTransactionManager.AddEntity(Me, IsPaperSpace, Err)
                 If Err = 0 Then
                     ' Left open after return, holding the entity for write until Commit or
                     ' SolneviaDispose.

@@ -130,7 +130,7 @@ Namespace SolneviaDatabasServicesGraphical
             Try
                 ' The transaction is opened only when AddEntity reports 0. Otherwise Err becomes 4
                 ' and _tr stays Nothing.
-                _id = AddEntity(Me, IsPaperSpace, Err)
+                _id = SolneviaTransactionManager.AddEntity(Me, IsPaperSpace, Err)
                 If Err = 0 Then
                     ' Left open after return, holding the entity for write until Commit or
                     ' SolneviaDispose.

@@ -77,6 +77,18 @@ Namespace SolneviaDatabasServicesGraphical
             End If
         End Sub
 
+        ''' <summary>
+        ''' As New(IsPaperSpace), then sets the position and the column's fields.
+        ''' </summary>
+        Public Sub New(ByVal Position As Point3d, ByVal Width As Double, ByVal Depth As Double, ByVal Offset As Point2d, _
+                       ByVal ColumnStyleTable As SolneviaDatabasServicesNonGraphical.SolneviaColumnStyleTable, _
+                       ByVal Rotation As Double, ByVal IsWall As Boolean, Optional ByVal IsPaperSpace As Boolean = False)
+            Me.New(IsPaperSpace)
+            Me.Position = Position
+            _width = Width : _depth = Depth : _offset = Offset
+            _columnStyleTable = ColumnStyleTable : _rotation = Rotation : _isWall = IsWall
+        End Sub
+
         Public Sub SolneviaDispose()
             ' Each step is still attempted even if an earlier one throws. Disposing an uncommitted
             ' transaction aborts its changes.

@@ -107,7 +107,7 @@ Namespace SolneviaDatabasServicesGraphical
                 Dim idErr As Integer
                 ' The sun is added before the transaction starts. If adding fails, no transaction
                 ' is opened, _transaction stays False, and Commit does nothing.
-                _id = AddSunObject(Me, IsPaperSpace, idErr)
+                _id = SolneviaTransactionManager.AddSunObject(Me, IsPaperSpace, idErr)
                 If idErr = 0 Then
                     _tr = _tm.StartTransaction()
                     _ent = _tr.GetObject(_id, OpenMode.ForWrite, True)

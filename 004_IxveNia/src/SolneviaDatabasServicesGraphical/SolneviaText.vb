@@ -104,7 +104,7 @@ Namespace SolneviaDatabasServicesGraphical
                 ' the style changes later.
                 Me.Annotative = Style.Annotative
                 Dim iErr As Integer
-                _id = AddEntity(Me, IsPaperSpace, iErr)
+                _id = SolneviaTransactionManager.AddEntity(Me, IsPaperSpace, iErr)
                 If iErr = 0 Then
                     _ent = _tr.GetObject(_id, OpenMode.ForWrite, True)
                     _transaction = True

@@ -2,6 +2,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 Namespace SolneviaDatabasServicesNonGraphical
 ''' <summary>

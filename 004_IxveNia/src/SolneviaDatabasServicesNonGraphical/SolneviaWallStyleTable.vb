@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 Imports IxveNia.SolneviaRuntime.SolneviaDefine
 
 Namespace SolneviaDatabasServicesNonGraphical

@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports IxveNia.SolneviaEditorInput
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 
 Namespace SolneviaDatabasServicesNonGraphical

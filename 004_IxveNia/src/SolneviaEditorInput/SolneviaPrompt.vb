@@ -4,6 +4,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Runtime
 Imports IxveNia.SolneviaRuntime.SolneviaDefine
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 Namespace SolneviaEditorInput
 ''' <summary>
@@ -90,6 +91,56 @@ Public Class SolneviaPrompt
             ' Every path, including both catches, sets the result here.
             GetString = rtn
         End Try
+    End Function
+
+    ''' <summary>
+    ''' It Will prompt user to pick a point.
+    ''' </summary>
+    ''' <param name="Prompt">[Input] : Prompt String.</param>
+    ''' <param name="Pt">[Output] : The point picked, in the current UCS (unchanged unless True).</param>
+    ''' <returns>Boolean result.
+    ''' <para>True: Get point compelete.</para>
+    ''' <para>False: Enter, Esc or any error occured.</para>
+    ''' </returns>
+    Public Shared Function GetPoint(ByVal Prompt As String, ByRef Pt As Point3d) As Boolean
+        Return GetPointResult(New PromptPointOptions(Prompt), Pt)
+    End Function
+
+    ''' <summary>
+    ''' It Will prompt user to pick a point, with a dashed rubber band line from BasePt.
+    ''' </summary>
+    ''' <param name="Prompt">[Input] : Prompt String.</param>
+    ''' <param name="BasePt">[Input] : Base point, in the current UCS.</param>
+    ''' <param name="Pt">[Output] : The point picked, in the current UCS (unchanged unless True).</param>
+    ''' <returns>As GetPoint.</returns>
+    Public Shared Function GetPointRubberBandArea(ByVal Prompt As String, ByVal BasePt As Point3d, ByRef Pt As Point3d) As Boolean
+        Dim ppo As New PromptPointOptions(Prompt)
+        ppo.UseBasePoint = True
+        ppo.BasePoint = BasePt
+        ppo.UseDashedLine = True
+        Return GetPointResult(ppo, Pt)
+    End Function
+
+    ''' <summary>
+    ''' True only on PromptStatus.OK; Enter (None), Esc (Cancel, with the cancel message) and
+    ''' errors give False.
+    ''' </summary>
+    Private Shared Function GetPointResult(ByVal Options As PromptPointOptions, ByRef Pt As Point3d) As Boolean
+        Try
+            Options.AllowNone = True
+            Dim pr As PromptPointResult = Application.DocumentManager.MdiActiveDocument.Editor.GetPoint(Options)
+            If (pr.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.Cancel) Then
+                AcadMessage(My.Resources.SOLNEVIA_PROMPT_CANCEL)
+            ElseIf (pr.Status = Autodesk.AutoCAD.EditorInput.PromptStatus.OK) Then
+                Pt = pr.Value
+                Return True
+            End If
+        Catch improperException As Autodesk.AutoCAD.Runtime.Exception
+            ErrMessage(improperException, "SolneviaPrompt: GetPoint")
+        Catch exception As System.Exception
+            ErrMessage("SolneviaPrompt: GetPoint")
+        End Try
+        Return False
     End Function
 
 End Class

@@ -24,6 +24,16 @@ Namespace SolneviaEditorInput
 
 #Region "メンバ定数"
         Private Const _CLASS_NAME As String = "SolneviaSelectionSet"
+
+        ''' <summary>
+        ''' The Type of SelectObjects, as SolneviaDefine.SelectionType.
+        ''' </summary>
+        Public Enum SelectionMode
+            SelectOneObject = SolneviaRuntime.SolneviaDefine.SelectionType.SingleSelection
+            SelectMultipleObject = SolneviaRuntime.SolneviaDefine.SelectionType.MultiSelection
+            SelectOneDynamicBlockReference = SolneviaRuntime.SolneviaDefine.SelectionType.DynamicBlockRefSingleSelection
+            SelectMultipleDynamicBlockReference = SolneviaRuntime.SolneviaDefine.SelectionType.DynamicBlockRefMultiSelection
+        End Enum
 #End Region
 
 #Region "Select"

@@ -1,6 +1,7 @@
 Option Compare Text
 Imports IxveNia.SolneviaDatabasServicesNonGraphical
 Imports IxveNia.SolneviaDatabasServicesGraphical
+Imports SolneviaTransactionManager = IxveNia.SolneviaDatabasServicesGraphical.SolneviaTransactionManager
 Imports IxveNia.SolneviaGeometry
 Imports IxveNia.SolneviaEditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
