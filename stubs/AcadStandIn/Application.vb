@@ -56,10 +56,20 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Using k = Registry.CurrentUser.CreateSubKey(ProductRootKey & "\Profiles")
                 k.SetValue("", Profile)
             End Using
+            Dim menuFile As String
             Using k = Registry.CurrentUser.CreateSubKey(ProductRootKey & "\Profiles\" & Profile & "\General")
                 k.SetValue("ACAD", String.Join(";", SupportPaths))
                 If k.GetValue("QnewTemplate") Is Nothing Then k.SetValue("QnewTemplate", "")
+                ' A new profile's main customization file: the one shipped on the support path, as an install sets it.
+                If k.GetValue("MenuFile") Is Nothing Then
+                    Dim cuix = SupportPaths.Where(Function(d) Directory.Exists(d)).SelectMany(Function(d) Directory.GetFiles(d, "*.cuix").OrderBy(Function(f) f, StringComparer.Ordinal)).FirstOrDefault()
+                    k.SetValue("MenuFile", If(cuix Is Nothing, "acad", Path.GetFileNameWithoutExtension(cuix)))
+                End If
+                menuFile = CStr(k.GetValue("MenuFile"))
             End Using
+            ' The main customization file is the base menu group.
+            LoadedMenuGroups.Clear()
+            LoadedMenuGroups.Add(If(FindSupportFile(menuFile & ".cuix"), "ACAD"))
             Using k = Registry.CurrentUser.CreateSubKey(ProductRootKey & "\FixedProfile\General")
                 If k.GetValue("LastDirectory") Is Nothing Then k.SetValue("LastDirectory", Environment.CurrentDirectory)
             End Using

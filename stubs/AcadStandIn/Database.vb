@@ -412,7 +412,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Latitude As Double = 37.795
         Public Property Longitude As Double = -122.394
         Public Property NorthDirection As Double
-        Public Property TimeZone As Integer = -8000
+        Public Property TimeZone As TimeZone = TimeZone.PacificTime
         Public Property Extmin As Point3d
         Public Property Extmax As Point3d
 
@@ -551,6 +551,20 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Next
             Return db
         End Function
+
+        ''' <summary>A new database holding copies of a block's entities in its model space.</summary>
+        Public Function Wblock(blockId As ObjectId) As Database
+            Dim btr = DirectCast(blockId.Obj, BlockTableRecord)
+            Dim db = Wblock(New ObjectIdCollection(btr.EntityIds.Where(Function(i) Not i.IsErased)), Point3d.Origin)
+            db.Insbase = btr.Origin
+            Return db
+        End Function
+
+        Public ReadOnly Property CurrentViewportTableRecordId As ObjectId
+            Get
+                Return TableId(ViewportTableId, "*Active")
+            End Get
+        End Property
 
         Public Function Wblock() As Database
             Dim ms = DirectCast(DirectCast(BlockTableId.Obj, BlockTable)(BlockTableRecord.ModelSpace).Obj, BlockTableRecord)

@@ -423,10 +423,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
         Public Sub UpdateDisplay()
         End Sub
-        Public Sub SetSun(sunId As ObjectId)
-            _sun = sunId
-        End Sub
         Friend _sun As ObjectId
+        Public ReadOnly Property SunId As ObjectId
+            Get
+                Return _sun
+            End Get
+        End Property
+        Public Function SetSun(sun As DBObject) As ObjectId
+            If sun.Database Is Nothing Then Database.AddObject(sun, ObjectId) : Transaction.NoteNew(sun)
+            _sun = sun.ObjectId
+            Return _sun
+        End Function
         Friend Overrides Function DefPoints() As Point3d()
             Return {CenterPoint}
         End Function
@@ -624,6 +631,47 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property IsDaylightSavingsOn As Boolean
         Public Property Intensity As Double = 1
         Public Property IsOn As Boolean = True
+        ''' <summary>Solar position (radians) for the date, time and the drawing's location (declination and hour angle).</summary>
+        Private Function Position() As Tuple(Of Double, Double)
+            Dim db = Database
+            Dim lat = If(db Is Nothing, 35.0, db.Latitude) * Math.PI / 180, lon = If(db Is Nothing, 139.0, db.Longitude)
+            Dim tz = If(db Is Nothing, 9.0, CInt(db.TimeZone) / 1000.0)
+            Dim n = DateTime.DayOfYear
+            Dim decl = 23.44 * Math.PI / 180 * Math.Sin(2 * Math.PI * (284 + n) / 365)
+            Dim solarHours = DateTime.TimeOfDay.TotalHours + (lon - 15 * tz) / 15 - If(IsDaylightSavingsOn, 1, 0)
+            Dim h = (solarHours - 12) * 15 * Math.PI / 180
+            Dim alt = Math.Asin(Math.Sin(lat) * Math.Sin(decl) + Math.Cos(lat) * Math.Cos(decl) * Math.Cos(h))
+            Dim az = Math.Atan2(Math.Sin(h), Math.Cos(h) * Math.Sin(lat) - Math.Tan(decl) * Math.Cos(lat)) + Math.PI
+            Return Tuple.Create(alt, az)
+        End Function
+        Public ReadOnly Property Altitude As Double
+            Get
+                Return Position().Item1
+            End Get
+        End Property
+        Public ReadOnly Property Azimuth As Double
+            Get
+                Return Position().Item2
+            End Get
+        End Property
+        ''' <summary>Unit vector towards the sun (north is +Y turned by the drawing's north direction).</summary>
+        Public ReadOnly Property SunDirection As Vector3d
+            Get
+                Dim p = Position()
+                Dim az = p.Item2 - If(Database Is Nothing, 0, Database.NorthDirection)
+                Return New Vector3d(Math.Cos(p.Item1) * Math.Sin(az), Math.Cos(p.Item1) * Math.Cos(az), Math.Sin(p.Item1))
+            End Get
+        End Property
     End Class
+
+    Public Enum TimeZone
+        InternationalDateLine = -12000
+        PacificTime = -8000
+        EasternTime = -5000
+        UniversalCoordinatedTime = 0
+        Greenwich = 1
+        Tokyo = 9000
+        Seoul = 9001
+    End Enum
 
 End Namespace

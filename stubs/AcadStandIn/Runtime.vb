@@ -153,6 +153,20 @@ Namespace Autodesk.AutoCAD.Runtime
         Public Overridable Function Clone() As Object Implements ICloneable.Clone
             Return MemberwiseClone()
         End Function
+        ''' <summary>Copies the state of another object of this type (or a base of it), keeping this object's identity.</summary>
+        Public Overridable Sub CopyFrom(source As RXObject)
+            Dim t = source.GetType()
+            While Not t.IsAssignableFrom(Me.GetType())
+                t = t.BaseType
+            End While
+            While t IsNot Nothing AndAlso t IsNot GetType(Object)
+                For Each f In t.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+                    If t Is GetType(DatabaseServices.DBObject) OrElse t Is GetType(DisposableWrapper) Then Continue For
+                    f.SetValue(Me, f.GetValue(source))
+                Next
+                t = t.BaseType
+            End While
+        End Sub
         Public Function IsKindOf(c As RXClass) As Boolean
             Return c.ManagedType.IsAssignableFrom(Me.GetType())
         End Function

@@ -354,6 +354,18 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property ViewTwist As Double
         Public Property LensLength As Double = 50
         Public Property PerspectiveEnabled As Boolean
+        Friend _sun As ObjectId
+        Public ReadOnly Property SunId As ObjectId
+            Get
+                Return _sun
+            End Get
+        End Property
+        ''' <summary>Gives the view a sun object (owned by it), returning its id.</summary>
+        Public Function SetSun(sun As DBObject) As ObjectId
+            If sun.Database Is Nothing Then Database.AddObject(sun, ObjectId) : Transaction.NoteNew(sun)
+            _sun = sun.ObjectId
+            Return _sun
+        End Function
     End Class
 
     Public Class ViewTableRecord
@@ -607,7 +619,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return New Extents2d(0, 0, 0, 0)
             End Get
         End Property
-        Public Sub CopyFrom(other As DBObject)
+        Public Overloads Sub CopyFrom(other As DBObject)
             CheckWrite()
             Dim p = DirectCast(other, PlotSettings)
             For Each f In AllFields(GetType(PlotSettings))
