@@ -8,7 +8,6 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports System.Math
 Imports IxveNia
-Imports Microsoft.VisualBasic
 
 Partial Public Class Tools
     ''' <summary>

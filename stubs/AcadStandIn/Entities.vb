@@ -877,6 +877,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If index >= SegCount() Then Return SegmentType.Empty
             Return If(_v(index).Bulge = 0, SegmentType.Line, SegmentType.Arc)
         End Function
+        Public Function GetLineSegmentAt(index As Integer) As LineSegment3d
+            Dim pc = Seg(index)
+            Return New LineSegment3d(pc.A, pc.B)
+        End Function
         Private Function SegCount() As Integer
             Return If(_closed, _v.Count, Math.Max(0, _v.Count - 1))
         End Function

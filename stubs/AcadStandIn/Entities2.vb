@@ -377,6 +377,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property BlockScaling As BlockScaling
         Public Property Units As UnitsValue
         Public Property PathName As String = ""
+        ''' <summary>The block's preview image: a blank placeholder (the stand-in draws no previews).</summary>
+        Public ReadOnly Property PreviewIcon As Bitmap
+            Get
+                Return New Bitmap(32, 32)
+            End Get
+        End Property
         Public ReadOnly Property IsLayout As Boolean
             Get
                 Return Not _layout.IsNull

@@ -114,6 +114,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 CheckWrite() : _style = value
             End Set
         End Property
+        Public ReadOnly Property DimensionStyleName As String
+            Get
+                Return If(DimensionStyle.IsNull, "Standard", DirectCast(DimensionStyle.Obj, DimStyleTableRecord).Name)
+            End Get
+        End Property
         Private Function Dv(n As String) As Object
             Dim v As Object = Nothing
             If _ovr.TryGetValue(n, v) Then Return v
@@ -336,6 +341,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub SetLastVertex(leaderLineIndex As Integer, point As Point3d)
             CheckWrite() : _lines(leaderLineIndex)(_lines(leaderLineIndex).Count - 1) = point
         End Sub
+        ''' <summary>Direction of a leader's dogleg: along X towards the text.</summary>
+        Public Function GetDogleg(leaderIndex As Integer) As Vector3d
+            Dim li = _leaders(leaderIndex)
+            If li.Count = 0 OrElse _lines(li(0)).Count = 0 OrElse _mtext Is Nothing Then Return Vector3d.XAxis
+            Return If(_mtext.Location.X >= _lines(li(0)).Last().X, Vector3d.XAxis, -Vector3d.XAxis)
+        End Function
         Public ReadOnly Property LeaderCount As Integer
             Get
                 Return _leaders.Count
@@ -389,6 +400,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Locked As Boolean
         Public Property Number As Integer = -1
         Public Property NonRectClipOn As Boolean
+        Public Property BackClipOn As Boolean
+        Public Property UcsPerViewport As Boolean = True
+        Public Property Ucs As CoordinateSystem3d = New CoordinateSystem3d(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis)
+        Public Sub SetUcs(origin As Point3d, xAxis As Vector3d, yAxis As Vector3d)
+            CheckWrite() : Ucs = New CoordinateSystem3d(origin, xAxis, yAxis)
+        End Sub
+        Public Sub SetUcsToWorld()
+            SetUcs(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis)
+        End Sub
         Public Property NonRectClipEntityId As ObjectId
         Public Property AnnotationScale As AnnotationScale
         Public Property CustomScale As Double

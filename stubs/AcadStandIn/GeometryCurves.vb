@@ -4,6 +4,16 @@ Option Explicit On
 
 Namespace Autodesk.AutoCAD.Geometry
 
+    ''' <summary>A bounded line segment in space.</summary>
+    Public Class LineSegment3d
+        Public Sub New(ByVal startPoint As Point3d, ByVal endPoint As Point3d)
+            Me.StartPoint = startPoint
+            Me.EndPoint = endPoint
+        End Sub
+        Public ReadOnly Property StartPoint As Point3d
+        Public ReadOnly Property EndPoint As Point3d
+    End Class
+
     ''' <summary>An unbounded line in space.</summary>
     Public Class Line3d
         Implements IDisposable

@@ -67,12 +67,98 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Me
             End Get
         End Property
-        Public Function GetEnumerator() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
-            Return _order.Where(Function(i) Not i.IsErased).ToList().GetEnumerator()
+        Public Function GetEnumerator() As SymbolTableEnumerator
+            Return New SymbolTableEnumerator(_order.Where(Function(i) Not i.IsErased).ToList())
+        End Function
+        Private Function GetEnumerator2() As IEnumerator(Of ObjectId) Implements IEnumerable(Of ObjectId).GetEnumerator
+            Return GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
         End Function
+    End Class
+
+    Public NotInheritable Class SymbolTableEnumerator
+        Implements IEnumerator(Of ObjectId)
+        Private ReadOnly _ids As List(Of ObjectId)
+        Private _i As Integer = -1
+        Friend Sub New(ids As List(Of ObjectId))
+            _ids = ids
+        End Sub
+        Public ReadOnly Property Current As ObjectId Implements IEnumerator(Of ObjectId).Current
+            Get
+                Return _ids(_i)
+            End Get
+        End Property
+        Private ReadOnly Property Current1 As Object Implements IEnumerator.Current
+            Get
+                Return Current
+            End Get
+        End Property
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            _i += 1
+            Return _i < _ids.Count
+        End Function
+        Public Sub Reset() Implements IEnumerator.Reset
+            _i = -1
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>Helpers for the standard records.</summary>
+    Public NotInheritable Class SymbolUtilityServices
+        Public Shared Function GetLayerZeroId(db As Database) As ObjectId
+            Return db.TableId(db.LayerTableId, "0")
+        End Function
+    End Class
+
+    ''' <summary>The layouts of the working drawing.</summary>
+    Public NotInheritable Class LayoutManager
+        Public Shared ReadOnly Property Current As New LayoutManager()
+        Private ReadOnly Property Db As Database
+            Get
+                Return HostApplicationServices.WorkingDatabase
+            End Get
+        End Property
+        Private ReadOnly Property Dict As DBDictionary
+            Get
+                Return DirectCast(Db.LayoutDictionaryId.Obj, DBDictionary)
+            End Get
+        End Property
+        Public Property CurrentLayout As String
+            Get
+                Return If(Db.TileMode, "Model", Db.VarStr("CTAB"))
+            End Get
+            Set(value As String)
+                ApplicationServices.Application.SetSystemVariable("CTAB", DirectCast(GetLayoutId(value).Obj, Layout).LayoutName)
+            End Set
+        End Property
+        Public Function GetLayoutId(name As String) As ObjectId
+            Return Dict.GetAt(name)
+        End Function
+        ''' <summary>A new layout with its own paper space block, after the others.</summary>
+        Public Function CreateLayout(name As String) As ObjectId
+            If Dict.Contains(name) Then Throw New Runtime.Exception(ErrorStatus.DuplicateKey, name)
+            Dim bt = DirectCast(Db.BlockTableId.Obj, BlockTable)
+            Transaction.NoteWrite(bt) : Transaction.NoteWrite(Dict)
+            Dim n = 0
+            While bt.Has(BlockTableRecord.PaperSpace & n) : n += 1 : End While
+            Dim btr As New BlockTableRecord() With {.Name = BlockTableRecord.PaperSpace & n}
+            bt.AddRaw(btr, Db)
+            Transaction.NoteNew(btr)
+            Dim lay As New Layout() With {.LayoutName = name, .TabOrder = Dict.Count}
+            Db.AddLayout(lay, btr)
+            Transaction.NoteNew(lay)
+            Return lay.ObjectId
+        End Function
+        Public Sub RenameLayout(oldName As String, newName As String)
+            Dim lay = DirectCast(GetLayoutId(oldName).Obj, Layout)
+            Transaction.NoteWrite(lay)
+            Dim wasCurrent = String.Equals(Db.VarStr("CTAB"), lay.LayoutName, StringComparison.OrdinalIgnoreCase)
+            lay.LayoutName = newName
+            If wasCurrent Then Db.Vars("CTAB") = newName
+        End Sub
     End Class
 
     Public MustInherit Class SymbolTableRecord
@@ -421,13 +507,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub New(key As String, value As ObjectId)
             Me.Key = key : Me.Value = value
         End Sub
-        Public Property m_value As ObjectId
-            Get
-                Return Value
-            End Get
-            Set(v As ObjectId)
-            End Set
-        End Property
+        Public Shared Widening Operator CType(e As DBDictionaryEntry) As DictionaryEntry
+            Return New DictionaryEntry(e.Key, e.Value)
+        End Operator
     End Structure
 
     Public Class DBDictionary
@@ -688,6 +770,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property TabOrder As Integer
         Public Property TabSelected As Boolean
+        Public Property AnnoAllVisible As Boolean = True
         Public ReadOnly Property BlockTableRecordId As ObjectId
             Get
                 Return _btr
@@ -818,6 +901,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Class ObjectContextManager
+        Inherits Runtime.DisposableWrapper
         Private ReadOnly _db As Database
         Friend Sub New(db As Database)
             _db = db
@@ -830,6 +914,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     ''' <summary>The drawing's annotation scales, kept in its ACAD_SCALELIST dictionary.</summary>
     Public Class ObjectContextCollection
+        Inherits Runtime.DisposableWrapper
         Implements IEnumerable(Of ObjectContext)
         Private ReadOnly _db As Database
         Friend Sub New(db As Database)
