@@ -1,7 +1,7 @@
 Option Compare Text
 
-Imports valdaria.adds.SysVar
-Imports valdaria.adds.Tools
+Imports adds.SysVar
+Imports adds.Tools
 
 Imports ac = Autodesk.AutoCAD
 Imports acApp = Autodesk.AutoCAD.ApplicationServices.Application
@@ -10,7 +10,6 @@ Imports acEd = Autodesk.AutoCAD.EditorInput
 Imports acGe = Autodesk.AutoCAD.Geometry
 
 Imports aeck = IxveNia.SolneviaEditorInput
-Imports INumber = valdaria.adds.Number
 
 Module Baloon
 

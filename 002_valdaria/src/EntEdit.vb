@@ -82,7 +82,7 @@ Module EntEdit
                                                   New TypedValue(DxfCode.Start, "ARC"), New TypedValue(DxfCode.Start, "LINE"), _
                                                   New TypedValue(DxfCode.Operator, "or>")}
 
-                fisObid = adds.SelectOnScreenSingle(intFilter, "最初の円、円弧または線分を選択")
+                fisObid = adds.Tools.SelectOnScreenSingle(intFilter, "最初の円、円弧または線分を選択")
 
                 If IsNothing(fisObid) Then
 
@@ -135,7 +135,7 @@ Module EntEdit
 
 
 
-                        secObid = adds.SelectOnScreenSingle(intFilter, "次の円を選択")
+                        secObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の円を選択")
                         secEnt = tr.GetObject(secObid, OpenMode.ForRead)
 
 
@@ -178,7 +178,7 @@ Module EntEdit
                                         fisDia += newDia
                                         sp += newdist * direct
 
-                                        SolneviaAddCircle(sp, fisDia / 2, "", Nothing, "", 1, LineWeight.ByLayer, adds.IsPaperSpace(), 1)
+                                        SolneviaAddCircle(sp, fisDia / 2, "", Nothing, "", 1, LineWeight.ByLayer, adds.Tools.IsPaperSpace(), 1)
                                     Next
                                     Application.UpdateScreen()
 
@@ -203,7 +203,7 @@ Module EntEdit
                         arcfilter = New TypedValue() {New TypedValue(DxfCode.Operator, "<or"), New TypedValue(DxfCode.Start, "ARC"), _
                                                           New TypedValue(DxfCode.Operator, "or>")}
 
-                        arcObid = adds.SelectOnScreenSingle(intFilter, "次の円弧を選択")
+                        arcObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の円弧を選択")
                         arcent = tr.GetObject(arcObid, OpenMode.ForRead)
 
 
@@ -282,7 +282,7 @@ Module EntEdit
                         linefilter = New TypedValue() {New TypedValue(DxfCode.Operator, "<or"), New TypedValue(DxfCode.Start, "LINE"), _
                                                           New TypedValue(DxfCode.Operator, "or>")}
 
-                        lineObid = adds.SelectOnScreenSingle(intFilter, "次の線を選択")
+                        lineObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の線を選択")
                         lineent = tr.GetObject(lineObid, OpenMode.ForRead)
 
 
@@ -322,7 +322,7 @@ Module EntEdit
                                         secLinesp += newdist5 * linedirect
                                         secLineep += newdist6 * linedirect2
 
-                                        SolneviaAddLine(secLinesp, secLineep, "", Nothing, "", 1, LineWeight.ByLayer, adds.IsPaperSpace(), 1)
+                                        SolneviaAddLine(secLinesp, secLineep, "", Nothing, "", 1, LineWeight.ByLayer, adds.Tools.IsPaperSpace(), 1)
                                     Next
                                     Application.UpdateScreen()
 
@@ -413,7 +413,7 @@ Module EntEdit
                                                                   New TypedValue(DxfCode.Start, "MTEXT"), New TypedValue(DxfCode.Start, "POINT"), New TypedValue(DxfCode.Start, "PDFUNDERLAY"), New TypedValue(DxfCode.Start, "IMAGE"), New TypedValue(DxfCode.Operator, "or>")}
 
                 '基準図形を指定してください:
-                curveId = adds.SelectOnScreenSingle(curveFilter, "基準となる円、円弧、線分、ポリラインなどを選択")
+                curveId = adds.Tools.SelectOnScreenSingle(curveFilter, "基準となる円、円弧、線分、ポリラインなどを選択")
                 If curveId.IsNull Then
                     SolneviaMessage.AcadMessage("円、円弧、線分、ポリラインなどを選択してください")
                     Exit Sub
@@ -424,7 +424,7 @@ Module EntEdit
                 baseCurve = tr.GetObject(curveId, OpenMode.ForRead)
 
                 '動かす図形を選択してください:
-                selObjs = adds.SelectOnScreen(objFilter, "動かす図形を選択")
+                selObjs = adds.Tools.SelectOnScreen(objFilter, "動かす図形を選択")
 
                 If IsNothing(selObjs) Then
                     SolneviaMessage.AcadMessage("コマンドを中止しました")
@@ -459,7 +459,7 @@ Module EntEdit
                                 mvpoint = baseCurve.GetClosestPointTo(mv, False)
                                 ' The object is only translated from mv to mvpoint. Nothing is
                                 ' rotated or scaled.
-                                Call adds.EntMove(selObsjid, mv, mvpoint)
+                                Call adds.Tools.EntMove(selObsjid, mv, mvpoint)
 
                             ' Circles and ellipses arrive here because the first Case lists only
                             ' the curve types placed by a point on the curve. Each type below uses
@@ -474,49 +474,49 @@ Module EntEdit
                                     selCir = selEnt
                                     selCrPt = selCir.Center
                                     mvCrPt = baseCurve.GetClosestPointTo(selCrPt, False)
-                                    Call adds.EntMove(selObsjid, selCrPt, mvCrPt)
+                                    Call adds.Tools.EntMove(selObsjid, selCrPt, mvCrPt)
                                     '楕円
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.Ellipse" Then
                                     selEllp = selEnt
                                     selEllpPt = selEllp.Center
                                     mvEllpPt = baseCurve.GetClosestPointTo(selEllpPt, False)
-                                    Call adds.EntMove(selObsjid, selEllpPt, mvEllpPt)
+                                    Call adds.Tools.EntMove(selObsjid, selEllpPt, mvEllpPt)
                                     'ファイル挿入
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.BlockReference" Then
                                     selBlock = selEnt
                                     selBlockPos = selBlock.Position
                                     mvBlockPos = baseCurve.GetClosestPointTo(selBlockPos, False)
-                                    Call adds.EntMove(selObsjid, selBlockPos, mvBlockPos)
+                                    Call adds.Tools.EntMove(selObsjid, selBlockPos, mvBlockPos)
                                     'テキスト
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.DBText" Then
                                     selText = selEnt
                                     selTextPos = selText.Position
                                     mvTextPos = baseCurve.GetClosestPointTo(selTextPos, False)
-                                    Call adds.EntMove(selObsjid, selTextPos, mvTextPos)
+                                    Call adds.Tools.EntMove(selObsjid, selTextPos, mvTextPos)
                                     'マルチテキスト
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.MText" Then
                                     selMText = selEnt
                                     selMTextPos = selMText.Location
                                     mvMTextPos = baseCurve.GetClosestPointTo(selMTextPos, False)
-                                    Call adds.EntMove(selObsjid, selMTextPos, mvMTextPos)
+                                    Call adds.Tools.EntMove(selObsjid, selMTextPos, mvMTextPos)
                                     '点
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.DBPoint" Then
                                     selPoint = selEnt
                                     selfPointPos = selPoint.Position
                                     mvPointPos = baseCurve.GetClosestPointTo(selfPointPos, False)
-                                    Call adds.EntMove(selObsjid, selfPointPos, mvPointPos)
+                                    Call adds.Tools.EntMove(selObsjid, selfPointPos, mvPointPos)
                                     '画像
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.RasterImage" Then
                                     selRImage = selEnt
                                     selRImagePos = selRImage.Position
                                     mvRImagePos = baseCurve.GetClosestPointTo(selRImagePos, False)
-                                    Call adds.EntMove(selObsjid, selRImagePos, mvRImagePos)
+                                    Call adds.Tools.EntMove(selObsjid, selRImagePos, mvRImagePos)
                                     'PDFアンダーレイ
                                 ElseIf selEnt.ToString = "Autodesk.AutoCAD.DatabaseServices.PdfReference" Then
                                     selPdfUline = selEnt
                                     selPdfUlinePos = selPdfUline.Position
                                     mvPdfUlinePos = baseCurve.GetClosestPointTo(selPdfUlinePos, False)
-                                    Call adds.EntMove(selObsjid, selPdfUlinePos, mvPdfUlinePos)
+                                    Call adds.Tools.EntMove(selObsjid, selPdfUlinePos, mvPdfUlinePos)
                                 End If
 
                         End Select
@@ -571,7 +571,7 @@ Module EntEdit
                                             New TypedValue(DxfCode.Start, "DIMENSION"), _
                                             New TypedValue(DxfCode.Operator, "or>")}
 
-                selObsjId = adds.SelectOnScreenSingle(selObjFilter, "文字列を含む図形を選択")
+                selObsjId = adds.Tools.SelectOnScreenSingle(selObjFilter, "文字列を含む図形を選択")
 
                 If selObsjId.IsNull Then
                     SolneviaMessage.AcadMessage("文字列を含むブロック、テキスト、マルチテキスト、引出線、寸法を選択してください")
@@ -608,7 +608,7 @@ Module EntEdit
                     Case "Autodesk.AutoCAD.DatabaseServices.BlockReference" 'BlockReference
 
                         '属性付ブロックの場合
-                        If adds.IsBlkWithAtt(selObsjId) Then
+                        If adds.Tools.IsBlkWithAtt(selObsjId) Then
 
                             targetBlock = selObsj
                             ' Only the first attribute is copied. Later attributes of the source
@@ -640,7 +640,7 @@ Module EntEdit
                 End If
 
                 '文字列を変更する図形を選択してください。
-                selObsjIds = adds.SelectOnScreen(selObjFilter, "文字列を変更する図形を選択")
+                selObsjIds = adds.Tools.SelectOnScreen(selObjFilter, "文字列を変更する図形を選択")
 
                 If IsNothing(selObsjIds) Then
 
@@ -677,8 +677,8 @@ Module EntEdit
                             Case "Autodesk.AutoCAD.DatabaseServices.BlockReference" '属性付ブロックの場合
 
                                 ' Blocks without attributes are opened but left unchanged.
-                                If adds.IsBlkWithAtt(selObj_for_act_Id) Then
-                                    Call adds.ChangeAttVal(selObj_for_act_Id, str)
+                                If adds.Tools.IsBlkWithAtt(selObj_for_act_Id) Then
+                                    Call adds.Tools.ChangeAttVal(selObj_for_act_Id, str)
                                 End If
 
 

@@ -234,7 +234,7 @@ Public Class FrmRectan
         If CheckBoxLyr.Checked = True Then
             ' The combo is filled with the current layer and locked, so the drawing layer is taken
             ' from its text either way.
-            ComboBoxLyr.Text = AcadSysVar.Clayer
+            ComboBoxLyr.Text = SysVar.SysVarString("CLAYER")
             ComboBoxLyr.Enabled = False
         Else
             ComboBoxLyr.Enabled = True

@@ -1375,11 +1375,11 @@ Public Class FrmSetDwg_Layout
         strConfigName = Me.TextBoxPSsave.Text
 
         ' プリンタ名
-        adds.Tools.set_PltConfg_ConfigName(strConfigName, Me.ComboPlot.Text)
+        adds.Tools.PltConfg_ConfigName(strConfigName) = Me.ComboPlot.Text
 
         '図面サイズを取得する
         intItem = Me.ComboSize.SelectedIndex
-        adds.Tools.set_PltConfg_CanonicalMediaName(strConfigName, strMediaNameS(intItem).ToString)
+        adds.Tools.PltConfg_CanonicalMediaName(strConfigName) = strMediaNameS(intItem).ToString
 
         'Set offset.
         Offset(0) = Val(Me.TextBoxPoX.Text)
@@ -1400,73 +1400,73 @@ Public Class FrmSetDwg_Layout
             End If
         End If
         If blnOrientH = False Then
-            adds.Tools.set_PltConfg_PlotRotation(strConfigName, PlotRotation.Degrees000)
+            adds.Tools.PltConfg_PlotRotation(strConfigName) = PlotRotation.Degrees000
         Else
-            adds.Tools.set_PltConfg_PlotRotation(strConfigName, PlotRotation.Degrees090)
+            adds.Tools.PltConfg_PlotRotation(strConfigName) = PlotRotation.Degrees090
         End If
 
         '印刷範囲
 
         If Me.ComboBoxPType.Text = "レイアウト" Then
-            adds.Tools.set_PltConfg_PlotType(strConfigName, PlotType.Layout)
+            adds.Tools.PltConfg_PlotType(strConfigName) = PlotType.Layout
         Else
             Select Case Me.ComboBoxPType.Text
                 Case "表示画面"
-                    adds.Tools.set_PltConfg_PlotType(strConfigName, PlotType.Display)
+                    adds.Tools.PltConfg_PlotType(strConfigName) = PlotType.Display
                 Case "オブジェクト範囲"
-                    adds.Tools.set_PltConfg_PlotType(strConfigName, PlotType.Extents)
+                    adds.Tools.PltConfg_PlotType(strConfigName) = PlotType.Extents
             End Select
             If Me.CheckBoxPc.Checked Then
-                adds.Tools.set_PltConfg_CenterPlot(strConfigName, True)
+                adds.Tools.PltConfg_CenterPlot(strConfigName) = True
             Else
-                adds.Tools.set_PltConfg_CenterPlot(strConfigName, False)
+                adds.Tools.PltConfg_CenterPlot(strConfigName) = False
             End If
         End If
 
         '印刷スタイルを使用
-        adds.Tools.set_PltConfg_PlotWithPlotStyles(strConfigName, Me.CheckBoxPStyle.Checked)
+        adds.Tools.PltConfg_PlotWithPlotStyles(strConfigName) = Me.CheckBoxPStyle.Checked
         '印刷スタイルの設定
-        adds.Tools.set_PltConfg_ShowPlotStyles(strConfigName, Me.CheckBoxShow.Checked)
+        adds.Tools.PltConfg_ShowPlotStyles(strConfigName) = Me.CheckBoxShow.Checked
 
         'スタイルシート
-        adds.Tools.set_PltConfg_StyleSheet(strConfigName, Me.ComboPStyle.Text)
+        adds.Tools.PltConfg_StyleSheet(strConfigName) = Me.ComboPStyle.Text
 
         ' ページ設定が有る場合
         If Not Me.ComboBoxPS.Text = "なし" Then
             intItem = Me.ComboBoxPS.SelectedIndex() - 1
             '用紙単位
-            adds.Tools.set_PltConfg_PaperUnits(strConfigName, PageSetup(intItem)(11))
+            adds.Tools.PltConfg_PaperUnits(strConfigName) = PageSetup(intItem)(11)
             ' ペーパー空間を陰線処理
-            adds.Tools.set_PltConfg_PlotHidden(strConfigName, PageSetup(intItem)(12))
+            adds.Tools.PltConfg_PlotHidden(strConfigName) = PageSetup(intItem)(12)
             ' ビューポート境界を印刷
-            adds.Tools.set_PltConfg_PlotViewportBorders(strConfigName, PageSetup(intItem)(13))
+            adds.Tools.PltConfg_PlotViewportBorders(strConfigName) = PageSetup(intItem)(13)
             ' ペーパー空間を最後に印刷
-            adds.Tools.set_PltConfg_PlotViewportsFirst(strConfigName, PageSetup(intItem)(14))
+            adds.Tools.PltConfg_PlotViewportsFirst(strConfigName) = PageSetup(intItem)(14)
             ' 線の太みを印刷に反映
-            adds.Tools.set_PltConfg_PlotWithLineweights(strConfigName, PageSetup(intItem)(15))
+            adds.Tools.PltConfg_PlotWithLineweights(strConfigName) = PageSetup(intItem)(15)
             '線の太さの尺度を反映
-            adds.Tools.set_PltConfg_ScaleLineweights(strConfigName, PageSetup(intItem)(16))
+            adds.Tools.PltConfg_ScaleLineweights(strConfigName) = PageSetup(intItem)(16)
             ' 図面の尺度に合わせる
-            adds.Tools.set_PltConfg_StandardScale(strConfigName, PageSetup(intItem)(17))
+            adds.Tools.PltConfg_StandardScale(strConfigName) = PageSetup(intItem)(17)
             dblX = PageSetup(intItem)(18)
             dblY = PageSetup(intItem)(19)
             ' ユーザー定義の尺度
             adds.Tools.PltConfg_SetCustomScale(strConfigName, dblX, dblY)
         Else
             '用紙単位
-            adds.Tools.set_PltConfg_PaperUnits(strConfigName, PlotPaperUnit.Millimeters)
+            adds.Tools.PltConfg_PaperUnits(strConfigName) = PlotPaperUnit.Millimeters
             ' ペーパー空間を陰線処理
-            adds.Tools.set_PltConfg_PlotHidden(strConfigName, False)
+            adds.Tools.PltConfg_PlotHidden(strConfigName) = False
             ' ビューポート境界を印刷
-            adds.Tools.set_PltConfg_PlotViewportBorders(strConfigName, False)
+            adds.Tools.PltConfg_PlotViewportBorders(strConfigName) = False
             ' ペーパー空間を最後に印刷
-            adds.Tools.set_PltConfg_PlotViewportsFirst(strConfigName, True)
+            adds.Tools.PltConfg_PlotViewportsFirst(strConfigName) = True
             ' 線の太みを印刷に反映
-            adds.Tools.set_PltConfg_PlotWithLineweights(strConfigName, True)
+            adds.Tools.PltConfg_PlotWithLineweights(strConfigName) = True
             '線の太さの尺度を反映
-            adds.Tools.set_PltConfg_ScaleLineweights(strConfigName, False)
+            adds.Tools.PltConfg_ScaleLineweights(strConfigName) = False
             ' 図面の尺度に合わせる
-            adds.Tools.set_PltConfg_StandardScale(strConfigName, 1.0)
+            adds.Tools.PltConfg_StandardScale(strConfigName) = 1.0
             dblX = 1.0
             dblY = 1.0
             ' ユーザー定義の尺度

@@ -78,19 +78,19 @@ Public Class FrmSetDwg_Model
                 Next strName
             Else
                 ' If the names cannot be read, only the current multileader style is offered.
-                ComboBoxMLdr.Items.Add(SysVar.get_SysVarString("CMLEADERSTYLE"))
+                ComboBoxMLdr.Items.Add(SysVar.SysVarString("CMLEADERSTYLE"))
             End If
-            ComboBoxMLdr.Text = SysVar.get_SysVarString("CMLEADERSTYLE")
+            ComboBoxMLdr.Text = SysVar.SysVarString("CMLEADERSTYLE")
 
             ' 現在の図面情報の取得
-            bMchPt = SysVar.get_SysVarPoint2d("LimMin")
-            sMchPt = SysVar.get_SysVarPoint2d("LimMax")
-            dblLTScale = SysVar.get_SysVarDouble("LtScale")
-            dblCurTextsize = SysVar.get_SysVarDouble("Textsize")
-            lngDimmax = SysVar.get_SysVarInteger("Dimassoc")
+            bMchPt = SysVar.SysVarPoint2d("LimMin")
+            sMchPt = SysVar.SysVarPoint2d("LimMax")
+            dblLTScale = SysVar.SysVarDouble("LtScale")
+            dblCurTextsize = SysVar.SysVarDouble("Textsize")
+            lngDimmax = SysVar.SysVarInteger("Dimassoc")
 
             Dim AnnoFlg As Boolean = False
-            If SysVar.get_SysVarInteger("Dimanno") = 1 Then
+            If SysVar.SysVarInteger("Dimanno") = 1 Then
                 ' With annotative dimensions the scale comes from the current annotation scale.
                 ' Example: a value of 0.02 gives dblScale = 50.
                 dblScale = 1 / adds.Annotation.CannoScaleValue
@@ -98,7 +98,7 @@ Public Class FrmSetDwg_Model
                 LabelScale.Text = "注釈尺度"
                 AnnoFlg = True
             Else
-                dblScale = SysVar.get_SysVarDouble("DimScale")
+                dblScale = SysVar.SysVarDouble("DimScale")
                 CheckBoxAnno.Checked = False
             End If
             dblScaleBk = dblScale
@@ -240,7 +240,7 @@ Public Class FrmSetDwg_Model
                 ' UserR5 keeps the per-unit linetype scale and UserR4 keeps the paper text height.
                 ' Annotative TEXTSIZE is already a paper height. Otherwise it is divided by the
                 ' scale, for example 125 / 50 = 2.5.
-                SysVar.set_SysVarDouble("UserR5", dblLTScale / dblScale)
+                SysVar.SysVarDouble("UserR5") = dblLTScale / dblScale
                 TextBoxLTScale.Text = dblLTScale.ToString
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ErrMessage(ex, "LTSCALE を得ることができません")
@@ -248,13 +248,13 @@ Public Class FrmSetDwg_Model
                 ErrMessage("LTSCALE を得ることができません")
             End Try
             Try
-                If SysVar.get_SysVarInteger("Dimanno") = 1 Then
-                    SysVar.set_SysVarDouble("UserR4", dblCurTextsize)
+                If SysVar.SysVarInteger("Dimanno") = 1 Then
+                    SysVar.SysVarDouble("UserR4") = dblCurTextsize
                 Else
-                    SysVar.set_SysVarDouble("UserR4", dblCurTextsize / dblScale)
+                    SysVar.SysVarDouble("UserR4") = dblCurTextsize / dblScale
                 End If
 
-                TextBoxTextsize.Text = SysVar.get_SysVarDouble("UserR4").ToString
+                TextBoxTextsize.Text = SysVar.SysVarDouble("UserR4").ToString
                 TextBoxTextsizeVar.Text = dblCurTextsize.ToString
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ErrMessage(ex, "TEXTSIZE を得ることができません")
@@ -641,12 +641,12 @@ Public Class FrmSetDwg_Model
         Try
 
             ' スタイルの設定
-            SysVar.set_SysVarString("Dimstyle", ComboDim.Text)
-            SysVar.set_SysVarString("TextStyle", ComboTxt.Text)
+            SysVar.SysVarString("Dimstyle") = ComboDim.Text
+            SysVar.SysVarString("TextStyle") = ComboTxt.Text
             setTableStyle(ComboTbl.Text)
 
             ' 引出線スタイルの設定
-            SysVar.set_SysVarString("CMLEADERSTYLE", Me.ComboBoxMLdr.Text)
+            SysVar.SysVarString("CMLEADERSTYLE") = Me.ComboBoxMLdr.Text
 
             ' 寸法自動更新スタイル
             If CheckBoxDimAS.Checked Then
@@ -656,17 +656,17 @@ Public Class FrmSetDwg_Model
             End If
 
             ' 文字高さの設定
-            SysVar.set_SysVarDouble("Textsize", CDbl(TextBoxTextsizeVar.Text))
+            SysVar.SysVarDouble("Textsize") = CDbl(TextBoxTextsizeVar.Text)
 
             ' 寸法自動更新の設定
-            SysVar.set_SysVarInteger("Dimassoc", lngDimaso)
+            SysVar.SysVarInteger("Dimassoc") = lngDimaso
 
             ' 線種尺度設定
-            SysVar.set_SysVarDouble("HpScale", CDbl(TextBoxLTScale.Text))
+            SysVar.SysVarDouble("HpScale") = CDbl(TextBoxLTScale.Text)
 
             ' リミットの設定
-            SysVar.set_SysVarPoint2d("LimMin", bMchPt)
-            SysVar.set_SysVarPoint2d("LimMax", sMchPt)
+            SysVar.SysVarPoint2d("LimMin") = bMchPt
+            SysVar.SysVarPoint2d("LimMax") = sMchPt
 
             ' 全体の尺度値の設定
             Dim CnvScaleName As String = ComboScale.Text
@@ -676,9 +676,9 @@ Public Class FrmSetDwg_Model
             ' TextBoxLTScale. PSLTSCALE and MSLTSCALE are set to 1 so linetypes follow the
             ' annotation scale. Without annotative styles, DIMSCALE carries the scale instead.
             If getDimStyleAnno(ComboDim.Text) Then
-                SysVar.set_SysVarDouble("LtScale", dblLTScl)
-                SysVar.set_SysVarInteger("PSLtScale", 1)
-                SysVar.set_SysVarInteger("MSLtScale", 1)
+                SysVar.SysVarDouble("LtScale") = dblLTScl
+                SysVar.SysVarInteger("PSLtScale") = 1
+                SysVar.SysVarInteger("MSLtScale") = 1
                 If ComboScale.Text <> "カスタム" Then
                     ' A named scale below 1 becomes N1:1, for example 0.5 gives 2:1. Otherwise it
                     ' becomes 1:D1, for example 50 gives 1:50. A custom scale is named from the
@@ -693,10 +693,10 @@ Public Class FrmSetDwg_Model
                     D1 = dblScale
                 End If
             Else
-                SysVar.set_SysVarDouble("DimScale", dblScale)
-                SysVar.set_SysVarDouble("LtScale", CDbl(TextBoxLTScale.Text))
-                SysVar.set_SysVarInteger("PSLtScale", 0)
-                SysVar.set_SysVarInteger("MSLtScale", 0)
+                SysVar.SysVarDouble("DimScale") = dblScale
+                SysVar.SysVarDouble("LtScale") = CDbl(TextBoxLTScale.Text)
+                SysVar.SysVarInteger("PSLtScale") = 0
+                SysVar.SysVarInteger("MSLtScale") = 0
                 SetMLeaderStyleScale(Me.ComboBoxMLdr.Text, dblScale)
                 CnvScaleName = "1:1"
             End If
@@ -704,9 +704,9 @@ Public Class FrmSetDwg_Model
 
             ' These user variables are what Load reads back as the paper text height and per-unit
             ' linetype scale. Example: LTSCALE 25 at scale 50 stores 0.5 in UserR5.
-            SysVar.set_SysVarDouble("UserR1", dblScale)
-            SysVar.set_SysVarDouble("UserR4", CDbl(TextBoxTextsize.Text))
-            SysVar.set_SysVarDouble("UserR5", CDbl(TextBoxLTScale.Text) / dblScale)
+            SysVar.SysVarDouble("UserR1") = dblScale
+            SysVar.SysVarDouble("UserR4") = CDbl(TextBoxTextsize.Text)
+            SysVar.SysVarDouble("UserR5") = CDbl(TextBoxLTScale.Text) / dblScale
 
 
             ' 10.0012 モデルスペース用拡張データの設定
@@ -1081,12 +1081,12 @@ Public Class FrmSetDwg_Model
                     TextBoxTextsizeVar.Text = CDbl(TextBoxTextsize.Text)
                 End If
             Else
-                TextBoxTextsizeVar.Text = SysVar.get_SysVarDouble("UserR4").ToString
+                TextBoxTextsizeVar.Text = SysVar.SysVarDouble("UserR4").ToString
             End If
 
             ' With annotation on, the linetype box is left as it is. Otherwise it is the scale
             ' times dblLTScl, for example 50 x 0.5 = 25.
-            If SysVar.get_SysVarInteger("Dimanno") = 1 Or CheckBoxAnno.Checked Then
+            If SysVar.SysVarInteger("Dimanno") = 1 Or CheckBoxAnno.Checked Then
             Else
                 TextBoxLTScale.Text = CDbl(TextBoxScale.Text) * dblLTScl
             End If
@@ -1158,7 +1158,7 @@ Public Class FrmSetDwg_Model
                 ComboScale.Text = "カスタム"
             End If
 
-            If SysVar.get_SysVarInteger("Dimanno") = 1 Or CheckBoxAnno.Checked Then
+            If SysVar.SysVarInteger("Dimanno") = 1 Or CheckBoxAnno.Checked Then
             Else
                 TextBoxLTScale.Text = Format(changeScal * dblLTScl, "")
             End If
@@ -1281,7 +1281,7 @@ Public Class FrmSetDwg_Model
             Next
         End If
 
-        StyleName = SysVar.get_SysVarString("Dimstyle")
+        StyleName = SysVar.SysVarString("Dimstyle")
         If Len(StyleName) > 0 Then
             ComboDim.Text = StyleName
         End If
@@ -1303,7 +1303,7 @@ Public Class FrmSetDwg_Model
             Next
         End If
 
-        TextStyleName = SysVar.get_SysVarString("TextStyle")
+        TextStyleName = SysVar.SysVarString("TextStyle")
         If Len(TextStyleName) > 0 Then
             ComboTxt.Text = TextStyleName
         End If
@@ -1633,7 +1633,7 @@ Public Class FrmSetDwg_Model
 
         ' MEASUREMENT 0 means imperial units, which load from acad.lin. Any other value loads from
         ' acadiso.lin.
-        Dim DwgFileName As Integer = SysVar.get_SysVarInteger("Measurement")
+        Dim DwgFileName As Integer = SysVar.SysVarInteger("Measurement")
         If DwgFileName = 0 Then
             strLinF1 = "acad.lin"
         Else

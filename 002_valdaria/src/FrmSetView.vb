@@ -64,7 +64,7 @@ Public Class FrmSetView
             If IsPaperSpace() Then
                 Dim vport As ObjectId
                 ' No filter is passed, so the pick is not limited to viewports.
-                vport = SelectOnScreenSingle(, "ビューを設定するビューポートを選択")
+                vport = SelectOnScreenSingle(Nothing, "ビューを設定するビューポートを選択")
                 ' If activation fails, nothing is switched and no message is shown.
                 If SetActivePViewport(vport) Then
                     If Not SetView(vname) Then

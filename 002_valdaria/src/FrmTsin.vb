@@ -1,7 +1,7 @@
 Option Compare Text
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.EditorInput
-Imports Autodesk.AutoCAD.Geometry : Imports adds
+Imports Autodesk.AutoCAD.Geometry : Imports adds : Imports adds.Tools
 Imports IxveNia.SolneviaEditorInput
 Imports IxveNia.SolneviaLibrary.SolneviaLibrary
 Imports Oid = Autodesk.AutoCAD.DatabaseServices.ObjectId

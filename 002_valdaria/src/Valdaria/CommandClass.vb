@@ -450,7 +450,7 @@ Partial Public Class CommandClass
 
         Try
             If ProtectCheck() = False Then Exit Sub
-            Baloon.SOLNEVIA_Baloon()
+            Baloon.AECK_Baloon()
         Catch Exs As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Exs, "ADDS_BALOON コマンドでエラー")
         Catch Ex As System.Exception
@@ -471,7 +471,7 @@ Partial Public Class CommandClass
 
         Try
             If ProtectCheck() = False Then Exit Sub
-            SolneviaDimension.SOLNEVIA_Dim_Sum()
+            AeckDimension.AECK_Dim_Sum()
         Catch Exs As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Exs, "ADDS_DIM_SUM コマンドでエラー")
         Catch Ex As System.Exception
@@ -489,7 +489,7 @@ Partial Public Class CommandClass
         Public Sub ADDS_DIM_BREAK()
         Try
             If ProtectCheck() = False Then Exit Sub
-            SolneviaDimension.SOLNEVIA_Dim_Break()
+            AeckDimension.AECK_Dim_Break()
         Catch Exs As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Exs, "ADDS_DIM_BREAK コマンドでエラー")
         Catch Ex As System.Exception
@@ -507,7 +507,7 @@ Partial Public Class CommandClass
         Public Sub ADDS_DIM_COMPO()
         Try
             If ProtectCheck() = False Then Exit Sub
-            SolneviaDimension.SOLNEVIA_Dim_Compo()
+            AeckDimension.AECK_Dim_Compo()
         Catch Exs As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Exs, "ADDS_DIM_COMPO コマンドでエラー")
         Catch Ex As System.Exception
@@ -527,7 +527,7 @@ Partial Public Class CommandClass
         Public Sub ADDS_DIM_ADDPREFIX()
         Try
             If ProtectCheck() = False Then Exit Sub
-            SolneviaDimension.SOLNEVIA_Dim_AddText(True)
+            AeckDimension.AECK_Dim_AddText(True)
         Catch Exs As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Exs, "ADDS_DIM_ADDPREFIX コマンドでエラー")
         Catch Ex As System.Exception

@@ -33,7 +33,7 @@ Namespace Valdaria
                 If ProtectCheck() = False Then Exit Sub
                 ' True adds the comma. ADDS_DIM_REMOVECOMMA calls the same routine with False, and
                 ' that flag is the only difference between the two commands.
-                Call IxveNia.AeckDimension.AECK_Dim_Comma(True)
+                Call AeckDimension.AECK_Dim_Comma(True)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 ' The AutoCAD runtime exception derives from System.Exception, so it has to be
                 ' caught first or this block could never be reached.
@@ -56,7 +56,7 @@ Namespace Valdaria
         Public Sub ADDS_DIM_REMOVECOMMA()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Call IxveNia.AeckDimension.AECK_Dim_Comma(False)
+                Call AeckDimension.AECK_Dim_Comma(False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_DIM_REMOVECOMMA コマンドでエラー")
             Catch ex As System.Exception
@@ -71,7 +71,7 @@ Namespace Valdaria
             Try
                 If ProtectCheck() = False Then Exit Sub
                 ' No command in this file calls AECK_Dim_AddText with True.
-                Call IxveNia.AeckDimension.AECK_Dim_AddText(False)
+                Call AeckDimension.AECK_Dim_AddText(False)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ADDBOTTOM コマンドでエラー")
             Catch ex As System.Exception
@@ -87,7 +87,7 @@ Namespace Valdaria
             Try
 
                 If ProtectCheck() = False Then Exit Sub
-                Call IxveNia.AeckDimension.AECK_DimExt_Chg()
+                Call AeckDimension.AECK_DimExt_Chg()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_DIMEXT_CHG コマンドでエラー")
@@ -105,7 +105,7 @@ Namespace Valdaria
             Try
 
                 If ProtectCheck() = False Then Exit Sub
-                Call IxveNia.AeckDimension.AECK_Dim_Align()
+                Call AeckDimension.AECK_Dim_Align()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ALIGN コマンドでエラー")
@@ -121,7 +121,7 @@ Namespace Valdaria
             Try
 
                 If ProtectCheck() = False Then Exit Sub
-                Call IxveNia.AeckDimension.AECK_Dim_Arrange()
+                Call AeckDimension.AECK_Dim_Arrange()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_DIM_ARRANGE コマンドでエラー")
@@ -161,7 +161,7 @@ Namespace Valdaria
             Try
 
                 If ProtectCheck() = False Then Exit Sub
-                Call EntEdit.AECK_CopyDev()
+                Call EntEdit.SOLNEVIA_CopyDev()
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "ADDS_CPYDV コマンドでエラー")
