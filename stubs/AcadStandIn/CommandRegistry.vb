@@ -109,7 +109,12 @@ Namespace AcadStandIn
         Public Function Run(name As String) As Boolean
             DialogDriver.Start()
             Dim raw = If(name, "").Trim()
-            If raw = "" OrElse raw = ChrW(27) Then Return True
+            If raw = "" Then Return True
+            If CommandLine.IsEscape(raw) Then
+                CommandLine.EnsureNewLine()
+                CommandLine.Write("*Cancel*")
+                Return True
+            End If
             Dim n = StripPrefix(raw)
             Dim info As CommandInfo = Nothing
             If Registered.TryGetValue(n, info) Then

@@ -69,19 +69,34 @@ Namespace AcadStandIn
             If Not IsDriven Then Return
             Dim top = TopDialog()
             If top Is Nothing OrElse Busy.Contains(top) Then Return
+            If IsMessageBox(top) AndAlso Announced.Add(top) Then
+                CommandLine.EnsureNewLine()
+                CommandLine.WriteLine(MessageBoxText(top))
+            End If
+            Dim fromFeed As Boolean
+            Dim line = CommandLine.ReadLine(fromFeed)
+            If line Is Nothing Then
+                CloseWith(top, DialogResult.Cancel)
+                Return
+            End If
+            line = line.TrimEnd(ChrW(13))
+            ' The line is applied from the dialog's message loop, not from inside this tick: the timer does not
+            ' tick again while its handler runs, and a click may open a nested dialog that needs the ticks.
             Busy.Add(top)
+            Dim work As Action = Sub() ApplyGuarded(top, line)
             Try
-                If IsMessageBox(top) AndAlso Announced.Add(top) Then
-                    CommandLine.EnsureNewLine()
-                    CommandLine.WriteLine(MessageBoxText(top))
+                If top.IsHandleCreated AndAlso Not top.IsDisposed Then
+                    top.BeginInvoke(work)
+                Else
+                    work()
                 End If
-                Dim fromFeed As Boolean
-                Dim line = CommandLine.ReadLine(fromFeed)
-                If line Is Nothing Then
-                    CloseWith(top, DialogResult.Cancel)
-                    Return
-                End If
-                line = line.TrimEnd(ChrW(13))
+            Catch
+                work()
+            End Try
+        End Sub
+
+        Private Sub ApplyGuarded(top As Form, line As String)
+            Try
                 Apply(top, line)
             Catch ex As Exception
                 CommandLine.EnsureNewLine()

@@ -50,8 +50,18 @@ Namespace AcadStandIn
             Return HostIO.ReadLine()
         End Function
 
+        ''' <summary>Prints text as the command line does: a line break that opens the text while the output
+        ''' already stands at a line start makes no empty line.</summary>
         Public Sub Write(text As String)
             If String.IsNullOrEmpty(text) Then Return
+            If _atLineStart Then
+                If text.StartsWith(vbCrLf) Then
+                    text = text.Substring(2)
+                ElseIf text.StartsWith(vbLf) OrElse text.StartsWith(vbCr) Then
+                    text = text.Substring(1)
+                End If
+                If text = "" Then Return
+            End If
             HostIO.Write(text)
             _atLineStart = text.EndsWith(vbLf) OrElse text.EndsWith(vbCr)
         End Sub
@@ -81,6 +91,7 @@ Namespace AcadStandIn
             End If
             line = line.TrimEnd(ChrW(13))
             If HostIO.Scripted OrElse fromFeed Then
+                If line <> "" AndAlso Not prompt.EndsWith(" ") AndAlso Not prompt.EndsWith(vbLf) AndAlso Not prompt.EndsWith("：") AndAlso prompt <> "" Then HostIO.Write(" ")
                 HostIO.Write(line)
                 _atLineStart = False
             Else
