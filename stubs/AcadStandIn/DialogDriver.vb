@@ -191,8 +191,53 @@ Namespace AcadStandIn
             Dim byName = all.FirstOrDefault(Function(c) String.Equals(c.Name, name, StringComparison.OrdinalIgnoreCase))
             If byName IsNot Nothing Then Return byName
             Dim wanted = NormalizeText(name)
-            Return all.FirstOrDefault(Function(c) (TypeOf c Is ButtonBase OrElse TypeOf c Is TabPage) AndAlso
+            Dim byText = all.FirstOrDefault(Function(c) (TypeOf c Is ButtonBase OrElse TypeOf c Is TabPage) AndAlso
                                           String.Equals(NormalizeText(c.Text), wanted, StringComparison.OrdinalIgnoreCase))
+            If byText IsNot Nothing Then Return byText
+            ' unnamed controls (InputBox, ...): the first visible control of that type
+            Return all.FirstOrDefault(Function(c) c.Visible AndAlso String.IsNullOrEmpty(c.Name) AndAlso TypeNameIs(c.GetType(), name))
+        End Function
+
+        Private Function TypeNameIs(t As Type, name As String) As Boolean
+            While t IsNot Nothing AndAlso t IsNot GetType(Control)
+                If String.Equals(t.Name, name, StringComparison.OrdinalIgnoreCase) Then Return True
+                t = t.BaseType
+            End While
+            Return False
+        End Function
+
+        ''' <summary>Mono's file and folder dialogs are forms too: "@FileName=path" types the file name and
+        ''' presses Open/Save; "@SelectedPath=path" picks a folder.</summary>
+        Private Function SetCommonDialog(form As Form, name As String, value As String) As Boolean
+            If Not form.GetType().FullName.StartsWith("System.Windows.Forms.CommonDialog", StringComparison.Ordinal) Then Return False
+            Dim owner = FieldOf(form, "owner")
+            If owner Is Nothing Then Return False
+            If String.Equals(name, "FileName", StringComparison.OrdinalIgnoreCase) AndAlso TypeOf owner Is FileDialog Then
+                Dim box = TryCast(FieldOfObject(owner, "fileNameComboBox"), ComboBox)
+                Dim ok = TryCast(FieldOfObject(owner, "openSaveButton"), Button)
+                If box Is Nothing OrElse ok Is Nothing Then Return False
+                box.Text = IO.Path.GetFullPath(value.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar))
+                ok.PerformClick()
+                Return True
+            End If
+            If String.Equals(name, "SelectedPath", StringComparison.OrdinalIgnoreCase) AndAlso TypeOf owner Is FolderBrowserDialog Then
+                DirectCast(owner, FolderBrowserDialog).SelectedPath = IO.Path.GetFullPath(value.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar))
+                Dim tv = AllControls(form).OfType(Of TreeView)().FirstOrDefault()
+                Dim okButton = AllControls(form).OfType(Of Button)().FirstOrDefault(Function(b) NormalizeText(b.Text) = "OK")
+                If okButton IsNot Nothing Then okButton.PerformClick() Else form.DialogResult = DialogResult.OK
+                Return True
+            End If
+            Return False
+        End Function
+
+        Private Function FieldOfObject(o As Object, name As String) As Object
+            Dim t = o.GetType()
+            While t IsNot Nothing
+                Dim fi = t.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+                If fi IsNot Nothing Then Return fi.GetValue(o)
+                t = t.BaseType
+            End While
+            Return Nothing
         End Function
 
         Private Function FindToolItem(form As Form, name As String) As ToolStripItem
@@ -308,6 +353,7 @@ Namespace AcadStandIn
         End Function
 
         Private Sub SetValue(form As Form, name As String, value As String)
+            If SetCommonDialog(form, name, value) Then Return
             Dim c = FindControl(form, name)
             If c Is Nothing Then
                 Note("no control """ & name & """ on " & DialogName(form))
