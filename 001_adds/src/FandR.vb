@@ -21,6 +21,7 @@ Public Class FandR
         [DIMENSION] = 4
         [INSERT] = 8
         [ACAD_TABLE] = 16
+        AllEntities = 31
     End Enum
 
 

@@ -53,9 +53,9 @@ Public Class MLeaderJig : Inherits EntityJig
             End If
 
 
-            If LyrName <> String.Empty Then LayerId = GetLayer(LyrName, 7) : If IsNothing(LayerId) = False Then .LayerId = LayerId
+            If LyrName <> String.Empty Then LayerId = Tools.GetLayer(LyrName, 7) : If IsNothing(LayerId) = False Then .LayerId = LayerId
             If IsNothing(Color) = False Then .Color = Color
-            If LineTypeName <> String.Empty Then LineTypeId = GetLineType(LineTypeName) : If IsNothing(LineTypeId) = False Then .LinetypeId = LineTypeId
+            If LineTypeName <> String.Empty Then LineTypeId = Tools.GetLineType(LineTypeName) : If IsNothing(LineTypeId) = False Then .LinetypeId = LineTypeId
             .LinetypeScale = LinetypeScale
             If IsNothing(LineWeight) = False Then .LineWeight = LineWeight
 

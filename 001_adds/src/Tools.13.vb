@@ -688,4 +688,16 @@ Partial Public Class Tools
         End Try
     End Function
 
+    ''' <summary>
+    ''' The two intersections of the circle about Pnt1 (radius R1) and the circle about Pnt2 (radius R2),
+    ''' mirror images across the line Pnt1-Pnt2: Inter1 on its left, Inter2 on its right. The caller makes sure the circles meet.
+    ''' </summary>
+    Public Shared Sub GetTriangleC(ByVal Pnt1 As Point2d, ByVal Pnt2 As Point2d, ByVal R1 As Double, ByVal R2 As Double, ByRef Inter1 As Point2d, ByRef Inter2 As Point2d)
+        Dim D As Double = Pnt1.GetDistanceTo(Pnt2), Ang As Double = Pnt1.GetVectorTo(Pnt2).Angle
+        Dim A As Double = (R1 * R1 - R2 * R2 + D * D) / (2 * D)         'Pnt1から弦の中点まで
+        Dim MidPnt As Point2d = PolarPoint(Pnt1, Ang, A), H As Double = Sqrt(Max(R1 * R1 - A * A, 0))
+        Inter1 = PolarPoint(MidPnt, Ang + PI / 2, H)
+        Inter2 = PolarPoint(MidPnt, Ang - PI / 2, H)
+    End Sub
+
 End Class

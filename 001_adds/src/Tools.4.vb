@@ -600,5 +600,60 @@ Partial Public Class Tools
 
     End Function
 
+    ''' <summary>
+    ''' 画層状態の復元 (画層状態がないときは False)
+    ''' </summary>
+    ''' <param name="LayerStateName">画層状態名</param>
+    Shared Function RestoreLayerStateManager(ByVal LayerStateName As String) As Boolean
+        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        RestoreLayerStateManager = False
+        Using DocLock As DocumentLock = Application.DocumentManager.MdiActiveDocument.LockDocument()
+            Try
+                If db.LayerStateManager.HasLayerState(LayerStateName) Then
+                    db.LayerStateManager.RestoreLayerState(LayerStateName, ObjectId.Null, 0, LayerStateMasks.On Or LayerStateMasks.Frozen Or LayerStateMasks.Lock Or LayerStateMasks.Color Or LayerStateMasks.LineType)
+                    RestoreLayerStateManager = True
+                End If
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                SolneviaMessage.ErrMessage(ex, "画層状態の復元に失敗しました")
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' 画層状態ファイル(.las)の読み込み
+    ''' </summary>
+    ''' <param name="LasFile">画層状態ファイル</param>
+    Shared Function LoadLayerStateManager(ByVal LasFile As String) As Boolean
+        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        LoadLayerStateManager = False
+        Using DocLock As DocumentLock = Application.DocumentManager.MdiActiveDocument.LockDocument()
+            Try
+                db.LayerStateManager.ImportLayerState(LasFile)
+                LoadLayerStateManager = True
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                SolneviaMessage.ErrMessage(ex, "画層状態ファイルの読み込みに失敗しました")
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' 図面の画層状態名の一覧 (ないときは LayerStateNames はそのまま、False)
+    ''' </summary>
+    Shared Function getLayerStateManagerNames(ByRef LayerStateNames As ArrayList) As Boolean
+        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Dim tempArrayList As New ArrayList
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            Dim DicId As ObjectId = db.LayerStateManager.LayerStatesDictionaryId(False)
+            If Not DicId.IsNull Then
+                For Each Entry As DBDictionaryEntry In CType(tr.GetObject(DicId, OpenMode.ForRead), DBDictionary)
+                    tempArrayList.Add(Entry.Key)
+                Next
+            End If
+            tr.Commit()
+        End Using
+        If tempArrayList.Count > 0 Then LayerStateNames = tempArrayList
+        Return tempArrayList.Count > 0
+    End Function
+
 
 End Class

@@ -414,6 +414,35 @@ Partial Public Class Tools
             Return Success
         End Using
     End Function
+    '****************************************************************************************************************
+    'getDimStyleNames
+    'This procedure fills an arraylist with all Dimension Style Names in a document (child styles "name$n" included).
+    '   Outputs: True or False
+    '****************************************************************************************************************
+    Public Shared Function getDimStyleNames(ByRef DimStyleNames As System.Collections.ArrayList) As Boolean
+        Dim acCurDb As Database = adsApp.DocumentManager.MdiActiveDocument.Database
+        Using acTrans As Transaction = acCurDb.TransactionManager.StartTransaction()
+            Dim tempArrayList As New ArrayList
+            Try
+                Dim acDimStyleTable As DimStyleTable = acTrans.GetObject(acCurDb.DimStyleTableId, OpenMode.ForRead)
+                For Each acDS As ObjectId In acDimStyleTable
+                    tempArrayList.Add(CType(acTrans.GetObject(acDS, OpenMode.ForRead), DimStyleTableRecord).Name)
+                Next
+                If tempArrayList.Count > 0 Then DimStyleNames = tempArrayList
+                acTrans.Commit()
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                acTrans.Abort()
+                Return False
+            End Try
+            Return tempArrayList.Count > 0
+        End Using
+    End Function
+    ''' <summary>
+    ''' 現在の寸法スタイルのID (DIMSTYLE)
+    ''' </summary>
+    Public Shared Function GetDimStyleOid() As ObjectId
+        Return adsApp.DocumentManager.MdiActiveDocument.Database.Dimstyle
+    End Function
     Public Shared Function GetTextStyle(ByVal TxtStyle As String) As ObjectId
         Dim acCurDb As Database = adsApp.DocumentManager.MdiActiveDocument.Database
         Dim acTransactionManager As Autodesk.AutoCAD.DatabaseServices.TransactionManager = acCurDb.TransactionManager

@@ -113,6 +113,52 @@ Partial Public Class Tools
     End Function
 
     ''' <summary>
+    ''' 寸法スタイルの注釈設定取得
+    ''' </summary>
+    ''' <param name="DimStyleName">寸法スタイル</param>
+    Public Shared Function getDimStyleAnno(ByVal DimStyleName As String) As Boolean
+        Dim adb As Database = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database
+        getDimStyleAnno = False
+        Using tr As Transaction = adb.TransactionManager.StartTransaction()
+            Try
+                Dim acDimStyTbl As DimStyleTable = tr.GetObject(adb.DimStyleTableId, OpenMode.ForRead)
+                If acDimStyTbl.Has(DimStyleName) = True Then
+                    Dim acDimStyTblRec As DimStyleTableRecord = tr.GetObject(acDimStyTbl(DimStyleName), OpenMode.ForRead)
+                    getDimStyleAnno = (acDimStyTblRec.Annotative = AnnotativeStates.True)
+                End If
+                tr.Commit()
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                tr.Abort()
+                getDimStyleAnno = False
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' 寸法スタイルの注釈設定
+    ''' </summary>
+    ''' <param name="DimStyleName">寸法スタイル</param>
+    ''' <param name="Annotation">注釈設定</param>
+    Public Shared Function SetDimStyleAnno(ByVal DimStyleName As String, ByVal Annotation As Boolean) As Boolean
+        Dim adb As Database = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Database
+        SetDimStyleAnno = False
+        Using tr As Transaction = adb.TransactionManager.StartTransaction()
+            Try
+                Dim acDimStyTbl As DimStyleTable = tr.GetObject(adb.DimStyleTableId, OpenMode.ForRead)
+                If acDimStyTbl.Has(DimStyleName) = True Then
+                    Dim acDimStyTblRec As DimStyleTableRecord = tr.GetObject(acDimStyTbl(DimStyleName), OpenMode.ForWrite)
+                    acDimStyTblRec.Annotative = If(Annotation, AnnotativeStates.True, AnnotativeStates.False)
+                    SetDimStyleAnno = True
+                End If
+                tr.Commit()
+            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                tr.Abort()
+                SetDimStyleAnno = False
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>
     ''' 現在の文字オプションの設定に従って既存テキスト設定
     ''' </summary>
     ''' <param name="TextStyleName">文字スタイル</param>

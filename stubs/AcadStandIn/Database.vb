@@ -113,6 +113,13 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property MLStyleDictionaryId As ObjectId
         Public ReadOnly Property ScaleListDictionaryId As ObjectId
         Public ReadOnly Property ObjectContextManager As ObjectContextManager
+        Private _layerStates As LayerStateManager
+        Public ReadOnly Property LayerStateManager As LayerStateManager
+            Get
+                If _layerStates Is Nothing Then _layerStates = New LayerStateManager(Me)
+                Return _layerStates
+            End Get
+        End Property
         Public Property Filename As String = ""
         Public Property OriginalFileName As String = ""
         Public ReadOnly Property LayerFilters As LayerManager.LayerFilterTree

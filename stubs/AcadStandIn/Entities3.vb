@@ -406,6 +406,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub SetUcs(origin As Point3d, xAxis As Vector3d, yAxis As Vector3d)
             CheckWrite() : Ucs = New CoordinateSystem3d(origin, xAxis, yAxis)
         End Sub
+        Public Sub SetUcs(ucsId As ObjectId)
+            Dim u = DirectCast(ucsId.Obj, UcsTableRecord)
+            SetUcs(u.Origin, u.XAxis, u.YAxis) : UcsName = ucsId
+        End Sub
+        Public Property UcsName As ObjectId
         Public Sub SetUcsToWorld()
             SetUcs(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis)
         End Sub

@@ -235,6 +235,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property ViewportVisibilityDefault As Boolean
         Public Property LineWeight As LineWeight = LineWeight.ByLineWeightDefault
         Public Property Description As String = ""
+        Public Property PlotStyleName As String = "Normal"
         Public Property Transparency As Colors.Transparency
         Public Property Color As Colors.Color
             Get
