@@ -15,7 +15,8 @@ Imports System.Reflection
 Namespace AcadStandIn
 
     Public Module DialogDriver
-        Private _timer As Timer
+        ' WinForms timers tick in the message loops of the thread that made them: one timer per thread.
+        <ThreadStatic> Private _timer As Timer
         Private ReadOnly Busy As New HashSet(Of Form)
         Private ReadOnly Announced As New HashSet(Of Form)
         Private ReadOnly ShownModal As New HashSet(Of Form)
@@ -44,8 +45,8 @@ Namespace AcadStandIn
             End Try
         End Function
 
-        ''' <summary>Starts the timer that drives dialogs (on the thread that shows them). Message boxes the code
-        ''' shows by itself are driven once this has run.</summary>
+        ''' <summary>Starts the timer that drives dialogs on this thread (the one that shows them). Message boxes
+        ''' the code shows by itself are driven once this has run on its thread (CommandRegistry.Run does).</summary>
         Public Sub Start()
             If _timer IsNot Nothing Then Return
             _timer = New Timer() With {.Interval = 15}
