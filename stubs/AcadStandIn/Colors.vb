@@ -22,6 +22,11 @@ Namespace Autodesk.AutoCAD.Colors
             ColorMethod = method : _index = index : _rgb = rgb
         End Sub
 
+        ''' <summary>A new colour: ByLayer.</summary>
+        Public Sub New()
+            Me.New(ColorMethod.ByLayer, 256, EntityColor.LookUpRgb(255))
+        End Sub
+
         Public Shared Function FromColorIndex(method As ColorMethod, index As Short) As Color
             Select Case method
                 Case ColorMethod.ByLayer : index = 256

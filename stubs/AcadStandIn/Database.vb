@@ -65,6 +65,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return "acad"
             End Get
         End Property
+        ''' <summary>The user's roaming folder of this AutoCAD (...\Autodesk\AutoCAD 2010\R18.0\jpn\), ending in a separator.</summary>
+        Public ReadOnly Property RoamableRootFolder As String
+            Get
+                Return IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Autodesk", "AutoCAD 2010", "R18.0", "jpn") & IO.Path.DirectorySeparatorChar
+            End Get
+        End Property
     End Class
 
     Public Enum FindFileHint
@@ -122,7 +128,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property Filename As String = ""
         Public Property OriginalFileName As String = ""
-        Public ReadOnly Property LayerFilters As LayerManager.LayerFilterTree
+        Public Property LayerFilters As LayerManager.LayerFilterTree
 
         Public Sub New()
             Me.New(True, False)

@@ -172,6 +172,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Preset As Boolean
         Public Property LockPositionInBlock As Boolean
         Public Property IsMTextAttributeDefinition As Boolean
+        Public Property FieldLength As Integer
         Public Sub New()
         End Sub
         Public Sub New(position As Point3d, text As String, tag As String, prompt As String, style As ObjectId)
@@ -188,6 +189,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property Tag As String = ""
         Public Property Invisible As Boolean
         Public Property IsMTextAttribute As Boolean
+        Public Property FieldLength As Integer
         Public Property LockPositionInBlock As Boolean
         Public Sub New()
         End Sub
@@ -200,7 +202,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Tag = definition.Tag : _text = definition.TextString : _h = definition.Height : _rot = definition.Rotation
             _style = definition._style : _pos = definition.Position : _align = definition._align
             HorizontalMode = definition.HorizontalMode : VerticalMode = definition.VerticalMode
-            WidthFactor = definition.WidthFactor : Invisible = definition.Invisible
+            WidthFactor = definition.WidthFactor : Invisible = definition.Invisible : FieldLength = definition.FieldLength
             _layer = definition._layer : _color = definition._color
             TransformBy(blockTransform)
         End Sub
@@ -869,6 +871,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
             Set(value As Double)
                 SetDv("DIMFXLEN", value)
+            End Set
+        End Property
+        Public Property DimfxlenOn As Boolean
+            Get
+                Return CInt(Dv("DIMFXLON")) <> 0
+            End Get
+            Set(value As Boolean)
+                SetDv("DIMFXLON", CShort(If(value, 1, 0)))
             End Set
         End Property
         Public Property Dimtvp As Double

@@ -640,6 +640,22 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class RasterImage
         Inherits Entity
         Public Property ImageDefId As ObjectId
+        Friend _pos As Point3d
+        ''' <summary>The image's insertion point (its lower-left corner).</summary>
+        Public Property Position As Point3d
+            Get
+                Return _pos
+            End Get
+            Set(value As Point3d)
+                CheckWrite() : _pos = value
+            End Set
+        End Property
+        Friend Overrides Function DefPoints() As Point3d()
+            Return {_pos}
+        End Function
+        Public Overrides Sub TransformBy(m As Matrix3d)
+            CheckWrite() : _pos = _pos.TransformBy(m)
+        End Sub
     End Class
 
     Public Class Wipeout
@@ -648,6 +664,22 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class PdfReference
         Inherits Entity
+        Friend _pos As Point3d
+        ''' <summary>The underlay's insertion point.</summary>
+        Public Property Position As Point3d
+            Get
+                Return _pos
+            End Get
+            Set(value As Point3d)
+                CheckWrite() : _pos = value
+            End Set
+        End Property
+        Friend Overrides Function DefPoints() As Point3d()
+            Return {_pos}
+        End Function
+        Public Overrides Sub TransformBy(m As Matrix3d)
+            CheckWrite() : _pos = _pos.TransformBy(m)
+        End Sub
     End Class
 
     Public Class Sun

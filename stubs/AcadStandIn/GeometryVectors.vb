@@ -70,6 +70,17 @@ Namespace Autodesk.AutoCAD.Geometry
             End Get
         End Property
 
+        ''' <summary>The coordinate of that index: 0 is X, 1 is Y.</summary>
+        Public ReadOnly Property Coordinate(ByVal index As Integer) As Double
+            Get
+                Select Case index
+                    Case 0 : Return _x
+                    Case 1 : Return _y
+                    Case Else : Throw New ArgumentOutOfRangeException(NameOf(index))
+                End Select
+            End Get
+        End Property
+
         Public Shared ReadOnly Property Origin As Point2d
             Get
                 Return New Point2d(0, 0)

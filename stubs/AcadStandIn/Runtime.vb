@@ -142,6 +142,13 @@ Namespace Autodesk.AutoCAD.Runtime
         End Sub
         Protected Overridable Sub DisposeCore()
         End Sub
+        ''' <summary>Two wrappers are equal when they wrap the same object (both Nothing too).</summary>
+        Public Shared Operator =(a As DisposableWrapper, b As DisposableWrapper) As Boolean
+            Return ReferenceEquals(a, b)
+        End Operator
+        Public Shared Operator <>(a As DisposableWrapper, b As DisposableWrapper) As Boolean
+            Return Not ReferenceEquals(a, b)
+        End Operator
     End Class
 
     Public MustInherit Class RXObject
