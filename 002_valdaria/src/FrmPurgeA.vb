@@ -4,7 +4,6 @@ Option Strict
 
 Imports System
 Imports System.Collections
-Imports Microsoft.VisualBasic
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.DatabaseServices
@@ -13,7 +12,7 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.LayerManager
 Imports IxveNia.SolneviaEditorInput
-Imports IxveNia.SolneviaDataBaseServices
+Imports IxveNia.SolneviaEditorInput.SolneviaMessage
 
 Public Class FrmPurgeA
 

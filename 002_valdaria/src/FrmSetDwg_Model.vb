@@ -1580,7 +1580,7 @@ Public Class FrmSetDwg_Model
         lngColrCunt = 0
         IntP = 0
 
-        FileOpen(IntFile, LyrSName, OpenMode.Input)
+        FileOpen(IntFile, LyrSName, Microsoft.VisualBasic.OpenMode.Input)
         While Not EOF(IntFile)
             Input(IntFile, StrKey)
             ' Keys are read as DXF group codes. After 6 come a linetype name and a flag, and after

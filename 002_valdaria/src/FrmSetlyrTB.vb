@@ -49,7 +49,7 @@ Public Class FrmSetlyrTB
         Next
         If blnMenuD = False Then
             MsgBox("ADDS メニュー(アドメニュー21)がロードされていません。" & vbCrLf & _
-                    "プログラムを終了します。", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, My.Settings.AppName)
+                    "プログラムを終了します。", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, My.Settings.AppName)
             Me.Close()
         End If
 
@@ -403,7 +403,7 @@ Public Class FrmSetlyrTB
 
             '***** コンボボックスの値チェック。
             If Me.ComboBoxUser.SelectedIndex < 0 Then
-                MsgBox("ユーザ定義フィルタがありません。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Settings.AppName)
+                MsgBox("ユーザ定義フィルタがありません。", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Settings.AppName)
                 Me.OptionButtonALL.Checked = True
             ElseIf Me.ComboBoxUser.SelectedIndex = 0 Then
                 Call FilterName_Change(Me.ComboBoxUser.Text)
@@ -433,7 +433,7 @@ Public Class FrmSetlyrTB
             Me.ComboBoxGF.Enabled = True : Me.ComboBoxUser.Enabled = False
             '***** コンボボックス値チェック。
             If Me.ComboBoxGF.SelectedIndex < 0 Then
-                MsgBox("グループフィルタがありません。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Settings.AppName)
+                MsgBox("グループフィルタがありません。", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Settings.AppName)
                 Me.OptionButtonALL.Checked = True
             ElseIf Me.ComboBoxGF.SelectedIndex = 0 Then
                 Call FilterName_Change(Me.ComboBoxGF.Text)
@@ -490,7 +490,7 @@ Public Class FrmSetlyrTB
         End If
 
         If Len(BMSG) > 0 Then
-            MsgBox(BMSG, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Settings.AppName)
+            MsgBox(BMSG, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Settings.AppName)
             ' Checking ALL raises its handler, which checks every layer. This handler does not
             ' test blnReverse, so it also works during Load.
             OptionButtonALL.Checked = True
@@ -693,7 +693,7 @@ Public Class FrmSetlyrTB
         If CheckBoxSave.Checked = True Then
             ' With an empty name nothing is saved, even though the toolbar has already been built.
             If TextBoxFName.Text = "" Then
-                MsgBox("定義名を入力してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Settings.AppName)
+                MsgBox("定義名を入力してください。", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Settings.AppName)
                 Exit Sub
             Else
                 '***** フィルタ定義名称。
@@ -718,7 +718,7 @@ Public Class FrmSetlyrTB
         Dim fileNm As String = System.IO.Path.Combine(sAppData, StrUFname)
         ' This routine never creates the file; when it is missing, nothing is saved.
         If File.Exists(fileNm) = False Then
-            MsgBox("ユーザ定義ファイルがありません。。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, My.Settings.AppName)
+            MsgBox("ユーザ定義ファイルがありません。。", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, My.Settings.AppName)
             Exit Sub
         End If
         ChildC = 0
@@ -754,7 +754,7 @@ Public Class FrmSetlyrTB
                     '*** 存在する場合（上書き保存）
                     If FnameChk = True Then
                         ReplaceItem = MsgBox("ユーザ定義 " & strBuf & " はすでに定義されています。" & vbCrLf & _
-                          "書き換えますか？", MsgBoxStyle.Information + MsgBoxStyle.YesNo, My.Settings.AppName)
+                          "書き換えますか？", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, My.Settings.AppName)
                         ' Declining the overwrite skips the append, but the last-used name at 979
                         ' is still written and the file saved.
                         If ReplaceItem = MsgBoxResult.No Then
@@ -881,6 +881,36 @@ Public Class FrmSetlyrTB
             ErrMessage(ex, "ユーザ定義読み込み でエラー")
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Lists the drawing's layer groups in ComboBoxGF and adds a "GroupF" row (group, layer) to ListView2 for each
+    ''' layer of each group, as GetUserFSet does for the user filters. True when a group exists.
+    ''' </summary>
+    Private Function GetGroupFSet() As Boolean
+        GetGroupFSet = False
+        Me.ComboBoxGF.Items.Clear()
+
+        Dim GroupNames As List(Of String) = Nothing
+        Dim GroupLayers As List(Of Autodesk.AutoCAD.LayerManager.LayerCollection) = Nothing
+        If adds.Tools.getLayerGroups(GroupNames, GroupLayers) = False Then Exit Function
+
+        Dim db As Database = HostApplicationServices.WorkingDatabase
+        Using tr As Transaction = db.TransactionManager.StartTransaction()
+            For i As Integer = 0 To GroupNames.Count - 1
+                Me.ComboBoxGF.Items.Add(GroupNames(i))
+                For Each LayerId As ObjectId In GroupLayers(i)
+                    Dim Ltr As LayerTableRecord = CType(tr.GetObject(LayerId, OpenMode.ForRead), LayerTableRecord)
+                    Dim LV As ListViewItem = Me.ListView2.Items.Add("GroupF")
+                    LV.SubItems.Add(GroupNames(i))
+                    LV.SubItems.Add(Ltr.Name)
+                Next
+            Next
+            tr.Commit()
+        End Using
+
+        Me.ComboBoxGF.SelectedIndex = 0
+        GetGroupFSet = True
     End Function
 
     ''' <summary>

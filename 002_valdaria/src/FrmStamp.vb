@@ -102,7 +102,7 @@ Public Class FrmStamp
                     Case Else
                 End Select
             End If
-        Catch ex As Exception
+        Catch ex As System.Exception
         End Try
     End Sub
 
@@ -180,7 +180,7 @@ Public Class FrmStamp
                         sw.WriteLine(strCombo)
                     Else
                     End If
-                Catch ex As Exception
+                Catch ex As System.Exception
                 Finally
                     If sw IsNot Nothing Then
                         sw.Close()
@@ -215,7 +215,7 @@ Public Class FrmStamp
                     For Each tItem As String In ComboBoxText.Items
                         sw.WriteLine(tItem)
                     Next
-                Catch ex As Exception
+                Catch ex As System.Exception
                 Finally
                     sw.Close()
                 End Try
@@ -406,7 +406,7 @@ Public Class FrmStamp
             Else
                 SolneviaMessage.ErrMessage("データファイルの読込みに失敗しました")
             End If
-        Catch ex As Exception
+        Catch ex As System.Exception
             SolneviaMessage.ErrMessage(ex, "データファイルの読込みに失敗しました")
         End Try
     End Sub

@@ -524,11 +524,11 @@ Public Sub ADDS_UnIsolateObjects()
             Dim ret As Integer
             ' The line always runs from the origin to (100, 0, 0), 100 drawing units along X. The
             ' status comes back through ret, and 0 means the line was added.
-            AeckLibrary.SolneviaAddLine(P0, P1, "", Nothing, "", 1, LineWeight.ByLayer, False, ret)
+            SolneviaLibrary.SolneviaAddLine(P0, P1, "", Nothing, "", 1, LineWeight.ByLayer, False, ret)
             If ret = 0 Then
-                AeckLibrary.SolneviaAcadMessage("AECK_LINE: add AeckLine.")
+                SolneviaLibrary.SolneviaAcadMessage("AECK_LINE: add AeckLine.")
             Else
-                AeckLibrary.SolneviaErrMessage("AECK_LINE: AeckLine error.")
+                SolneviaLibrary.SolneviaErrMessage("AECK_LINE: AeckLine error.")
             End If
         End Sub
 #End Region
