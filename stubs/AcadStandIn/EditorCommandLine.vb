@@ -47,8 +47,18 @@ Namespace AcadStandIn
                 Return s
             End If
             fromFeed = False
-            Return HostIO.ReadLine()
+            Dim line = HostIO.ReadLine()
+            If line Is Nothing Then
+                ' A command that keeps asking after the input has ended would never finish.
+                _readsAfterEnd += 1
+                If _readsAfterEnd > 100000 Then
+                    Console.Error.WriteLine("AcadStandIn: the input has ended but the command keeps asking; stopping.")
+                    Environment.Exit(3)
+                End If
+            End If
+            Return line
         End Function
+        Private _readsAfterEnd As Integer
 
         ''' <summary>Prints text as the command line does: a line break that opens the text while the output
         ''' already stands at a line start makes no empty line.</summary>
