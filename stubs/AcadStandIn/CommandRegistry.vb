@@ -478,7 +478,7 @@ Namespace AcadStandIn
 
         ''' <summary>-VIEW: Restore, Save and Delete of named views.</summary>
         Private Sub ViewCommand()
-            Dim opts As New PromptKeywordOptions("Enter an option [?/Delete/Orthographic/Restore/Save/sEttings/Window]", "? Delete Orthographic Restore Save sEttings Window")
+            Dim opts As New PromptKeywordOptions("Enter an option [?/Delete/Orthographic/Restore/Save/sEttings/Window]: ", "? Delete Orthographic Restore Save sEttings Window")
             Dim kw = Ed().GetKeywords(opts)
             If kw.Status <> PromptStatus.OK Then Return
             Dim op = kw.StringResult
