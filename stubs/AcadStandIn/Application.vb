@@ -144,6 +144,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                         db.Vars("CTAB") = "Model"
                     End If
             End Select
+            ' The current viewport: the paper space (1) on a layout, the model viewport (2) on Model.
+            Select Case name.ToUpperInvariant()
+                Case "TILEMODE" : AppVars("CVPORT") = CShort(If(CInt(v) = 0, 1, 2))
+                Case "CTAB" : AppVars("CVPORT") = CShort(If(CStr(v) = "Model", 2, 1))
+            End Select
             If db IsNot Nothing AndAlso db.Vars.ContainsKey(name) Then db.Vars(name) = v Else AppVars(name) = v
             RaiseEvent SystemVariableChanged(Nothing, New SystemVariableChangedEventArgs(name, True))
         End Sub
@@ -164,13 +169,19 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             formToShow.Show()
         End Sub
         Public Shared Sub ShowAlertDialog(message As String)
-            AcadStandIn.HostIO.WriteLine(message)
+            AcadStandIn.CommandLine.WriteLine(message)
         End Sub
         Public Shared Sub UpdateScreen()
         End Sub
         Public Shared Sub Update()
         End Sub
         Public Shared Sub Quit()
+        End Sub
+
+        ''' <summary>Sets VIEWCTR (UCS) and VIEWSIZE, which SETVAR cannot, after a zoom.</summary>
+        Friend Shared Sub SetCurrentView(center As Geometry.Point3d, height As Double)
+            AppVars("VIEWCTR") = center
+            AppVars("VIEWSIZE") = height
         End Sub
 
         ''' <summary>The COM application object (a plain class of the stand-in: there is no COM here).</summary>
@@ -252,7 +263,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public ReadOnly Property Editor As Editor
         Public Property Name As String
         Public ReadOnly Property UserData As New Hashtable()
-        Public ReadOnly Property CommandInProgress As String = ""
+        Public Property CommandInProgress As String = ""
         Public Event CommandWillStart As CommandEventHandler
         Public Event CommandEnded As CommandEventHandler
         Public Event BeginDocumentClose As EventHandler

@@ -180,7 +180,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim model As New Layout() With {.LayoutName = "Model", .TabOrder = 0}
             model._modelType = True
             AddLayout(model, ms)
-            AddLayout(New Layout() With {.LayoutName = "Layout1", .TabOrder = 1}, ps)
+            Dim layout1 As New Layout() With {.LayoutName = "Layout1", .TabOrder = 1}
+            AddLayout(layout1, ps)
+            ps.AppendRaw(Viewport.SheetViewport(layout1.PlotPaperSize))
 
             Dim mls As New MLeaderStyle() With {.Name = "Standard"}
             mls._textStyle = std.ObjectId

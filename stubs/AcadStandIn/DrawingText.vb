@@ -15,6 +15,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 For Each id In btr.EntityIds
                     If id.IsErased Then Continue For
                     Dim e = DirectCast(id.Obj, Entity)
+                    If TypeOf e Is Viewport AndAlso DirectCast(e, Viewport).Number = 1 Then Continue For
                     Dim line = e.Handle.ToString() & " " & e.GetType().Name & " " & Quote(e.Layer)
                     Dim d = e.Describe()
                     If d <> "" Then line &= " " & d

@@ -398,7 +398,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property StandardScale As StandardScaleType = StandardScaleType.CustomScale
         Public Property [On] As Boolean
         Public Property Locked As Boolean
-        Public Property Number As Integer = -1
+        Public Property Number As Integer
         Public Property NonRectClipOn As Boolean
         Public Property BackClipOn As Boolean
         Public Property UcsPerViewport As Boolean = True
@@ -448,6 +448,22 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
         Public Sub UpdateDisplay()
         End Sub
+        ''' <summary>Viewports are numbered in their layout: the layout's own paper-space viewport 1, floating ones 2, 3, ...</summary>
+        Friend Overrides Sub OnAdded()
+            MyBase.OnAdded()
+            Dim owner = TryCast(OwnerId.Obj, BlockTableRecord)
+            If owner Is Nothing OrElse Number > 0 Then Return
+            Dim used = owner.EntityIds.Where(Function(i) Not i.IsErased AndAlso TypeOf i.Obj Is Viewport).Select(Function(i) DirectCast(i.Obj, Viewport).Number).ToList()
+            If used.Count = 0 Then Number = 1 : Return
+            Dim n = 2
+            While used.Contains(n) : n += 1 : End While
+            Number = n
+        End Sub
+        ''' <summary>The layout's own paper-space viewport, covering the sheet.</summary>
+        Friend Shared Function SheetViewport(paperSize As Point2d) As Viewport
+            Return New Viewport() With {.CenterPoint = MkPt(paperSize.X / 2, paperSize.Y / 2), .Width = paperSize.X, .Height = paperSize.Y,
+                .ViewCenter = New Point2d(paperSize.X / 2, paperSize.Y / 2), .ViewHeight = paperSize.Y, .[On] = True}
+        End Function
         Friend _sun As ObjectId
         Public ReadOnly Property SunId As ObjectId
             Get

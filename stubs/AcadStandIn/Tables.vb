@@ -150,6 +150,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim lay As New Layout() With {.LayoutName = name, .TabOrder = Dict.Count}
             Db.AddLayout(lay, btr)
             Transaction.NoteNew(lay)
+            Dim sheet = Viewport.SheetViewport(lay.PlotPaperSize)
+            btr.AppendRaw(sheet)
+            Transaction.NoteNew(sheet)
             Return lay.ObjectId
         End Function
         Public Sub RenameLayout(oldName As String, newName As String)
