@@ -341,12 +341,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub SetLastVertex(leaderLineIndex As Integer, point As Point3d)
             CheckWrite() : _lines(leaderLineIndex)(_lines(leaderLineIndex).Count - 1) = point
         End Sub
-        ''' <summary>Direction of a leader's dogleg: along X towards the text.</summary>
+        Friend _doglegs As New Dictionary(Of Integer, Vector3d)
+        ''' <summary>Direction of a leader's dogleg: the one set for it, else along X.</summary>
         Public Function GetDogleg(leaderIndex As Integer) As Vector3d
-            Dim li = _leaders(leaderIndex)
-            If li.Count = 0 OrElse _lines(li(0)).Count = 0 OrElse _mtext Is Nothing Then Return Vector3d.XAxis
-            Return If(_mtext.Location.X >= _lines(li(0)).Last().X, Vector3d.XAxis, -Vector3d.XAxis)
+            Dim v As Vector3d
+            Return If(_doglegs.TryGetValue(leaderIndex, v), v, Vector3d.XAxis)
         End Function
+        Public Sub SetDogleg(leaderIndex As Integer, vector As Vector3d)
+            CheckWrite() : _doglegs(leaderIndex) = vector.GetNormal()
+        End Sub
         Public ReadOnly Property LeaderCount As Integer
             Get
                 Return _leaders.Count
