@@ -9,7 +9,7 @@
 '   70  flags: 1 frozen, 4 locked
 '    6  linetype name
 '    2  plot style name
-' Lines that are blank, and pairs of other codes, are skipped. Example:
+' A blank line where a code is due is skipped, and so are pairs of other codes. Example:
 '   1 / Plan / 91 / 103 / 8 / WALL / 62 / 1 / 70 / 0 / 6 / DASHED / 2 / Normal / 8 / HATCH / 62 / -8 / 70 / 1 / ...
 ' (one item a line). The restore flags: 1 turns off the layers the state does not hold; the viewport id is not used.
 Imports System.IO
@@ -161,12 +161,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' (with its linetype when the drawing has it). A state of the same name is an error.</summary>
         Public Sub ImportLayerState(fileName As String)
             If Not File.Exists(fileName) Then Throw New Runtime.Exception(ErrorStatus.FileNotFound, fileName)
-            Dim lines = File.ReadAllLines(fileName, Text.Encoding.Default).Select(Function(s) s.Trim()).Where(Function(s) s <> "").ToList()
+            Dim lines = File.ReadAllLines(fileName, Text.Encoding.Default).Select(Function(s) s.Trim()).ToList()
             Dim name = Path.GetFileNameWithoutExtension(fileName)
             Dim data As New List(Of TypedValue)
             Dim hasMask = False
-            For i = 0 To lines.Count - 2 Step 2
+            Dim i = 0
+            While i < lines.Count - 1
                 Dim code As Integer
+                If lines(i) = "" Then i += 1 : Continue While
                 If Not Integer.TryParse(lines(i), code) Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, fileName & ": line " & (i + 1))
                 Dim v = lines(i + 1)
                 Select Case code
@@ -175,7 +177,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     Case 8, 6, 2 : data.Add(New TypedValue(code, v))
                     Case 70, 62 : data.Add(New TypedValue(code, CShort(v)))
                 End Select
-            Next
+                i += 2
+            End While
             If Not hasMask Then data.Insert(0, New TypedValue(91, CInt(DefaultMask)))
             If HasLayerState(name) Then Throw New Runtime.Exception(ErrorStatus.DuplicateKey, name)
             Dim lt = DirectCast(_db.LayerTableId.Obj, LayerTable)
