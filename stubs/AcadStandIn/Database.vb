@@ -222,6 +222,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If o._db Is Nothing Then
                 o._db = Me
                 o._handle = NextHandle : NextHandle += 1
+                o._slot = New ObjectSlot With {.Obj = o}
                 Objects(o._handle) = o
                 o._owner = owner
                 o.OnAdded()
@@ -586,6 +587,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Wblock(New ObjectIdCollection(ms.EntityIds.Where(Function(i) Not i.IsErased)), Point3d.Origin)
         End Function
 
+        Private Shared ReadOnly StandardLinetypes As String() = (
+            "BORDER BORDER2 BORDERX2 CENTER CENTER2 CENTERX2 DASHDOT DASHDOT2 DASHDOTX2 DASHED DASHED2 DASHEDX2 DIVIDE DIVIDE2 DIVIDEX2 " &
+            "DOT DOT2 DOTX2 HIDDEN HIDDEN2 HIDDENX2 PHANTOM PHANTOM2 PHANTOMX2 ACAD_ISO02W100 ACAD_ISO03W100 ACAD_ISO04W100 ACAD_ISO05W100 " &
+            "ACAD_ISO06W100 ACAD_ISO07W100 ACAD_ISO08W100 ACAD_ISO09W100 ACAD_ISO10W100 ACAD_ISO11W100 ACAD_ISO12W100 ACAD_ISO13W100 " &
+            "ACAD_ISO14W100 ACAD_ISO15W100 FENCELINE1 FENCELINE2 TRACKS BATTING HOT_WATER_SUPPLY GAS_LINE ZIGZAG").Split(" "c)
+
         Public Sub LoadLineTypeFile(ltName As String, filename As String)
             Dim t = DirectCast(LinetypeTableId.Obj, LinetypeTable)
             Dim path = ApplicationServices.Application.FindSupportFile(filename)
@@ -597,8 +604,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                         If ltName = "*" OrElse String.Equals(n, ltName, StringComparison.OrdinalIgnoreCase) Then names.Add(n)
                     End If
                 Next
-            ElseIf ltName <> "*" Then
-                names.Add(ltName)
+            ElseIf filename IsNot Nothing AndAlso {"acad.lin", "acadiso.lin"}.Contains(IO.Path.GetFileName(filename).ToLowerInvariant()) Then
+                ' AutoCAD's own linetype files, which come with AutoCAD.
+                names.AddRange(StandardLinetypes.Where(Function(n) ltName = "*" OrElse String.Equals(n, ltName, StringComparison.OrdinalIgnoreCase)))
+            Else
+                Throw New Runtime.Exception(ErrorStatus.FileNotFound, filename)
             End If
             If names.Count = 0 Then Throw New Runtime.Exception(ErrorStatus.UndefinedLineType)
             For Each n In names

@@ -30,10 +30,16 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     ''' <summary>Identifies an object of an in-memory database (it holds the object itself).</summary>
     Public Structure ObjectId
         Implements IComparable(Of ObjectId)
-        Friend ReadOnly Obj As DBObject
+        Friend ReadOnly Slot As ObjectSlot
         Friend Sub New(o As DBObject)
-            Obj = o
+            Slot = o._slot
         End Sub
+        ''' <summary>The object this id stands for now (a derived managed object is replaced by its AutoCAD type once disposed).</summary>
+        Friend ReadOnly Property Obj As DBObject
+            Get
+                Return Slot?.Obj
+            End Get
+        End Property
         Public Shared ReadOnly Property Null As ObjectId
             Get
                 Return New ObjectId()
@@ -94,16 +100,16 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return Transaction.Open(Me, mode, openErased)
         End Function
         Public Shared Operator =(a As ObjectId, b As ObjectId) As Boolean
-            Return a.Obj Is b.Obj
+            Return a.Slot Is b.Slot
         End Operator
         Public Shared Operator <>(a As ObjectId, b As ObjectId) As Boolean
-            Return a.Obj IsNot b.Obj
+            Return a.Slot IsNot b.Slot
         End Operator
         Public Overrides Function Equals(o As Object) As Boolean
-            Return TypeOf o Is ObjectId AndAlso DirectCast(o, ObjectId).Obj Is Obj
+            Return TypeOf o Is ObjectId AndAlso DirectCast(o, ObjectId).Slot Is Slot
         End Function
         Public Overrides Function GetHashCode() As Integer
-            Return If(Obj Is Nothing, 0, Obj.GetHashCode())
+            Return If(Slot Is Nothing, 0, Slot.GetHashCode())
         End Function
         Public Function CompareTo(other As ObjectId) As Integer Implements IComparable(Of ObjectId).CompareTo
             Return Handle.Value.CompareTo(other.Handle.Value)
@@ -112,6 +118,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Return "(" & Handle.Value.ToString() & ")"
         End Function
     End Structure
+
+    ''' <summary>What an ObjectId points at: the object that stands for one database record.</summary>
+    Friend NotInheritable Class ObjectSlot
+        Friend Obj As DBObject
+    End Class
 
     Public Class ObjectIdCollection
         Inherits List(Of ObjectId)
@@ -184,6 +195,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public MustInherit Class DBObject
         Inherits GraphicsInterface.Drawable
         Friend _db As Database
+        Friend _slot As ObjectSlot
         Friend _handle As Long
         Friend _owner As ObjectId
         Friend _erased As Boolean
@@ -332,7 +344,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         ''' <summary>A copy that is not in any database.</summary>
         Public Overrides Function Clone() As Object
             Dim c = DirectCast(Snapshot(), DBObject)
-            c._db = Nothing : c._handle = 0 : c._owner = ObjectId.Null : c._erased = False : c._extDict = ObjectId.Null
+            c._db = Nothing : c._slot = Nothing : c._handle = 0 : c._owner = ObjectId.Null : c._erased = False : c._extDict = ObjectId.Null
             c._writeEnabled = True
             Return c
         End Function
@@ -378,6 +390,26 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return r
             End SyncLock
         End Function
+
+        ''' <summary>
+        ''' Disposing a managed object derived from an AutoCAD class (as add-in wrappers are) leaves the record in the
+        ''' database as its AutoCAD class, as AutoCAD does: opening it again gives e.g. a Line, not the wrapper.
+        ''' </summary>
+        Protected Overrides Sub DisposeCore()
+            If _slot Is Nothing OrElse _slot.Obj IsNot Me Then Return
+            Dim t = Me.GetType()
+            If t.Assembly Is GetType(DBObject).Assembly Then Return
+            While t.Assembly IsNot GetType(DBObject).Assembly
+                t = t.BaseType
+            End While
+            Dim native = DirectCast(Activator.CreateInstance(t, True), DBObject)
+            For Each f In AllFields(t)
+                f.SetValue(native, f.GetValue(Me))
+            Next
+            _slot.Obj = native
+            _db.Objects(_handle) = native
+            _db.TransactionManager.Replace(Me, native)
+        End Sub
 
         ''' <summary>Called when this object enters a database; entities take the database defaults.</summary>
         Friend Overridable Sub OnAdded()
@@ -559,6 +591,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Sub FlushGraphics()
         End Sub
         Public Sub EnableGraphicsFlush(doIt As Boolean)
+        End Sub
+        ''' <summary>Open transactions that hold an object hold its replacement instead.</summary>
+        Friend Sub Replace(old As DBObject, native As DBObject)
+            For Each t In Stack
+                Dim snap As DBObject = Nothing
+                If t.Snaps.TryGetValue(old, snap) Then t.Snaps.Remove(old) : t.Snaps(native) = snap
+                Dim i = t.Created.IndexOf(old)
+                If i >= 0 Then t.Created(i) = native
+            Next
         End Sub
         Friend Function Outer(t As Transaction) As Transaction
             Dim i = Stack.IndexOf(t)

@@ -187,6 +187,10 @@ Namespace Autodesk.AutoCAD.Runtime
             ManagedType = t
         End Sub
         Public Shared Function GetClass(t As Type) As RXClass
+            ' Managed classes derived from AutoCAD's have the run-time class of their AutoCAD base.
+            While t.Assembly IsNot GetType(RXClass).Assembly AndAlso t.BaseType IsNot Nothing
+                t = t.BaseType
+            End While
             SyncLock Known
                 Dim c As RXClass = Nothing
                 If Not Known.TryGetValue(t, c) Then c = New RXClass(t) : Known(t) = c
