@@ -26,7 +26,7 @@ Namespace Autodesk.AutoCAD.Interop
         ''' <summary>The active drawing (Nothing while no drawing is open).</summary>
         Public ReadOnly Property ActiveDocument As AcadDocument
             Get
-                Return DocumentFor(Application.DocumentManager.MdiActiveDocument)
+                Return DocumentFor(ApplicationServices.Application.DocumentManager.MdiActiveDocument)
             End Get
         End Property
         Private Function RequireDocument() As AcadDocument
@@ -36,7 +36,7 @@ Namespace Autodesk.AutoCAD.Interop
         End Function
         Public ReadOnly Property Caption As String
             Get
-                Return Application.Caption
+                Return ApplicationServices.Application.Caption
             End Get
         End Property
         Public ReadOnly Property Name As String
@@ -63,7 +63,7 @@ Namespace Autodesk.AutoCAD.Interop
         End Property
         Public ReadOnly Property HWND As Integer
             Get
-                Return Application.MainWindow.Handle.ToInt32()
+                Return ApplicationServices.Application.MainWindow.Handle.ToInt32()
             End Get
         End Property
         Public ReadOnly Property Preferences As AcadPreferences
