@@ -70,9 +70,9 @@ Namespace AcadStandIn
             If Not IsDriven Then Return
             Dim top = TopDialog()
             If top Is Nothing OrElse Busy.Contains(top) Then Return
-            If IsMessageBox(top) AndAlso Announced.Add(top) Then
+            If Announced.Add(top) Then
                 CommandLine.EnsureNewLine()
-                CommandLine.WriteLine(MessageBoxText(top))
+                CommandLine.WriteLine(If(IsMessageBox(top), MessageBoxText(top), DialogText(top)))
             End If
             Dim fromFeed As Boolean
             Dim line = CommandLine.ReadLine(fromFeed)
@@ -149,6 +149,13 @@ Namespace AcadStandIn
                 CloseWith(form, DialogResult.Cancel)
             End If
         End Sub
+
+        ''' <summary>What a person sees of a dialog at a glance: its title, its labels and read-only boxes.</summary>
+        Private Function DialogText(form As Form) As String
+            Dim parts = AllControls(form).Where(Function(c) c.Visible AndAlso (TypeOf c Is Label OrElse (TypeOf c Is TextBoxBase AndAlso DirectCast(c, TextBoxBase).ReadOnly AndAlso Not TypeOf c Is RichTextBox))).
+                Select(Function(c) NormalizeText(c.Text).Replace(vbCrLf, " ").Replace(vbLf, " ")).Where(Function(t) t <> "")
+            Return "[" & form.Text & "] " & String.Join(" | ", parts)
+        End Function
 
         Private Function DialogName(form As Form) As String
             If IsMessageBox(form) Then Return "message box"
