@@ -449,6 +449,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
         Public Overridable Function GetObject(id As ObjectId, mode As OpenMode, openErased As Boolean, forceOpenOnLockedLayer As Boolean) As DBObject
             If id.IsNull Then Throw New Runtime.Exception(ErrorStatus.NullObjectId)
+            ' A committed or aborted transaction has ended: it opens nothing more.
+            If _done Then Throw New Runtime.Exception(ErrorStatus.NoActiveTransactions)
             Dim o = id.Obj
             If o.IsErased AndAlso Not openErased Then Throw New Runtime.Exception(ErrorStatus.WasErased)
             If mode = OpenMode.ForWrite Then

@@ -118,6 +118,24 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                         mt._loc = P3(g("location", "0,0")) : mt._h = D(g("height", "2.5")) : mt._rot = D(g("rotation", "0")) * Math.PI / 180
                         mt._contents = g("text", "")
                         e = mt
+                    Case "RotatedDimension"
+                        Dim dst = DirectCast(db.DimStyleTableId.Obj, DimStyleTable)
+                        e = New RotatedDimension(D(g("rotation", "0")) * Math.PI / 180, P3(g("xline1", "0,0")), P3(g("xline2", "0,0")), P3(g("dimline", "0,0")), g("text", ""), If(dst.Has(g("style", "")), dst(g("style", "")), ObjectId.Null))
+                    Case "MLeader"
+                        Dim ml As New MLeader()
+                        For Each ln In g("lines", "").Split("|"c)
+                            If ln = "" Then Continue For
+                            ml._leaders.Add(New List(Of Integer) From {ml._lines.Count})
+                            ml._lines.Add(ln.Split(";"c).Select(Function(p) P3(p)).ToList())
+                        Next
+                        If kv.ContainsKey("text") Then ml._mtext = New MText() With {._loc = P3(g("textlocation", "0,0")), ._h = D(g("height", "4")), ._contents = g("text", "")}
+                        e = ml
+                    Case "Table"
+                        Dim tb As New Table() With {.Position = P3(g("position", "0,0"))}
+                        For Each row In g("cells", "").Split("|"c)
+                            tb._cells.Add(row.Split(";"c).Select(Function(c) New Cell() With {.TextString = c}).ToList())
+                        Next
+                        e = tb
                     Case Else
                         Continue For
                 End Select
