@@ -306,7 +306,6 @@ Module AeckDimension
 						SolneviaMessage.AcadMessage("[長さ寸法] ではない図形があります")
 					End If
 				Next
-				LO_TR.Commit()	'トランザクションを終了
 			End If
 
 			If LO_List.Count > 1 Then
@@ -336,6 +335,7 @@ Module AeckDimension
 				LO_Entity.Dimsd2 = Dimsd2
 				LO_Entity.Dimsah = Dimsah
 				LO_Entity.Dimasz = LD_Dimasz
+				LO_TR.Commit()	'トランザクションを終了
 
 			Else
 				SolneviaMessage.AcadMessage("対象になる２つ以上の [長さ寸法] がありません")

@@ -671,7 +671,9 @@ Module EntEdit
                             Case "Autodesk.AutoCAD.DatabaseServices.MLeader" '引出線の場合
 
                                 entMleader = selObj_for_act
-                                entMleader.MText.Contents = str
+                                Dim mlText As MText = entMleader.MText
+                                mlText.Contents = str
+                                entMleader.MText = mlText
                                 mlead = entMleader.MText.Contents
 
                             Case "Autodesk.AutoCAD.DatabaseServices.BlockReference" '属性付ブロックの場合
