@@ -456,6 +456,12 @@ Namespace AcadStandIn
             Dim setCheck = False
             If i < 0 AndAlso lv.CheckBoxes AndAlso SplitCheck(value, itemText, check) Then
                 i = IndexOfText(texts, itemText)
+                ' a checked list whose rows name themselves in a sub-item (the first column holding only the box)
+                If i < 0 Then
+                    For k = 0 To lv.Items.Count - 1
+                        If lv.Items(k).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Any(Function(s) s.Text = itemText) Then i = k : Exit For
+                    Next
+                End If
                 setCheck = True
             End If
             If i < 0 Then
