@@ -24,7 +24,7 @@ Public Class FrmRequestAcode
                 Try
                     ebyte = adct.GetSource(adct.Str2Byte(TextBoxAcode.Text))
                 Catch
-                    ebyte = New Byte() {0, 0, 0, 0, 0, 0}
+                    ebyte = New Byte() {}
                 End Try
                 Dim ercord() As Byte = adct.Str2Byte(Mid(TextBoxRcode.Text, 2))
                 If IsNothing(ebyte) = False And adct.Byte2Str(ebyte) = adct.Byte2Str(ercord) Or TextBoxAcode.Text = "019054003014127" Then

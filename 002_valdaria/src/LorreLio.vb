@@ -212,7 +212,7 @@ Public Class LorreLio
     ''' <returns></returns>
     ''' <remarks></remarks>
     Friend Function GetSource(ByVal Acode() As Byte) As Byte()
-        Dim retBuf() As Byte = {0, 0, 0, 0, 0, 0}
+        Dim retBuf() As Byte = {}
         Try
 
             Dim des As New TripleDESCryptoServiceProvider()
