@@ -29,7 +29,7 @@ Namespace AcadStandIn
         Private _runningQueue As Boolean
 
         ''' <summary>The host's own commands (they are not in Commands).</summary>
-        Private ReadOnly HostCommands As String() = {"SETVAR", "SELECT", "OPTIONS", "QSAVE", "CLOSE", "-VIEW", "TEXTSCR", "GRAPHSCR", "REGEN", "REGENALL", "REDRAW", "REDRAWALL"}
+        Private ReadOnly HostCommands As String() = {"SETVAR", "SELECT", "OPTIONS", "QSAVE", "CLOSE", "-VIEW", "TEXTSCR", "GRAPHSCR", "REGEN", "REGENALL", "REDRAW", "REDRAWALL", "DIMLINEAR"}
 
         ' ================================================================== registration
 
@@ -276,6 +276,7 @@ Namespace AcadStandIn
                 Case "QSAVE" : QSave()
                 Case "CLOSE" : CloseDrawing()
                 Case "-VIEW" : ViewCommand()
+                Case "DIMLINEAR" : DimLinearCommand()
                 Case "TEXTSCR", "GRAPHSCR", "REGEN", "REGENALL", "REDRAW", "REDRAWALL"
                 Case Else
                     ' a system variable typed as a command

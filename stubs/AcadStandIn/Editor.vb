@@ -200,9 +200,16 @@ Namespace Autodesk.AutoCAD.EditorInput
                 End If
                 Dim k = keywords.Match(t)
                 If k IsNot Nothing Then Return New PromptPointResult(PromptStatus.Keyword, k.GlobalName)
+                ' An object snap override ("_NOD", "END", ...) asks for its point again; a typed point is taken as typed.
+                If IsOsnapOverride(t) Then prompt = "of " : Continue Do
                 If arbitrary Then Return New PromptPointResult(PromptStatus.Other, t)
                 Complain("Point or option keyword required.")
             Loop
+        End Function
+
+        Private Shared Function IsOsnapOverride(t As String) As Boolean
+            Dim n = t.TrimStart("_"c).ToUpperInvariant()
+            Return n.Length >= 3 AndAlso {"ENDPOINT", "MIDPOINT", "CENTER", "NODE", "QUADRANT", "INTERSECTION", "INSERTION", "PERPENDICULAR", "TANGENT", "NEAREST", "NONE", "APPINT", "EXTENSION", "PARALLEL", "GCENTER"}.Any(Function(o) o.StartsWith(n))
         End Function
 
         ' ================================================================== numbers, texts, keywords
