@@ -73,6 +73,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
             Using k = Registry.CurrentUser.CreateSubKey(ProductRootKey & "\FixedProfile\General")
                 If k.GetValue("LastDirectory") Is Nothing Then k.SetValue("LastDirectory", Environment.CurrentDirectory)
             End Using
+            ' Windows' own regional settings of the user, which every Windows machine has (here its Japanese defaults).
+            Using k = Registry.CurrentUser.CreateSubKey("Control Panel\International")
+                If k.GetValue("sThousand") Is Nothing Then k.SetValue("sThousand", ",")
+            End Using
             If String.IsNullOrEmpty(drawingPath) Then
                 DocumentManager.Add("Drawing1.dwg")
             Else
