@@ -239,6 +239,7 @@ Namespace AcadStandIn
         Public Function ExecuteLine(line As String) As Boolean
             Dim t = If(line, "").Trim()
             If t = "" Then Return True
+            If DialogDriver.ApplyToPalette(t) Then Return True
             Dim toks = Tokens(t).Where(Function(x) x <> "").ToList()
             If toks.Count > 1 Then CommandLine.FeedLines(toks.Skip(1))
             Dim ok = Run(toks(0))
@@ -250,6 +251,7 @@ Namespace AcadStandIn
         Public Sub RunInput()
             DialogDriver.Start()
             Do
+                DialogDriver.ShowChanges()
                 CommandLine.EnsureNewLine()
                 CommandLine.Write("Command: ")
                 Dim fromFeed As Boolean

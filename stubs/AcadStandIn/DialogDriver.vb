@@ -10,6 +10,8 @@
 ' Any other line is an answer for a prompt: it is put back, and the waiting dialog is cancelled. The end of input
 ' closes a waiting dialog with Cancel. A WinForms timer does this from inside the dialog's own message loop: whenever
 ' the topmost shown dialog waits and no line is being applied to it, it reads one line and applies it.
+' At the command prompt, @ lines go to a shown palette set; before each prompt the host prints a palette or status bar
+' pane whose text has changed.
 Imports System.Reflection
 
 Namespace AcadStandIn
@@ -171,6 +173,47 @@ Namespace AcadStandIn
         Private Sub Note(text As String)
             CommandLine.EnsureNewLine()
             CommandLine.Write("(" & text & ")")
+        End Sub
+
+        ' ------------------------------------------------------------------ palettes and the status bar
+
+        Private ReadOnly Shown As New Dictionary(Of Object, String)
+
+        ''' <summary>The palette window shown now (a modeless palette set), else Nothing.</summary>
+        Private Function TopPalette() As Form
+            Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) Not f.IsDisposed AndAlso f.Visible AndAlso f.Name = "PaletteSet")
+        End Function
+
+        ''' <summary>An @ line typed at the command prompt while a palette is shown: applied to the palette.</summary>
+        Public Function ApplyToPalette(line As String) As Boolean
+            Dim p = TopPalette()
+            Dim t = If(line, "").Trim()
+            If p Is Nothing OrElse Not t.StartsWith("@") Then Return False
+            Dim eq = t.IndexOf("="c)
+            If eq > 0 Then SetValue(p, t.Substring(1, eq - 1).Trim(), t.Substring(eq + 1)) Else Click(p, t.Substring(1).Trim())
+            Return True
+        End Function
+
+        ''' <summary>Prints what changed on screen since the last command prompt: a shown palette (its title,
+        ''' labels and enabled check boxes, top to bottom) and the status bar panes' texts.</summary>
+        Public Sub ShowChanges()
+            Dim p = TopPalette()
+            If p IsNot Nothing Then
+                Dim parts = AllControls(p).Where(Function(c) c.Visible AndAlso (TypeOf c Is Label OrElse (TypeOf c Is CheckBox AndAlso c.Enabled))).
+                    OrderBy(Function(c) c.PointToScreen(Point.Empty).Y).ThenBy(Function(c) c.PointToScreen(Point.Empty).X).
+                    Select(Function(c) If(TypeOf c Is CheckBox, If(DirectCast(c, CheckBox).Checked, "[x] ", "[ ] "), "") & NormalizeText(c.Text))
+                ShowIfChanged(p, "[" & p.Text & "] " & String.Join(" | ", parts))
+            End If
+            Dim panes = Autodesk.AutoCAD.ApplicationServices.Application.StatusBar.Panes.Where(Function(x) x.Visible AndAlso x.Text.Trim() <> "").Select(Function(x) x.Text.Trim())
+            If panes.Any() Then ShowIfChanged(Autodesk.AutoCAD.ApplicationServices.Application.StatusBar, "[status bar] " & String.Join(" | ", panes))
+        End Sub
+
+        Private Sub ShowIfChanged(key As Object, text As String)
+            Dim last As String = Nothing
+            If Shown.TryGetValue(key, last) AndAlso last = text Then Return
+            Shown(key) = text
+            CommandLine.EnsureNewLine()
+            CommandLine.WriteLine(text)
         End Sub
 
         ' ------------------------------------------------------------------ finding controls

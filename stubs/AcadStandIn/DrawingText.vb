@@ -73,6 +73,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 If line = "" Then Continue For
                 If line.StartsWith("#") Then
                     If line.StartsWith("# insbase=") Then db.Insbase = P3(line.Substring(10))
+                    If line.StartsWith("# pagesetup=") Then DrawingPageSetups.ReadPageSetup(db, line)
+                    ' named objects that are not entities: an (empty) group, a layer filter
+                    If line.StartsWith("# group=") Then DirectCast(db.GroupDictionaryId.Obj, DBDictionary).SetAtRaw(line.Substring(8).Trim(""""c), New Group(), db)
+                    If line.StartsWith("# layerfilter=") Then db.LayerFilters.Root.NestedFilters.Add(New LayerManager.LayerFilter() With {.Name = line.Substring(14).Trim(""""c), .Parent = db.LayerFilters.Root})
                     Continue For
                 End If
                 Dim t = Tokens(line)
@@ -147,6 +151,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 If kv.ContainsKey("space") Then
                     Dim ld = DirectCast(db.LayoutDictionaryId.Obj, DBDictionary)
                     If ld.Contains(kv("space")) Then space = DirectCast(DirectCast(ld.GetAt(kv("space")).Obj, Layout).BlockTableRecordId.Obj, BlockTableRecord)
+                End If
+                ' block="NAME": the entity belongs to that block's definition (made when first named)
+                If kv.ContainsKey("block") Then
+                    If Not bt.Has(kv("block")) Then bt.AddRaw(New BlockTableRecord() With {.Name = kv("block")}, db)
+                    space = DirectCast(bt(kv("block")).Obj, BlockTableRecord)
                 End If
                 space.AppendRaw(e)
             Next
