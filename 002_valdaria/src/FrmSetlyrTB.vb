@@ -249,7 +249,7 @@ Public Class FrmSetlyrTB
                 " (command " & """" & "-LAYER" & """" & " " & """" & "T" & """" & " " & """" & strLName & """" & " " & """" & "S" & """" & " " & """" & strLName & """" & " " & """" & """" & ")" & _
                 " (if (= CLyr " & """" & strLName & """" & ") " & _
                 "(command " & """" & "-LAYER" & """" & " " & """" & "S" & """" & " " & """" & "0" & """" & " " & """" & "F" & """" & " " & """" & strLName & """" & " " & """" & """" & ")" & _
-                "(command " & """" & "-LAYER" & """" & " " & """" & "F" & """" & " " & """" & "1C1" & """" & " " & """" & """" & ")" & _
+                "(command " & """" & "-LAYER" & """" & " " & """" & "F" & """" & " " & """" & strLName & """" & " " & """" & """" & ")" & _
                 ")" & _
                 ")"
                 ' Only flag values 4 and 5 count as locked; those are unlocked and every other
@@ -310,12 +310,16 @@ Public Class FrmSetlyrTB
         Finally
             ' After ReleaseComObject these COM references cannot be used again, which is why
             ' Me.Close comes last.
-            If maGroup IsNot Nothing Then
+            ' ReleaseComObject throws on an object that is not a COM wrapper, so only COM wrappers
+            ' are released.
+            If maGroup IsNot Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(maGroup) Then
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(maGroup)
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Acm)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(AcadDoc)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(AcadApp)
+            If System.Runtime.InteropServices.Marshal.IsComObject(AcadApp) Then
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Acm)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(AcadDoc)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(AcadApp)
+            End If
             Me.Close()
         End Try
     End Sub
