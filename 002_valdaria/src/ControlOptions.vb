@@ -118,7 +118,7 @@ Public Class ControlOptions
                         ' checkbox says.
                         tbars = oApp.MenuGroups.Item("ADDLAYERS").Toolbars
                         tbars.Item("Add_Layers").Visible = True
-                    Catch ex As Exception
+                    Catch ex As System.Exception
                     End Try
 
                     'メニューバー 必ず最後にする CADの再立ち上げでコマンドに戻らないため？
