@@ -110,6 +110,11 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                 Case "DIMANNO" : Return CShort(If(DirectCast(db.Dimstyle.Obj, DBObject).Annotative = AnnotativeStates.True, 1, 0))
                 Case "CDATE", "DATE" : Return CDbl(Now.ToString("yyyyMMdd.HHmmss"))
                 Case "ACADPREFIX" : Return String.Join(";", SupportPaths)
+                Case "UCSORG", "UCSXDIR", "UCSYDIR"
+                    ' The current space's UCS: its origin and the ends of its unit axes from the origin.
+                    Dim cs = DocumentManager.MdiActiveDocument.Editor.CurrentUserCoordinateSystem.CoordinateSystem3d
+                    If name.ToUpperInvariant() = "UCSORG" Then Return cs.Origin
+                    Return Geometry.Point3d.Origin + If(name.ToUpperInvariant() = "UCSXDIR", cs.Xaxis, cs.Yaxis)
             End Select
             If db IsNot Nothing AndAlso db.Vars.ContainsKey(name) Then Return db.Vars(name)
             If AppVars.ContainsKey(name) Then Return AppVars(name)
@@ -119,7 +124,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
         Public Shared Sub SetSystemVariable(name As String, value As Object)
             Dim db = DocumentManager.MdiActiveDocument?.Database
             Dim current = GetSystemVariable(name)
-            If {"CANNOSCALEVALUE", "DIMANNO", "DWGNAME", "DWGPREFIX", "ACADVER", "PRODUCT", "CDATE", "DATE", "VIEWSIZE", "PSTYLEMODE"}.Contains(name.ToUpperInvariant()) Then
+            If {"CANNOSCALEVALUE", "DIMANNO", "DWGNAME", "DWGPREFIX", "ACADVER", "PRODUCT", "CDATE", "DATE", "VIEWSIZE", "PSTYLEMODE", "UCSORG", "UCSXDIR", "UCSYDIR"}.Contains(name.ToUpperInvariant()) Then
                 Throw New Runtime.Exception(ErrorStatus.InvalidInput, name & " is read-only")
             End If
             ' The value keeps the variable's own type, as AutoCAD's does.

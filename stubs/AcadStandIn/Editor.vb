@@ -101,6 +101,9 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Return Matrix3d.AlignCoordinateSystem(Point3d.Origin, Vector3d.XAxis, Vector3d.YAxis, Vector3d.ZAxis, o, x, y, x.CrossProduct(y))
             End Get
             Set(value As Matrix3d)
+                ' VIEWCTR is a point of the UCS: the same point of the drawing, given in the new UCS.
+                EnsureView()
+                Dim viewCtr = UcsToWcs(CType(Application.GetSystemVariable("VIEWCTR"), Point3d))
                 Dim cs = value.CoordinateSystem3d
                 Dim x = cs.Xaxis.GetNormal(), y = cs.Yaxis.GetNormal()
                 If InPaperSpace Then
@@ -108,6 +111,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 Else
                     Db.Ucsorg = cs.Origin : Db.Ucsxdir = x : Db.Ucsydir = y
                 End If
+                Application.SetCurrentView(WcsToUcs(viewCtr), Convert.ToDouble(Application.GetSystemVariable("VIEWSIZE")))
             End Set
         End Property
 
@@ -899,6 +903,11 @@ Namespace Autodesk.AutoCAD.EditorInput
         End Function
 
         Public Function GetCurrentView() As ViewTableRecord
+            Dim vp = CurrentFloatingViewport()
+            If vp IsNot Nothing Then
+                Return New ViewTableRecord() With {.CenterPoint = vp.ViewCenter, .Height = vp.ViewHeight, .Width = vp.ViewHeight * If(vp.Height > 0, vp.Width / vp.Height, 1.0),
+                    .Target = vp.ViewTarget, .ViewDirection = vp.ViewDirection, .ViewTwist = vp.TwistAngle}
+            End If
             EnsureView()
             Dim v As New ViewTableRecord()
             v.CenterPoint = _viewCenter
@@ -913,6 +922,18 @@ Namespace Autodesk.AutoCAD.EditorInput
 
         Public Sub SetCurrentView(value As ViewTableRecord)
             If value Is Nothing Then Throw New ArgumentNullException(NameOf(value))
+            ' With model space active in a floating viewport, the view is that viewport's own.
+            Dim floating = CurrentFloatingViewport()
+            If floating IsNot Nothing Then
+                Using tr = Db.TransactionManager.StartTransaction()
+                    Dim vp = DirectCast(tr.GetObject(floating.ObjectId, OpenMode.ForWrite), Viewport)
+                    vp.ViewCenter = value.CenterPoint : vp.ViewTarget = value.Target : vp.TwistAngle = value.ViewTwist
+                    If value.Height > 0 Then vp.ViewHeight = value.Height
+                    If value.ViewDirection.Length > 0 Then vp.ViewDirection = value.ViewDirection
+                    tr.Commit()
+                End Using
+                Return
+            End If
             EnsureView()
             _viewCenter = value.CenterPoint
             If value.Height > 0 Then _viewHeight = value.Height
@@ -920,7 +941,17 @@ Namespace Autodesk.AutoCAD.EditorInput
             _viewTarget = value.Target
             If value.ViewDirection.Length > 0 Then _viewDirection = value.ViewDirection
             _viewTwist = value.ViewTwist
+            ' VIEWCTR (in the UCS) and VIEWSIZE follow: the centre is given in display coordinates, whose origin is the
+            ' target, Z axis the view direction, and X axis turned by minus the twist.
+            Dim eyeToWorld = Matrix3d.Rotation(-_viewTwist, _viewDirection, _viewTarget) * Matrix3d.Displacement(_viewTarget - Point3d.Origin) * Matrix3d.PlaneToWorld(_viewDirection)
+            Application.SetCurrentView(WcsToUcs(New Point3d(_viewCenter.X, _viewCenter.Y, 0).TransformBy(eyeToWorld)), _viewHeight)
         End Sub
+
+        ''' <summary>The floating viewport of the current layout whose number is CVPORT, if model space is active in one.</summary>
+        Private Function CurrentFloatingViewport() As Viewport
+            If Db.TileMode OrElse CvPort() < 2 Then Return Nothing
+            Return LayoutViewports().Where(Function(kv) kv.Key = CvPort()).Select(Function(kv) DirectCast(kv.Value.Obj, Viewport)).FirstOrDefault()
+        End Function
 
         ''' <summary>Writes the current view and UCS into the drawing's active viewport record.</summary>
         Public Sub UpdateTiledViewportsInDatabase()
