@@ -1452,7 +1452,7 @@ Public Class FrmSetDwg_Model
     ' Set_LayerName
     '
     Private Sub Set_LayerName()
-        Dim strRGB(2) As String
+        Dim strRGB() As String = {"", "", ""}
         Dim LayerName As String, acCl As New Autodesk.AutoCAD.Colors.Color(), FtblOid As ObjectId = Nothing
         Dim ColorIndex As String = String.Empty, Clt As String = String.Empty, LNames As ArrayList = Nothing
         Dim CRef As Drawing.Color
