@@ -211,9 +211,9 @@ Public Class FrmDanmenKigo
         Dim LayerName As String
         If CheckBoxClyr.Checked = True Then
             LayerName = ""
-            ComboBoxLyr.SelectedText = adds.SysVar.SysVarString("CLAYER")
+            ComboBoxLyr.Text = adds.SysVar.SysVarString("CLAYER")
         Else
-            LayerName = ComboBoxLyr.SelectedText
+            LayerName = ComboBoxLyr.Text
         End If
 
         ' The rotation is the angle from the WCS X axis to the UCS X axis expressed in WCS, in
@@ -267,7 +267,7 @@ Public Class FrmDanmenKigo
             Dim AdsReg As adds.AcadRegistry = adds.AcadRegistry.GetInstance  'レジストリクラスの初期化
             ' The layer is saved even if the point pick was cancelled, but not when an exception
             ' was raised.
-            AdsReg.SetEnv("DKigo_Layer", ComboBoxLyr.SelectedText)
+            AdsReg.SetEnv("DKigo_Layer", ComboBoxLyr.Text)
 
         Catch ex As Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("「断面記号」を挿入できません")

@@ -71,9 +71,9 @@ Public Class FrmKoubai
         Dim myLayer As String
         If CheckBoxClyr.Checked Then
             myLayer = ""
-            ComboBoxLyr.SelectedText = adds.SysVar.SysVarString("CLAYER")
+            ComboBoxLyr.Text = adds.SysVar.SysVarString("CLAYER")
         Else
-            myLayer = ComboBoxLyr.SelectedText
+            myLayer = ComboBoxLyr.Text
         End If
 
         ' The UCS X axis is mapped to WCS, and its angle to WCS X becomes the block rotation.
@@ -95,7 +95,7 @@ Public Class FrmKoubai
             Autodesk.AutoCAD.ApplicationServices.Application.UpdateScreen()
 
             Dim Reg As adds.AcadRegistry = adds.AcadRegistry.GetInstance()
-            Reg.SetEnv("FKigo_Layer", ComboBoxLyr.SelectedText)
+            Reg.SetEnv("FKigo_Layer", ComboBoxLyr.Text)
         Catch ex As Exception
             SolneviaMessage.AcadMessage("「勾配記号」を挿入できません")
         Finally
