@@ -262,7 +262,7 @@ Public Class FrmStampML
         ' Each pass places one leader with the same settings. A null ObjectId (Escape) ends the
         ' loop.
         Do '作図モードのままになるよう
-            objId = adds.Tools.CreateMLeaderJig(strText, strStyle, 0.0R, strLayer, Nothing, Nothing, _
+            objId = adds.Tools.CreateMLeaderJig(strText, strStyle, 0.0R, strLayer, Nothing, strColor, _
                                        "", 1.0R, LineWeight.ByLayer, isDimanno, False)
             'コマンドキャンセル（エスケープ）まで繰り返し
             If objId.IsNull Then Exit Do
