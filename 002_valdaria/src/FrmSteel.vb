@@ -1073,7 +1073,7 @@ Public Class FrmSteel
                     Case 1
                         '始点下H
                         viewRadL = CDbl(TextBoxP2.Text)
-                        TargetPnt = New Point3d(Pnt1.X, Pnt1.Y + (viewRad + viewRadL), Pnt1.Z)
+                        TargetPnt = New Point3d(Pnt1.X, Pnt1.Y + (viewRad - viewRadL), Pnt1.Z)
                         ObjLine = adds.Tools.EntCopy(Line, Pnt1, TargetPnt)
                         adds.Tools.EntLayer(ObjLine, LayerH)
                         ObjL.Add(ObjLine)
