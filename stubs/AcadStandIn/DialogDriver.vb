@@ -438,7 +438,8 @@ Namespace AcadStandIn
                 Dim texts = cb.Items.Cast(Of Object)().Select(Function(o) cb.GetItemText(o)).ToList()
                 Dim i = IndexOfText(texts, value)
                 If i >= 0 Then
-                    cb.SelectedIndex = i
+                    ' Picking the item already selected after typing other text puts the item's text back in the box.
+                    If cb.SelectedIndex = i AndAlso cb.Text <> texts(i) Then cb.Text = texts(i) Else cb.SelectedIndex = i
                 ElseIf cb.DropDownStyle <> ComboBoxStyle.DropDownList Then
                     cb.Text = value
                 Else
