@@ -257,6 +257,7 @@ Namespace Autodesk.AutoCAD.EditorInput
             Set(value As String)
                 If value Is Nothing Then Throw New ArgumentNullException(NameOf(value))
                 _default = value
+                UseDefaultValue = True ' as in AutoCAD, setting a default also turns it on
             End Set
         End Property
         Friend Overrides ReadOnly Property DefaultText As String
@@ -320,6 +321,7 @@ Namespace Autodesk.AutoCAD.EditorInput
             End Get
             Set(value As Integer)
                 _default = value
+                UseDefaultValue = True
             End Set
         End Property
         Friend Overrides ReadOnly Property DefaultText As String
@@ -331,7 +333,16 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Class PromptDoubleOptions
         Inherits PromptNumericalOptions
+        Private _default As Double
         Public Property DefaultValue As Double
+            Get
+                Return _default
+            End Get
+            Set(value As Double)
+                _default = value
+                UseDefaultValue = True
+            End Set
+        End Property
         Public Sub New(message As String)
             MyBase.New(message)
         End Sub
