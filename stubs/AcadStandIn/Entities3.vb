@@ -269,7 +269,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property TextAngleType As TextAngleType = TextAngleType.HorizontalAngle
         Public Property TextAlignmentType As TextAlignmentType
         Public Property TextAttachmentType As TextAttachmentType
-        Public Property TextHeight As Double = 4
+        Private _textHeight As Double = 4
+        ''' <summary>The leader's text height; as in AutoCAD, its text content is drawn at this height.</summary>
+        Public Property TextHeight As Double
+            Get
+                Return _textHeight
+            End Get
+            Set(value As Double)
+                _textHeight = value
+                If _mtext IsNot Nothing Then _mtext._h = value
+            End Set
+        End Property
         Public Property Scale As Double = 1
         Public Property BlockContentId As ObjectId
         Public Property TextStyleId As ObjectId
@@ -377,7 +387,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
         Friend Overrides Function Describe() As String
             Return "lines=" & String.Join("|", _lines.Select(Function(l) String.Join(";", l.Select(Function(x) FmtPt(x))))) &
-                If(_mtext Is Nothing, "", " textlocation=" & FmtPt(_mtext.Location) & " height=" & Fmt(_mtext.TextHeight) & " text=" & Quote(_mtext.Contents))
+                If(_mtext Is Nothing, "", " textlocation=" & FmtPt(_mtext.Location) & " height=" & Fmt(_mtext.TextHeight) & " text=" & Quote(_mtext.Contents) &
+                   If(_mtext._color Is Nothing OrElse _mtext._color.IsByLayer, "", " textcolor=" & _mtext._color.ColorIndex))
         End Function
     End Class
 
