@@ -140,6 +140,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                 Case "CLAYER" : If Not DirectCast(db.LayerTableId.Obj, LayerTable).Has(CStr(v)) Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, CStr(v))
                 Case "TEXTSTYLE" : If Not DirectCast(db.TextStyleTableId.Obj, TextStyleTable).Has(CStr(v)) Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, CStr(v))
                 Case "DIMSTYLE" : Throw New Runtime.Exception(ErrorStatus.InvalidInput, "DIMSTYLE is read-only")
+                Case "DIMBLK", "DIMBLK1", "DIMBLK2", "DIMLDRBLK" : ArrowBlocks.Load(db, CStr(v))
                 Case "CANNOSCALE"
                     If db.ObjectContextManager.GetContextCollection("ACDB_ANNOTATIONSCALES").GetContext(CStr(v)) Is Nothing Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, CStr(v))
                 Case "CTAB"
