@@ -21,6 +21,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     If d <> "" Then line &= " " & d
                     If e._color IsNot Nothing AndAlso Not e._color.IsByLayer Then line &= " color=" & e._color.ColorIndex
                     If Not e.Visible Then line &= " visible=0"
+                    If e.Annotative = AnnotativeStates.True Then line &= " annotative=1"
                     If lay.LayoutName <> "Model" Then line &= " space=" & Quote(lay.LayoutName)
                     w.WriteLine(line)
                 Next
@@ -147,6 +148,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 If Not lt.Has(layer) Then lt.AddRaw(New LayerTableRecord() With {.Name = layer}, db)
                 e._layer = layer
                 If kv.ContainsKey("color") Then e._color = Colors.Color.FromColorIndex(Colors.ColorMethod.ByAci, CShort(kv("color")))
+                If kv.ContainsKey("visible") Then e.Visible = kv("visible") <> "0"
+                If kv.ContainsKey("annotative") AndAlso kv("annotative") = "1" Then e._annotative = AnnotativeStates.True
                 Dim space = ms
                 If kv.ContainsKey("space") Then
                     Dim ld = DirectCast(db.LayoutDictionaryId.Obj, DBDictionary)
