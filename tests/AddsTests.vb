@@ -38,6 +38,29 @@ Public Class AddsTests
         Dim tags As ArrayList = Nothing
         Assert.True(Tools.GetAttNames(id, tags))
         Assert.Equal({"底辺", "高さ"}, tags.Cast(Of String)())
+        LayoutManager.Current.CurrentLayout = "Layout1"
+        Dim psId = Tools.InsertBlk("kobai", New Point3d(5, 5, 0), Tools.IsPaperSpace, "", 1, 0)
+        Assert.Equal("kobai", Tools.GetBlockName(psId))
+        Assert.Single(Model(Of BlockReference)())
+        Using tr = TestHost.Db.TransactionManager.StartTransaction()
+            Dim lay = DirectCast(tr.GetObject(LayoutManager.Current.GetLayoutId("Layout1"), OpenMode.ForRead), Layout)
+            Assert.Equal(lay.BlockTableRecordId, tr.GetObject(psId, OpenMode.ForRead).OwnerId)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_CreateMLeaderJigDrawsALeaderThroughThePickedPointsAndNothingOnEsc()
+        TestHost.Start("アドメニュー", "0,0", "50,30", "80,30", "ESC")
+        Dim id = Tools.CreateMLeaderJig("平面図", "", 0, "引出線")
+        Dim ml = Assert.Single(Model(Of MLeader)())
+        Assert.Equal(id, ml.ObjectId)
+        Assert.Equal("引出線", ml.Layer)
+        Assert.Equal("平面図", ml.MText.Contents)
+        Assert.Equal(New Point3d(0, 0, 0), ml.GetFirstVertex(0))
+        Assert.Equal(New Point3d(80, 30, 0), ml.GetLastVertex(0))
+        Assert.True(ml.TextLocation.X > 80)
+        Assert.True(Tools.CreateMLeaderJig("立面図").IsNull)
+        Assert.Single(Model(Of MLeader)())
     End Sub
 
     <Fact>
