@@ -84,7 +84,7 @@ Module EntEdit
 
                 fisObid = adds.Tools.SelectOnScreenSingle(intFilter, "最初の円、円弧または線分を選択")
 
-                If IsNothing(fisObid) Then
+                If fisObid.IsNull Then
 
                     SolneviaMessage.AcadMessage("円、円弧または線分を選択してください")
                     ' Every Exit Sub inside the Using leaves without Commit. Disposing the
@@ -136,7 +136,7 @@ Module EntEdit
 
 
                         secObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の円を選択")
-                        secEnt = tr.GetObject(secObid, OpenMode.ForRead)
+                        If Not secObid.IsNull Then secEnt = tr.GetObject(secObid, OpenMode.ForRead)
 
 
                         If IsNothing(secObid) Or Not (TypeOf secEnt Is Circle) Then
@@ -204,7 +204,7 @@ Module EntEdit
                                                           New TypedValue(DxfCode.Operator, "or>")}
 
                         arcObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の円弧を選択")
-                        arcent = tr.GetObject(arcObid, OpenMode.ForRead)
+                        If Not arcObid.IsNull Then arcent = tr.GetObject(arcObid, OpenMode.ForRead)
 
 
                         If IsNothing(arcObid) Or Not (TypeOf arcent Is Arc) Then
@@ -283,7 +283,7 @@ Module EntEdit
                                                           New TypedValue(DxfCode.Operator, "or>")}
 
                         lineObid = adds.Tools.SelectOnScreenSingle(intFilter, "次の線を選択")
-                        lineent = tr.GetObject(lineObid, OpenMode.ForRead)
+                        If Not lineObid.IsNull Then lineent = tr.GetObject(lineObid, OpenMode.ForRead)
 
 
                         If IsNothing(lineObid) Or Not (TypeOf lineent Is Line) Then

@@ -267,7 +267,7 @@ Public Class FrmAreaTri
     Private Sub FrmAreaTri_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
         '線分始点に描画した円を削除
-        If Not IsNothing(CircleOid) Then
+        If Not CircleOid.IsNull Then
             Try
                 ' FormClosed runs on every close path, including the early closes during Load.
                 EntDel(CircleOid)

@@ -135,7 +135,7 @@ Public Class FrmArrayArc
     End With
     Me.oIdArc = SelectOnScreenSingle(FilterList, "基準となる円または円弧を選択")
 
-    If IsNothing(Me.oIdArc) Then
+    If Me.oIdArc.IsNull Then
       AcadMessage("円または円弧を選択してください")
       Me.Label2.Text = "基準円 : 未選択"
       Me.Label2.ForeColor = Color.Red
@@ -169,6 +169,7 @@ Public Class FrmArrayArc
     Me.Hide()
 
     oIds = SelectOnScreen(Nothing, "オブジェクトを選択")
+    If oIds Is Nothing Then oIds = New ObjectId() {}
 
     Me.Label3.Text = "選択図形 : " & oIds.Count.ToString & " 個"
 

@@ -1149,7 +1149,7 @@ Public Class FrmKsin
                 ComboBoxLyrTsin.Text = strTsin
             Else
                 If strTsin <> "" Then
-                    TextBoxDIM.Text = strTsin
+                    TextBoxTsin.Text = strTsin
                     Try
                         strTSG_cR = AcadReg.GetEnvA("KIJUN_ColorR")
                         strTSG_cG = AcadReg.GetEnvA("KIJUN_ColorG")

@@ -36,12 +36,14 @@ Public Class FrmRectan
         strWy = AcadReg.GetEnvA("Rectan_X2")
         If strWy <> String.Empty Then
             TextBoxX2.Text = strWy
+            dblXX = CDbl(strWy)
         Else
             TextBoxX2.Text = "0"
         End If
         strWz = AcadReg.GetEnvA("Rectan_Y2")
         If strWz <> String.Empty Then
             TextBoxY2.Text = strWz
+            dblYY = CDbl(strWz)
         Else
             TextBoxY2.Text = "0"
         End If
@@ -101,7 +103,7 @@ Public Class FrmRectan
             msg = "長方形の幅(Y)を入力してください"
         ElseIf CDbl(TextBoxY.Text) <= 0 Then
             msg = "長方形の幅(Y)には 0 より大きな値を入力してください"
-        ElseIf (intPno = 0 Or 6 <= intPno) AndAlso TextBoxY2.Text = String.Empty And CheckBoxArea.Checked And RadioButtonAW.Checked Then
+        ElseIf (intPno = 0 Or 7 <= intPno) AndAlso TextBoxY2.Text = String.Empty And CheckBoxArea.Checked And RadioButtonAW.Checked Then
             msg = "長方形の中心からの距離(Y)を入力してください"
         End If
 

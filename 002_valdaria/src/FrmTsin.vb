@@ -744,7 +744,7 @@ Public Class FrmTsin
             If blnT = True Then
                 ComboBoxLyrTsin.Text = strTsin
             ElseIf strTsin <> "" Then
-                TextBoxDIM.Text = strTsin
+                TextBoxTsin.Text = strTsin
                 Try : dblR = AcadReg.GetEnvA("KIJUN_ColorR")
                     dblG = AcadReg.GetEnvA("KIJUN_ColorG")
                     dblB = AcadReg.GetEnvA("KIJUN_ColorB")
