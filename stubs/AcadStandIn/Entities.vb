@@ -580,7 +580,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             CheckWrite() : _s = _s.TransformBy(m) : _e = _e.TransformBy(m)
         End Sub
         Public Overrides Function GetOffsetCurves(offsetDist As Double) As DBObjectCollection
-            Dim n = New Vector3d(_e.Y - _s.Y, -(_e.X - _s.X), 0).GetNormal() * offsetDist
+            ' A line moves to its left by a positive distance (a negative one goes toward smaller coordinates).
+            Dim n = New Vector3d(-(_e.Y - _s.Y), _e.X - _s.X, 0).GetNormal() * offsetDist
             Dim l = DirectCast(Clone(), Line)
             l._s = _s + n : l._e = _e + n
             Return New DBObjectCollection() From {l}
