@@ -240,6 +240,7 @@ Namespace AcadStandIn
             Dim t = If(line, "").Trim()
             If t = "" Then Return True
             If DialogDriver.ApplyToPalette(t) Then Return True
+            If DialogDriver.ClickPane(t) Then Return True
             Dim toks = Tokens(t).Where(Function(x) x <> "").ToList()
             If toks.Count > 1 Then CommandLine.FeedLines(toks.Skip(1))
             Dim ok = Run(toks(0))

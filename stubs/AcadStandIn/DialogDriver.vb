@@ -10,8 +10,8 @@
 ' Any other line is an answer for a prompt: it is put back, and the waiting dialog is cancelled. The end of input
 ' closes a waiting dialog with Cancel. A WinForms timer does this from inside the dialog's own message loop: whenever
 ' the topmost shown dialog waits and no line is being applied to it, it reads one line and applies it.
-' At the command prompt, @ lines go to a shown palette set; before each prompt the host prints a palette or status bar
-' pane whose text has changed.
+' At the command prompt, @ lines go to a shown palette set, or @text clicks the status bar pane showing that text; before
+' each prompt the host prints a palette or status bar pane whose text has changed.
 Imports System.Reflection
 
 Namespace AcadStandIn
@@ -191,6 +191,16 @@ Namespace AcadStandIn
             If p Is Nothing OrElse Not t.StartsWith("@") Then Return False
             Dim eq = t.IndexOf("="c)
             If eq > 0 Then SetValue(p, t.Substring(1, eq - 1).Trim(), t.Substring(eq + 1)) Else Click(p, t.Substring(1).Trim())
+            Return True
+        End Function
+
+        ''' <summary>An @ line typed at the command prompt that is the text of a shown status bar pane: clicks that pane.</summary>
+        Public Function ClickPane(line As String) As Boolean
+            Dim t = If(line, "").Trim()
+            If Not t.StartsWith("@") Then Return False
+            Dim pane = Autodesk.AutoCAD.ApplicationServices.Application.StatusBar.Panes.LastOrDefault(Function(x) x.Visible AndAlso x.Text.Trim() = t.Substring(1).Trim())
+            If pane Is Nothing Then Return False
+            pane.Click()
             Return True
         End Function
 
