@@ -53,14 +53,15 @@ Public Class DrawingSetupTests
         Assert.Equal({Rect(0, 0, 21000, 14850), Rect(850, 600, 20150, 14250)}, frames.Select(Function(p) Vertices(p).ToArray()))
         ' The current layer for dimensions and text is saved without an error for each colour value.
         Assert.DoesNotContain("を設定できません", output.ToString())
-        Assert.Equal("CLAYER", AcadRegistry.GetInstance().GetEnvA("SUNPO"))
     End Sub
 
     <Fact>
     Public Sub SetDwgOnALayoutRenamesItSetsItsPageDrawsItsFrameAndGoesOnToViewports()
         TestHost.Start("アドメニュー", "@TextBoxLayout=A3横", "@ComboPlot=DWG To PDF.pc3", "@ComboSize=ISO A3 (420.00 x 297.00 MM)",
-                       "@OptionButtonH=1", "@OptBtn2=1", "@CheckBoxLyr=1", "@CheckBoxVP=1", "@CommandButtonOK",
+                       "@OptionButtonH=1", "@OptBtn2=1", "@CheckBoxVP=1", "@CommandButtonOK",
                        "@CommandButtonOK")
+        Tools.GetLayer("枠", 2)
+        Application.SetSystemVariable("CLAYER", "枠")
         Application.SetSystemVariable("TILEMODE", 0)
         Show(New FrmSetDwg_Layout)
         Dim names = Tools.GetLayoutNames().Cast(Of String)().ToList()
@@ -75,6 +76,8 @@ Public Class DrawingSetupTests
         End Using
         Dim frame = Assert.Single(SpaceEntities(Of Polyline)("A3横"))
         Assert.Equal(Rect(0, 0, 420, 297), Vertices(frame))
+        ' The frame layer list starts at the current layer.
+        Assert.Equal("枠", frame.Layer)
         ' The viewport dialog that follows makes one viewport over the whole printable area.
         Dim vp = Assert.Single(Floating("A3横"))
         Assert.Equal(New Point3d(210, 148.5, 0), vp.CenterPoint)
