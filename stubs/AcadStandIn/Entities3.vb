@@ -440,10 +440,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Sub FreezeLayersInViewport(layerIds As IEnumerator)
             CheckWrite()
+            Dim ids As New List(Of ObjectId)
             While layerIds.MoveNext()
-                Dim id = DirectCast(layerIds.Current, ObjectId)
-                If Not _frozen.Contains(id) Then _frozen.Add(id)
+                ids.Add(DirectCast(layerIds.Current, ObjectId))
             End While
+            ' Only layers can be frozen: any other id (a null one too) refuses the whole list.
+            If ids.Any(Function(i) i.IsNull OrElse i.IsErased OrElse Not TypeOf i.Obj Is LayerTableRecord) Then Throw New Runtime.Exception(ErrorStatus.InvalidInput, "not a layer")
+            For Each frozenId In ids
+                If Not _frozen.Contains(frozenId) Then _frozen.Add(frozenId)
+            Next
         End Sub
         Public Sub ThawLayersInViewport(layerIds As IEnumerator)
             CheckWrite()
