@@ -398,6 +398,20 @@ Public Class AddsTests
     End Sub
 
     <Fact>
+    Public Sub J_TheLayoutDialogSavesAPageSetupInADrawingWithNoneAndOffersItNextTime()
+        Dim output = TestHost.Start("アドメニュー", "@CheckBoxPSsave=1", "@TextBoxPSsave=A3保存", "@CommandButtonOK",
+                                    "@ComboBoxPS=A3保存", "@OK", "@CommandButtonCancel")
+        Application.SetSystemVariable("TILEMODE", 0)
+        For i = 1 To 2
+            Using frm As New valdaria.FrmSetDwg_Layout
+                Application.ShowModalDialog(frm)
+            End Using
+        Next
+        Assert.Equal("A3保存", Assert.Single(PlotTools.GetPageSetup())(0))
+        Assert.Contains("○ 印刷の尺度：--------------------1/1", output.ToString())
+    End Sub
+
+    <Fact>
     Public Sub J_PlotToolsSetTheLayoutsPlotterAndPaperAndRefuseAnUnknownPlotter()
         TestHost.Start()
         Assert.Contains("DWG To PDF.pc3", PlotTools.GetPlotDeviceList().Cast(Of String)())

@@ -360,7 +360,7 @@ Partial Class FrmSetDwg_Layout
         Me.ComboBoxPS.Location = New System.Drawing.Point(72, 32)
         Me.ComboBoxPS.Name = "ComboBoxPS"
         Me.ComboBoxPS.Size = New System.Drawing.Size(192, 20)
-        Me.ComboBoxPS.Sorted = True
+        Me.ComboBoxPS.Sorted = False
         Me.ComboBoxPS.TabIndex = 3
         '
         'CommandButtonPSR

@@ -463,7 +463,8 @@ Public Class FrmSetDwg_Layout
             End If
             '設定済みのページ設定名を検索　変更
             For Cnt = 0 To UBound(PageSetup)
-                If strConfig = PageSetup(Cnt)(0).ToString Then
+                ' An empty first slot means the drawing has no page setups (as at load).
+                If IsNothing(PageSetup(Cnt)) = False AndAlso strConfig = PageSetup(Cnt)(0).ToString Then
                     intButton = MsgBox("ページ設定 " & strConfig & " は既に定義されています。" & vbCrLf & _
                                        "再定義しますか？" & vbCrLf, _
                                        vbYesNo + MsgBoxStyle.Critical + vbQuestion, My.Settings.AppName)
