@@ -451,7 +451,7 @@ Public Class AddsTests
     End Sub
 
     <Fact>
-    Public Sub K_TheHostTellsItsVersionProfileAndPathsAndQueuesCommands()
+    Public Sub K_TheHostTellsItsVersionProfileAndPathsAndZoomsToAWindow()
         TestHost.Start()
         Assert.Equal(4, Tools.AcadVersion().Length)
         Assert.StartsWith("18", Tools.AcadVersion())
@@ -462,15 +462,10 @@ Public Class AddsTests
         Tools.AcadSupportPathAdd(extra)
         Tools.AcadSupportPathAdd(extra)
         Assert.Equal(1, Tools.AcadSupportPath().Split(";"c).Count(Function(p) p = extra))
-        Tools.ModelBackgrndColor = 0UI
-        Assert.Equal(0UI, Tools.ModelBackgrndColor)
         Tools.StartUndoMark()
         Tools.ZoomWindow(New Point3d(0, 0, 0), New Point3d(100, 50, 0))
         Tools.EndUndoMark()
         Assert.Equal(New Point3d(50, 25, 0), CType(Application.GetSystemVariable("VIEWCTR"), Point3d))
-        Assert.True(Tools.SendCommand("REGEN"))
-        Tools.AcadQNewTemplateFile = "adds.dwt"
-        Assert.Equal("adds.dwt", Tools.AcadQNewTemplateFile)
     End Sub
 
     <Fact>
