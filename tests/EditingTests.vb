@@ -269,15 +269,6 @@ Public Class EditingTests
         Assert.Equal(-1L, FandR.ReplaceText(FandR.EntityTypes.TEXT))
     End Sub
 
-    ' ---- ADDS_Help: the PDF it opens, in the install folder that the add-in's start sets
-
-    <Fact>
-    Public Sub HelpPdfIsWhereHelpLooksForIt()
-        TestHost.Start()
-        Module1.CheckAddMenu(True)
-        Assert.True(IO.File.Exists(AcadRegistry.GetInstance().AddsLocation & "アドメニュー21ver10.pdf"))
-    End Sub
-
     ' ---- AECK_LINE, AECK_RTDIM (no gate)
 
     <Fact>

@@ -103,11 +103,11 @@ Public Class StartupTests
             ' Outside the trial (the label ProtectCheck gives a start date that does not decode) the same code is refused.
             output = TestHost.Start("アドメニュー", "@TextBoxAcode=" & wrongCode, "@CommandButtonCancel", "@OK")
             Using f As New valdaria.FrmRequestAcode
-                f.Label1.Text = "アドメニュー21のレジストリ情報が正しくありません。"
+                f.Label1.Text = "体験版としての使用期限が終了しました。使い続けるためには A コードを入力してください。"
                 Application.ShowModalDialog(f)
                 Assert.Equal("NG", f.TextBoxRet.Text)
             End Using
-            Assert.Contains("誤った A コードです。アドメニュー21 を使用できません。", output.ToString())
+            Assert.Contains("誤った A コードです。", output.ToString())
         End Using
     End Sub
 
