@@ -93,6 +93,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Runtime.DisposableWrapper
         Friend ReadOnly Objects As New Dictionary(Of Long, DBObject)
         Friend NextHandle As Long = 1
+        Friend WantedHandle As Long
         Friend ReadOnly Vars As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly _tm As TransactionManager
         Public Event ObjectAppended As EventHandler
@@ -221,7 +222,14 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             If o._db IsNot Nothing AndAlso o._db IsNot Me Then Throw New Runtime.Exception(ErrorStatus.WrongDatabase)
             If o._db Is Nothing Then
                 o._db = Me
-                o._handle = NextHandle : NextHandle += 1
+                ' A drawing read from a file keeps the handles it was saved with, where they are free.
+                If WantedHandle > 0 AndAlso Not Objects.ContainsKey(WantedHandle) Then
+                    o._handle = WantedHandle
+                    NextHandle = Math.Max(NextHandle, WantedHandle + 1)
+                Else
+                    o._handle = NextHandle : NextHandle += 1
+                End If
+                WantedHandle = 0
                 o._slot = New ObjectSlot With {.Obj = o}
                 Objects(o._handle) = o
                 o._owner = owner

@@ -160,6 +160,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     If Not bt.Has(kv("block")) Then bt.AddRaw(New BlockTableRecord() With {.Name = kv("block")}, db)
                     space = DirectCast(bt(kv("block")).Obj, BlockTableRecord)
                 End If
+                Dim h As Long
+                If Long.TryParse(t(0), Globalization.NumberStyles.HexNumber, CultureInfo.InvariantCulture, h) Then db.WantedHandle = h
                 space.AppendRaw(e)
             Next
         End Sub
