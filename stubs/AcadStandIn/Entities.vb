@@ -170,6 +170,20 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 _defaultsSet = True
             End If
         End Sub
+        ''' <summary>A text style's id by name in this entity's database (or the working one); the current style when unset.</summary>
+        Friend Function TextStyleIdOf(style As String) As ObjectId
+            Dim db = If(_db, HostApplicationServices.WorkingDatabase)
+            If db Is Nothing Then Return ObjectId.Null
+            Return db.TableId(db.TextStyleTableId, If(style, db.VarStr("TEXTSTYLE")))
+        End Function
+        ''' <summary>The given dimension style, or the current one when none is set.</summary>
+        Friend Function DimStyleOr(style As ObjectId) As ObjectId
+            If style.IsNull Then
+                Dim db = If(_db, HostApplicationServices.WorkingDatabase)
+                If db IsNot Nothing Then Return db.Dimstyle
+            End If
+            Return style
+        End Function
         Friend Function IsOnLockedLayer() As Boolean
             Dim lid = LayerId
             Return Not lid.IsNull AndAlso DirectCast(lid.Obj, LayerTableRecord).IsLocked

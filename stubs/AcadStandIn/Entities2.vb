@@ -102,9 +102,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property TextStyleId As ObjectId
             Get
-                Dim db = If(_db, HostApplicationServices.WorkingDatabase)
-                If db Is Nothing Then Return ObjectId.Null
-                Return db.TableId(db.TextStyleTableId, If(_style, db.VarStr("TEXTSTYLE")))
+                Return TextStyleIdOf(_style)
             End Get
             Set(value As ObjectId)
                 CheckWrite() : _style = DirectCast(value.Obj, TextStyleTableRecord).Name
@@ -279,9 +277,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property TextStyleId As ObjectId
             Get
-                Dim db = If(_db, HostApplicationServices.WorkingDatabase)
-                If db Is Nothing Then Return ObjectId.Null
-                Return db.TableId(db.TextStyleTableId, If(_style, db.VarStr("TEXTSTYLE")))
+                Return TextStyleIdOf(_style)
             End Get
             Set(value As ObjectId)
                 CheckWrite() : _style = DirectCast(value.Obj, TextStyleTableRecord).Name
@@ -711,11 +707,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property DimensionStyle As ObjectId
             Get
-                If _style.IsNull Then
-                    Dim db = If(_db, HostApplicationServices.WorkingDatabase)
-                    If db IsNot Nothing Then Return db.Dimstyle
-                End If
-                Return _style
+                Return DimStyleOr(_style)
             End Get
             Set(value As ObjectId)
                 CheckWrite() : _style = value

@@ -104,11 +104,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Property DimensionStyle As ObjectId
             Get
-                If _style.IsNull Then
-                    Dim db = If(_db, HostApplicationServices.WorkingDatabase)
-                    If db IsNot Nothing Then Return db.Dimstyle
-                End If
-                Return _style
+                Return DimStyleOr(_style)
             End Get
             Set(value As ObjectId)
                 CheckWrite() : _style = value
