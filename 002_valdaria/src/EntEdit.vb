@@ -176,7 +176,7 @@ Module EntEdit
                                     ' from the first center.
                                     For i = 0 To num - 2
                                         fisDia += newDia
-                                        sp += newdist * direct
+                                        If Math.Abs(newdist) > 0.0001 Then sp += newdist * direct
 
                                         SolneviaAddCircle(sp, fisDia / 2, "", Nothing, "", 1, LineWeight.ByLayer, adds.Tools.IsPaperSpace(), 1)
                                     Next
@@ -319,8 +319,8 @@ Module EntEdit
                                     newdist6 = secLineep.DistanceTo(lineep) / linenum
                                     For m = 0 To linenum - 2
 
-                                        secLinesp += newdist5 * linedirect
-                                        secLineep += newdist6 * linedirect2
+                                        If Math.Abs(newdist5) > 0.0001 Then secLinesp += newdist5 * linedirect
+                                        If Math.Abs(newdist6) > 0.0001 Then secLineep += newdist6 * linedirect2
 
                                         SolneviaAddLine(secLinesp, secLineep, "", Nothing, "", 1, LineWeight.ByLayer, adds.Tools.IsPaperSpace(), 1)
                                     Next
