@@ -106,6 +106,7 @@ Public Class EditingTests
         Assert.Equal({120.0, 180.0}, dims.Select(Function(x) Math.Round(x.Measurement, 9)))
         Assert.Equal({P(0, 0), P(120, 0)}, dims.Select(Function(x) x.XLine1Point))
         Assert.All(dims, Sub(x) Assert.Equal(P(0, -20), x.DimLinePoint))
+        Assert.All(dims, Sub(x) Assert.Equal(AnnotativeStates.False, x.Annotative))
     End Sub
 
     <Fact>
@@ -123,6 +124,7 @@ Public Class EditingTests
         Assert.Equal(250.0, d.Measurement, 9)
         Assert.Equal(P(0, -20), d.DimLinePoint)
         Assert.Equal(0.7, d.Dimasz, 9)
+        Assert.Equal(AnnotativeStates.False, d.Annotative)
         Assert.DoesNotContain("(Error)", out.ToString())
     End Sub
 

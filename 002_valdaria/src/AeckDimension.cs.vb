@@ -166,7 +166,7 @@ Module AeckDimension
 						LO_Pnt = UcsToWcs(LO_Pnt)
 
 						Dim AnnoType As AnnotativeStates = AnnotativeStates.True
-						If getDimStyleAnno(LO_DimStyleName) Then
+						If Not getDimStyleAnno(LO_DimStyleName) Then
 							AnnoType = AnnotativeStates.False
 						End If
 
@@ -320,7 +320,7 @@ Module AeckDimension
 				End If
 
 				Dim AnnoType As AnnotativeStates = AnnotativeStates.True
-				If getDimStyleAnno(LO_DimStyleName) Then
+				If Not getDimStyleAnno(LO_DimStyleName) Then
 					AnnoType = AnnotativeStates.False
 				End If
 
