@@ -195,6 +195,7 @@ Public Class FrmColumn
         Dim int_col_mk_y As Double              '柱中心位置（Y)
         Dim int_col_xl As Double                '外側から破線までの距離(左側）
         Dim int_col_xr As Double                '外側から破線までの距離(右側）
+        Dim int_col_yu As Double                '外側から破線までの距離(上側）
         Dim int_col_yd As Double                '外側から破線までの距離(下側）
         Dim dim_offset As Double                '柱端からの寸法距離
         Dim col_layer As String                 '柱の画層
@@ -209,11 +210,13 @@ Public Class FrmColumn
 
         int_col_x = CDbl(TextBoxX.Text)         '柱の幅（X)
         int_col_y = CDbl(TextBoxY.Text)         '柱の幅（Y)
+        If TabControl1.SelectedIndex = 1 Then int_col_y = int_col_x   '丸柱は直径が両方向の幅
         int_col_mk_x = CDbl(TextBoxX1.Text)     '柱中心位置（X)
         int_col_mk_y = CDbl(TextBoxY1.Text)     '柱中心位置（Y)
 
         int_col_xl = CDbl(TextBoxXL.Text)       '外側から破線までの距離(左側）
         int_col_xr = CDbl(TextBoxXR.Text)       '外側から破線までの距離(右側）
+        int_col_yu = CDbl(TextBoxYU.Text)       '外側から破線までの距離(上側）
         int_col_yd = CDbl(TextBoxYD.Text)       '外側から破線までの距離(下側）
 
         dim_offset = 300                        '柱端からの寸法距離
@@ -278,7 +281,7 @@ Public Class FrmColumn
                 'オブジェクト名取得
                 Dim objid As ObjectIdCollection
 
-                objid = DrawingColumnR(pt, int_col_x, int_col_y, int_col_xl, int_col_xr, int_col_yd, col_layer, col_layer2, flgDrawType)
+                objid = DrawingColumnR(pt, int_col_x, int_col_y, int_col_xl, int_col_xr, int_col_yu, int_col_yd, col_layer, col_layer2, flgDrawType)
 
 
                 ' When no objects come back, no dimensions are drawn for this pick.

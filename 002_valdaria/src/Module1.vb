@@ -604,7 +604,7 @@ Public Module Module1
     ''' (300,200).
     ''' </summary>
     Friend Function DrawingColumnR(ByVal CPnt As Point3d, ByVal dblX As Double, ByVal dblY As Double, _
-                                   ByVal dblXL As Double, ByVal dblXR As Double, ByVal dblYD As Double, _
+                                   ByVal dblXL As Double, ByVal dblXR As Double, ByVal dblYU As Double, ByVal dblYD As Double, _
                                     ByVal LyrHashira As String, ByVal LyrHasen As String, ByVal blnHasen As Boolean) As ObjectIdCollection
         DrawingColumnR = Nothing
         DrawingColumnR = New ObjectIdCollection
@@ -632,12 +632,12 @@ Public Module Module1
 
             If blnHasen Then
 
-                ' The outer outline grows by dblXL on the left, dblXR on the right, and dblYD at
-                ' both top and bottom. With dblXL 100, its left edge is at -400.
+                ' The outer outline grows by dblXL on the left, dblXR on the right, dblYU at the
+                ' top and dblYD at the bottom. With dblXL 100, its left edge is at -400.
                 pnt1 = Tools.UcsToWcs(New Point3d(CPnt.X - (dblX / 2 + dblXL), CPnt.Y - (dblY / 2 + dblYD), 0))
                 pnt2 = Tools.UcsToWcs(New Point3d(CPnt.X + (dblX / 2 + dblXR), CPnt.Y - (dblY / 2 + dblYD), 0))
-                pnt3 = Tools.UcsToWcs(New Point3d(CPnt.X + (dblX / 2 + dblXR), CPnt.Y + (dblY / 2 + dblYD), 0))
-                pnt4 = Tools.UcsToWcs(New Point3d(CPnt.X - (dblX / 2 + dblXL), CPnt.Y + (dblY / 2 + dblYD), 0))
+                pnt3 = Tools.UcsToWcs(New Point3d(CPnt.X + (dblX / 2 + dblXR), CPnt.Y + (dblY / 2 + dblYU), 0))
+                pnt4 = Tools.UcsToWcs(New Point3d(CPnt.X - (dblX / 2 + dblXL), CPnt.Y + (dblY / 2 + dblYU), 0))
 
                 ' The column outline moves to LyrHasen, and the enlarged outline takes the column
                 ' layer.
