@@ -122,6 +122,19 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub DashedColumnOutlineTakesEachSidesDistanceAndARoundColumnItsDiameterBothWays()
+        TestHost.Start("アドメニュー", "@RadioButton2=1", "@TextBoxX=600", "@TextBoxY=400", "@TextBoxX1=300", "@TextBoxY1=200",
+                       "@TextBoxXL=50", "@TextBoxXR=100", "@TextBoxYU=150", "@TextBoxYD=80",
+                       "@CheckDimU=0", "@CheckDimD=0", "@CheckDimL=0", "@CheckDimR=0", "@CheckBoxDraw=0", "@ButtonOK", "0,3000",
+                       "@TabControl1=TabPage2", "@RadioButton1=1", "@TextBoxX=500", "@TextBoxX1=250", "@TextBoxY1=250", "@ButtonOK", "2000,0")
+        Show(New FrmColumn)
+        Dim outline = Ents(Of Polyline)()(1)
+        Assert.Equal({New Point2d(-350, 2720), New Point2d(400, 2720), New Point2d(400, 3350), New Point2d(-350, 3350)}, Vertices(outline))
+        Dim round = Assert.Single(Ents(Of Circle)())
+        Assert.Equal(New Point3d(2000, 0, 0), round.Center)
+    End Sub
+
+    <Fact>
     Public Sub BeamHangsFromThePickWithItsWidthDimensionsBelow()
         TestHost.Start("アドメニュー", "@RadioButton1=1", "@TextBoxW=300", "@TextBoxH=600", "@TextBoxXL=150", "@TextBoxXR=150", "@TextBoxSL=150",
                        "@CheckDimD=1", "@CheckDimL=0", "@CheckDimR=0", "@CheckBox1=0", "@ButtonOK", "0,0")
@@ -202,6 +215,20 @@ Public Class ConstructionTests
         Dim made = NewCircles(c1, c2)
         Assert.Equal({20.0, 40, 60, 80}, made.Select(Function(c) Math.Round(c.Center.X, 6)))
         Assert.Equal({12.0, 14, 16, 18}, made.Select(Function(c) Math.Round(c.Diameter, 6)))
+    End Sub
+
+    <Fact>
+    Public Sub CopyDivideKeepsACentreOrEndPointTheTwoObjectsShare()
+        TestHost.Start()
+        Dim c1 = SolneviaAddCircle(New Point3d(300, 300, 0), 10), c2 = SolneviaAddCircle(New Point3d(300, 300, 0), 20)
+        Dim l1 = SolneviaAddLine(New Point3d(500, 0, 0), New Point3d(600, 0, 0)), l2 = SolneviaAddLine(New Point3d(500, 0, 0), New Point3d(500, 100, 0))
+        Feed(H(c1), H(c2), "2", H(l1), H(l2), "2")
+        EntEdit.SOLNEVIA_CopyDev()
+        EntEdit.SOLNEVIA_CopyDev()
+        Dim made = NewCircles(c1, c2).Single()
+        Assert.Equal({New Point3d(300, 300, 0), New Point3d(500, 0, 0), New Point3d(550, 50, 0)},
+                     {made.Center, Ents(Of Line)().Last().StartPoint, Round(Ents(Of Line)().Last().EndPoint)})
+        Assert.Equal(15.0, made.Radius, 9)
     End Sub
 
     <Fact>
