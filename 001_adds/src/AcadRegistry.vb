@@ -209,6 +209,7 @@ Public Class AcadRegistry
                 _acadProductName = String.Empty
             End Try
         End Try
+        If _acadProductName = String.Empty Then _acadProductName = acadName
         Try
             _acadCurrentProfileName = Tools.AcadActiveProfileName()
         Catch

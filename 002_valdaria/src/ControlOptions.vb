@@ -72,8 +72,10 @@ Public Class ControlOptions
                 ' old values.
                 Dim Flg As Boolean = False
                 If CheckBoxRibbon.Checked = True Then
+                    AcadReg.SetEnvA("adds_UseRibbon", "1")
                     SysVar.SysVarString("WSCURRENT") = "アドメニュー"
                 Else
+                    AcadReg.SetEnvA("adds_UseRibbon", "0")
                     If AcadReg.GetEnvA("adds_UseToolbar") = "1" And AcadReg.GetEnvA("adds_UseMenubar") = "1" Then
                         SysVar.SysVarString("WSCURRENT") = "アドメニュー クラッシック"
                         Flg = True
