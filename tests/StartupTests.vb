@@ -31,6 +31,7 @@ Public Class StartupTests
             Dim text = output.ToString()
             Assert.Contains("アドメニュー のシステムディレクトリは " & TestHost.SupportFolder, text)
             Assert.Contains("初期化しました", text)
+            Assert.Equal("AutoCAD 2010", adds.AcadRegistry.GetInstance().AcadProductName)
             Assert.True(File.Exists(Path.Combine(adds.AcadRegistry.GetInstance().AddsLocation.TrimEnd("\"c), "add.ver")))
             Assert.Contains(Path.Combine(TestHost.SupportFolder, "LISP"), Application.SupportPaths)
             Assert.Equal(tabs + 1, OptionTabs().Count)
@@ -47,6 +48,18 @@ Public Class StartupTests
         Finally
             valdaria.ControlOptions.RemoveTabDialog()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheUsersDataFilesAreCopiedOnceSoTheirLayerToolbarStays()
+        Dim reg = adds.AcadRegistry.GetInstance()
+        StartWithAddsMenu("アドメニュー")
+        valdaria.Module1.CheckAddMenu()
+        valdaria.Module1.CheckAddMenu()
+        Dim userMenu = Path.Combine(reg.AddsAppData, "AddLayers.cuix")
+        File.AppendAllText(userMenu, "<!-- layer flyout -->")
+        valdaria.Module1.CheckAddMenu()
+        Assert.EndsWith("<!-- layer flyout -->", File.ReadAllText(userMenu))
     End Sub
 
     <Fact>
@@ -71,6 +84,7 @@ Public Class StartupTests
         reg.SetEnvA("adds_UseAddmenu", "1")
         ' Loaded into the box the designer ticks, then left alone: OK writes it back and asks nothing.
         reg.SetEnvA("adds_UseAnno", "0")
+        reg.SetEnvA("adds_UseRibbon", "0")
         valdaria.ControlOptions.AddTabDialog()
         Try
             CommandRegistry.RunInput()
@@ -81,6 +95,7 @@ Public Class StartupTests
         Assert.Equal("0", reg.GetEnvA("adds_UseAnno"))
         Assert.Equal("1", reg.GetEnvA("adds_UseToolbar"))
         Assert.Equal("0", reg.GetEnvA("adds_UseMenubar"))
+        Assert.Equal("1", reg.GetEnvA("adds_UseRibbon"))
         Assert.Equal(1, CInt(Application.GetSystemVariable("SAVEFIDELITY")))
         Assert.Equal("アドメニュー", CStr(Application.GetSystemVariable("WSCURRENT")))
         Dim group = DirectCast(Application.AcadApplication, Autodesk.AutoCAD.Interop.AcadApplication).MenuGroups.Item("ADDS")
