@@ -83,6 +83,13 @@ Public Class DrawingSetupTests
         Assert.Equal(New Point3d(210, 148.5, 0), vp.CenterPoint)
         Assert.Equal(420.0, vp.Width, 9)
         Assert.Equal(297.0, vp.Height, 9)
+
+        ' A new layout is made current, and its frame goes into its own paper space.
+        HostIO.Input = New StringReader(String.Join(vbLf, "@CheckBoxLayout=1", "@TextBoxLayout=A4縦", "@OptionButtonV=1", "@OptBtn2=1", "@CheckBoxVP=0", "@CommandButtonOK"))
+        Show(New FrmSetDwg_Layout)
+        Assert.Equal("A4縦", LayoutManager.Current.CurrentLayout)
+        Assert.Single(SpaceEntities(Of Polyline)("A4縦"))
+        Assert.Single(SpaceEntities(Of Polyline)("A3横"))
     End Sub
 
     ' ---------------------------------------------------------------- ADDS_SETVIEWPORTS

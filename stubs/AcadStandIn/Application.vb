@@ -160,6 +160,7 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                 Case "CTAB" : AppVars("CVPORT") = CShort(If(CStr(v) = "Model", 2, 1))
             End Select
             If db IsNot Nothing AndAlso db.Vars.ContainsKey(name) Then db.Vars(name) = v Else AppVars(name) = v
+            If db IsNot Nothing AndAlso {"CTAB", "TILEMODE"}.Contains(name.ToUpperInvariant()) Then db.MakePaperSpaceCurrent()
             RaiseEvent SystemVariableChanged(Nothing, New SystemVariableChangedEventArgs(name, True))
         End Sub
 

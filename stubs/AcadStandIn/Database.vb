@@ -448,6 +448,19 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return DirectCast(ld.GetAt(tab).Obj, Layout).BlockTableRecordId
             End Get
         End Property
+        ''' <summary>As in AutoCAD, *Paper_Space is the current layout's block: switching layouts swaps the block names.</summary>
+        Friend Sub MakePaperSpaceCurrent()
+            Dim ld = DirectCast(LayoutDictionaryId.Obj, DBDictionary)
+            If TileMode OrElse Not ld.Contains(VarStr("CTAB")) Then Return
+            Dim bt = DirectCast(BlockTableId.Obj, BlockTable)
+            Dim btr = DirectCast(DirectCast(ld.GetAt(VarStr("CTAB")).Obj, Layout).BlockTableRecordId.Obj, BlockTableRecord)
+            Dim ps = DirectCast(bt(BlockTableRecord.PaperSpace).Obj, BlockTableRecord)
+            If btr Is ps Then Return
+            bt._records(btr._name) = ps.ObjectId
+            bt._records(BlockTableRecord.PaperSpace) = btr.ObjectId
+            ps._name = btr._name
+            btr._name = BlockTableRecord.PaperSpace
+        End Sub
         Public ReadOnly Property PaperSpaceVportId As ObjectId
             Get
                 Dim btr = DirectCast(CurrentSpaceId.Obj, BlockTableRecord)
