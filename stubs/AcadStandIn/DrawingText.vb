@@ -69,6 +69,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim bt = DirectCast(db.BlockTableId.Obj, BlockTable)
             Dim ms = DirectCast(bt(BlockTableRecord.ModelSpace).Obj, BlockTableRecord)
             Dim lt = DirectCast(db.LayerTableId.Obj, LayerTable)
+            ' Records made while reading (layers, blocks, attributes) take handles above those the lines show.
+            For Each raw In lines
+                Dim shown As Long
+                If Long.TryParse(raw.Trim().Split(" "c)(0), NumberStyles.HexNumber, CultureInfo.InvariantCulture, shown) Then db.NextHandle = Math.Max(db.NextHandle, shown + 1)
+            Next
             For Each raw In lines
                 Dim line = raw.Trim()
                 If line = "" Then Continue For
@@ -133,8 +138,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                             ml._leaders.Add(New List(Of Integer) From {ml._lines.Count})
                             ml._lines.Add(ln.Split(";"c).Select(Function(p) P3(p)).ToList())
                         Next
-                        If kv.ContainsKey("text") Then ml._mtext = New MText() With {._loc = P3(g("textlocation", "0,0")), ._h = D(g("height", "4")), ._contents = g("text", "")}
+                        If kv.ContainsKey("text") Then ml._mtext = New MText() With {._loc = P3(g("textlocation", "0,0")), ._contents = g("text", "")} : ml.TextHeight = D(g("height", "4"))
                         e = ml
+                    Case "BlockReference"
+                        If Not bt.Has(g("name", "")) Then bt.AddRaw(New BlockTableRecord() With {.Name = g("name", "")}, db)
+                        Dim sc = P3(g("scale", "1,1,1"))
+                        e = New BlockReference(P3(g("position", "0,0")), bt(g("name", ""))) With {._rot = D(g("rotation", "0")) * Math.PI / 180, ._scale = New Scale3d(sc.X, sc.Y, sc.Z)}
                     Case "Table"
                         Dim tb As New Table() With {.Position = P3(g("position", "0,0"))}
                         For Each row In g("cells", "").Split("|"c)
@@ -163,6 +172,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Dim h As Long
                 If Long.TryParse(t(0), Globalization.NumberStyles.HexNumber, CultureInfo.InvariantCulture, h) Then db.WantedHandle = h
                 space.AppendRaw(e)
+                ' attr:TAG="value": an attribute of the insert, placed as its block's definition of that tag places it
+                For Each a In attrs
+                    Dim br = DirectCast(e, BlockReference)
+                    Dim ar As New AttributeReference(br.Position, "", a.Key, ObjectId.Null) With {._layer = br._layer}
+                    Dim def = DirectCast(br._btr.Obj, BlockTableRecord).EntityIds.Select(Function(i) TryCast(i.Obj, AttributeDefinition)).FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.Tag = a.Key)
+                    If def IsNot Nothing Then ar.SetAttributeFromBlock(def, br.BlockTransform)
+                    ar._text = a.Value
+                    db.AddObject(ar, br.ObjectId) : br._attrs.Add(ar.ObjectId)
+                Next
             Next
         End Sub
     End Module
