@@ -109,7 +109,9 @@ Public Class ConstructionTests
 
     <Fact>
     Public Sub ColumnIsCentredOnThePickWithSplitAndOverallDimensions()
-        TestHost.Start("アドメニュー", "@RadioButton1=1", "@TextBoxX=600", "@TextBoxY=600", "@TextBoxX1=300", "@TextBoxY1=300",
+        ' An empty width box that loses focus throws in its handler; the dialog goes on to its own check.
+        Dim output = TestHost.Start("アドメニュー", "@TextBoxX=", "@TextBoxY=600", "@ButtonOK", "@OK",
+                       "@RadioButton1=1", "@TextBoxX=600", "@TextBoxY=600", "@TextBoxX1=300", "@TextBoxY1=300",
                        "@CheckDimU=1", "@CheckDimD=0", "@CheckDimL=0", "@CheckDimR=0", "@CheckBoxDraw=0", "@ButtonOK", "0,0")
         Application.SetSystemVariable("DIMSCALE", 100.0)
         Application.SetSystemVariable("DIMDLI", 3.75)
@@ -119,6 +121,7 @@ Public Class ConstructionTests
         Dim dims = Ents(Of RotatedDimension)()
         Assert.Equal({300.0, 300.0, 600.0}, dims.Select(Function(d) Math.Round(d.Measurement, 6)))
         Assert.Equal({675.0, 675.0, 1050.0}, dims.Select(Function(d) Math.Round(d.DimLinePoint.Y, 6)))
+        Assert.Contains("柱の幅(X)を入力してください", output.ToString())
     End Sub
 
     <Fact>

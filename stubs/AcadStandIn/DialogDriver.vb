@@ -50,10 +50,21 @@ Namespace AcadStandIn
         ''' <summary>Starts the timer that drives dialogs on this thread (the one that shows them). Message boxes
         ''' the code shows by itself are driven once this has run on its thread (CommandRegistry.Run does).</summary>
         Public Sub Start()
+            If Not _catching Then AddHandler Application.ThreadException, AddressOf OnThreadException : _catching = True
             If _timer IsNot Nothing Then Return
             _timer = New Timer() With {.Interval = 15}
             AddHandler _timer.Tick, AddressOf OnTick
             _timer.Start()
+        End Sub
+
+        Private _catching As Boolean
+
+        ''' <summary>An exception from a dialog's event handler in its message loop: as AutoCAD's unhandled-exception
+        ''' box, it is shown and the dialog goes on.</summary>
+        Private Sub OnThreadException(sender As Object, e As Threading.ThreadExceptionEventArgs)
+            CommandLine.EnsureNewLine()
+            CommandLine.WriteLine("(unhandled exception: " & e.Exception.GetType().Name & ": " & e.Exception.Message & ")")
+            Console.Error.WriteLine(e.Exception.ToString())
         End Sub
 
         ' ------------------------------------------------------------------ the loop
