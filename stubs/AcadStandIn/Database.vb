@@ -450,12 +450,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         ''' <summary>As in AutoCAD, *Paper_Space is the current layout's block: switching layouts swaps the block names.</summary>
         Friend Sub MakePaperSpaceCurrent()
-            Dim ld = DirectCast(LayoutDictionaryId.Obj, DBDictionary)
-            If TileMode OrElse Not ld.Contains(VarStr("CTAB")) Then Return
             Dim bt = DirectCast(BlockTableId.Obj, BlockTable)
-            Dim btr = DirectCast(DirectCast(ld.GetAt(VarStr("CTAB")).Obj, Layout).BlockTableRecordId.Obj, BlockTableRecord)
+            Dim btr = DirectCast(CurrentSpaceId.Obj, BlockTableRecord)
             Dim ps = DirectCast(bt(BlockTableRecord.PaperSpace).Obj, BlockTableRecord)
-            If btr Is ps Then Return
+            If btr Is ps OrElse btr.ObjectId = bt(BlockTableRecord.ModelSpace) Then Return
             bt._records(btr._name) = ps.ObjectId
             bt._records(BlockTableRecord.PaperSpace) = btr.ObjectId
             ps._name = btr._name
