@@ -226,12 +226,19 @@ Public Class AcadRegistry
             End Try
         End Try
         Try
-            ' The current user key is tried only when reading the machine key throws. A missing
-            ' machine key leaves the location empty.
+            ' The current user key is tried when the machine key gives no location or when
+            ' reading it throws.
             _rootKey4 = My.Computer.Registry.LocalMachine.OpenSubKey(_AddRootKey1)
             If Not IsNothing(_rootKey4) Then
                 _addsLocation = CStr(_rootKey4.GetValue("Location"))
                 _rootKey4.Close()
+            End If
+            If String.IsNullOrEmpty(_addsLocation) Then
+                _rootKey4 = My.Computer.Registry.CurrentUser.OpenSubKey(_AddRootKey1)
+                If Not IsNothing(_rootKey4) Then
+                    _addsLocation = CStr(_rootKey4.GetValue("Location"))
+                    _rootKey4.Close()
+                End If
             End If
         Catch
             AcadMessage("_addsLocation でエラー")
