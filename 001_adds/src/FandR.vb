@@ -44,6 +44,7 @@ Public Class FandR
 
         Dim database As adsx.Database = acAppApp.DocumentManager.MdiActiveDocument.Database
         Dim transactionManager As adsx.TransactionManager = database.TransactionManager
+        Dim blnFailed As Boolean = False
         Dim ed As aesl.Editor = acAppApp.DocumentManager.MdiActiveDocument.Editor
         Dim lngReplaceCount As Long = 0
 
@@ -167,12 +168,14 @@ Public Class FandR
                         ' object. The count becomes -1 and the loop still goes on to the remaining
                         ' ids.
                         lngReplaceCount = -1
+                        blnFailed = True
                         ta.Abort()
                         Ae.ErrMessage(ex, "")
                     Finally
                         ta.Dispose()
                     End Try
                 Next objID
+                If blnFailed Then lngReplaceCount = -1
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             lngReplaceCount = -1
