@@ -103,7 +103,7 @@ Public Function StartInsert(ByVal JigBlockName As String) As adsx.ObjectId
         ' return NoChange.
         jig.JigPromptCounter = 0
 
-        Dim dLock As adsL.DocumentLock = acAppApp.DocumentManager.MdiActiveDocument.LockDocument()
+        Using dLock As adsL.DocumentLock = acAppApp.DocumentManager.MdiActiveDocument.LockDocument()
 
         Dim res As adJig.PromptResult
         res = ed.Drag(jig)
@@ -118,7 +118,7 @@ Public Function StartInsert(ByVal JigBlockName As String) As adsx.ObjectId
             End If
             Dim tm As adsx.TransactionManager = db.TransactionManager
             If res.Status = adJig.PromptStatus.OK Then
-                Dim ta As adsx.Transaction = tm.StartTransaction
+                Using ta As adsx.Transaction = tm.StartTransaction
                 Dim bt As adsx.BlockTable = _
                 CType(ta.GetObject(db.BlockTableId, adsx.OpenMode.ForRead, False), adsx.BlockTable)
                 Dim btr As adsx.BlockTableRecord = _
@@ -132,8 +132,11 @@ Public Function StartInsert(ByVal JigBlockName As String) As adsx.ObjectId
                 ta.AddNewlyCreatedDBObject(jig.BlockReference, True)
                 retID = jig.BlockReference.ObjectId
                 ta.Commit()
+                End Using
             End If
         End If
+        If retID.IsNull Then jig.BlockReference.Dispose()
+        End Using
 
     End If
     Return retID
@@ -147,7 +150,7 @@ End Function
 Private Shared Function GetBlockId(ByVal db As adsx.Database, _
                    ByVal name As String) As adsx.ObjectId
     Dim retId As adsx.ObjectId = adsx.ObjectId.Null
-    Dim tr As adsx.Transaction = db.TransactionManager.StartTransaction()
+    Using tr As adsx.Transaction = db.TransactionManager.StartTransaction()
 
     Dim bt As adsx.BlockTable
     bt = CType(tr.GetObject(db.BlockTableId, adsx.OpenMode.ForRead), adsx.BlockTable)
@@ -173,6 +176,7 @@ Private Shared Function GetBlockId(ByVal db As adsx.Database, _
         End If
     End If
     tr.Commit()
+    End Using
     Return retId
 End Function
 
