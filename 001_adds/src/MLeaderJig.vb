@@ -19,7 +19,7 @@ Public Class MLeaderJig : Inherits EntityJig
 
     Public Sub New(LText As String, Optional dStyle As String = "", Optional dRotate As Double = 0.0F, _
                    Optional LyrName As String = "", Optional Color As Autodesk.AutoCAD.Colors.Color = Nothing, Optional TxtColor As Autodesk.AutoCAD.Colors.Color = Nothing, _
-                           Optional LineTypeName As String = "", Optional LinetypeScale As Double = 1.0F, Optional LineWeight As LineWeight = 0, Optional Annotation As Boolean = False)
+                           Optional LineTypeName As String = "", Optional LinetypeScale As Double = 1.0F, Optional LineWeight As LineWeight = LineWeight.ByLayer, Optional Annotation As Boolean = False)
 
 
         MyBase.New(New MLeader)
@@ -57,7 +57,7 @@ Public Class MLeaderJig : Inherits EntityJig
             If IsNothing(Color) = False Then .Color = Color
             If LineTypeName <> String.Empty Then LineTypeId = Tools.GetLineType(LineTypeName) : If IsNothing(LineTypeId) = False Then .LinetypeId = LineTypeId
             .LinetypeScale = LinetypeScale
-            If IsNothing(LineWeight) = False Then .LineWeight = LineWeight
+            .LineWeight = LineWeight
 
 
             'アノテーション設定
@@ -168,7 +168,7 @@ Public Class MLeaderJig : Inherits EntityJig
     Public Sub RemoveLastVertex()
         With TryCast(MyBase.Entity, MLeader)
             If Points.Count > 0 Then
-                If Points.Count >= 1 And Not (Points(0).X = 0.0F And Points(0).Y = 0.0F And Points(0).Z = 0.0F) Then
+                If Points.Count >= 1 Then
 
                     'テキスト位置の算定
                     Dim dLine As Vector3d = .GetDogleg(LeaderIndex)
