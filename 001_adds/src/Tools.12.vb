@@ -429,10 +429,11 @@ Partial Public Class Tools
     '/ <remarks></remarks>
     Public Shared Function GetUcsMatrix(ByVal Origin As Point2d, ByVal PntOnAxis As Point2d) As Matrix3d
         Try
-            ' Matrix3d is a structure, so Return Nothing gives its default value rather than a
-            ' null reference. Callers get that same default when an AutoCAD exception is caught
-            ' below, and the two-point UcsToWcs and WcsToUcs overloads use whatever comes back.
-            If Origin.Equals(PntOnAxis) Then Return (Nothing)
+            ' When Origin equals PntOnAxis the X direction is undefined, so only the origin is
+            ' moved and the world axes are kept. Matrix3d is a structure, so callers get its
+            ' default value when an AutoCAD exception is caught below, and the two-point
+            ' UcsToWcs and WcsToUcs overloads use whatever comes back.
+            If Origin.Equals(PntOnAxis) Then Return (Matrix3d.Displacement(New Vector3d(Origin.X, Origin.Y, 0)))
             ' Worked example: Origin (1,1) and PntOnAxis (4,5) give vx (3,4) with length 5, so
             ' vectorX is (0.6,0.8,0).
             Dim vx As New Vector2d(PntOnAxis.X - Origin.X, PntOnAxis.Y - Origin.Y)
@@ -475,8 +476,8 @@ Partial Public Class Tools
     '/ <returns>Point3d</returns>
     '/ <remarks></remarks>
     Public Shared Function UcsToWcs(ByVal Pnt As Point3d, ByVal Origin As Point2d, ByVal PntOnAxis As Point2d) As Point3d
-        ' When Origin equals PntOnAxis, the matrix is the structure's default value returned by
-        ' GetUcsMatrix, not a rotation.
+        ' When Origin equals PntOnAxis, the matrix from GetUcsMatrix only moves the origin and
+        ' keeps the world axes.
         Dim ucsToWcsMat As Matrix3d = GetUcsMatrix(Origin, PntOnAxis)
         UcsToWcs = Pnt.TransformBy(ucsToWcsMat)
     End Function
@@ -515,7 +516,7 @@ Partial Public Class Tools
     '/ <returns>Point3d</returns>
     '/ <remarks></remarks>
     Public Shared Function WcsToUcs(ByVal Pt As Point3d, ByVal Origin As Point2d, ByVal PntOnAxis As Point2d) As Point3d
-        ' Inherits the default-matrix case from GetUcsMatrix when Origin equals PntOnAxis.
+        ' Inherits the origin-only case from GetUcsMatrix when Origin equals PntOnAxis.
         Return (Pt.TransformBy(GetUcsMatrix(Origin, PntOnAxis).Inverse()))
     End Function
 
