@@ -453,9 +453,9 @@ Partial Public Class Tools
                     StringList = strArray
                     readTxtFile = True
                 End If
-            Catch ex As Autodesk.AutoCAD.Runtime.Exception
+            Catch ex As System.Exception
             Finally
-                input.Close()
+                If input IsNot Nothing Then input.Close()
             End Try
         End If
     End Function
@@ -480,9 +480,9 @@ Partial Public Class Tools
                 End If
                 tempstr = input.ReadLine()
             End While
-        Catch ex As Autodesk.AutoCAD.Runtime.Exception
+        Catch ex As System.Exception
         Finally
-            input.Close()
+            If input IsNot Nothing Then input.Close()
         End Try
 
     End Function
