@@ -145,7 +145,7 @@ Partial Public Class Tools
             End If
 
             ' LayerColorIndex is used as a colour index, e.g. 1 for index 1.
-            ltr.Color = Color.FromColorIndex(ColorMethod.ByColor, LayerColorIndex)
+            ltr.Color = Color.FromColorIndex(ColorMethod.ByAci, LayerColorIndex)
 
             lt.Add(ltr)
             mgr.AddNewlyCreatedDBObject(ltr, True)
@@ -459,6 +459,7 @@ Partial Public Class Tools
         ' Layer 0 can never be deleted, so it is refused here and the method returns False without
         ' opening the layer table.
         If LayerName = "0" Then
+            myT.Dispose()
             Return False
         End If
 
