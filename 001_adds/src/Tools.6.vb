@@ -24,19 +24,19 @@ Partial Public Class Tools
         Try
             ' Option Compare Text makes these matches case-insensitive, so "tl" selects the same
             ' row as "TL". Select Case runs only the first Case that matches, so a code listed in
-            ' several rows takes the modes of the earliest row; "C" gives middle center here.
+            ' several rows takes the modes of the earliest row.
             Select Case TextJustify
                 Case "TL", "左上" : VerticalMode = TextVerticalMode.TextTop : HorizontalMode = TextHorizontalMode.TextLeft
                 Case "TC", "上中心" : VerticalMode = TextVerticalMode.TextTop : HorizontalMode = TextHorizontalMode.TextCenter
                 Case "TR", "右上" : VerticalMode = TextVerticalMode.TextTop : HorizontalMode = TextHorizontalMode.TextRight
                 Case "ML", "左中央" : VerticalMode = TextVerticalMode.TextVerticalMid : HorizontalMode = TextHorizontalMode.TextLeft
-                Case "MC", "中央", "C" : VerticalMode = TextVerticalMode.TextVerticalMid : HorizontalMode = TextHorizontalMode.TextCenter
+                Case "MC", "中央" : VerticalMode = TextVerticalMode.TextVerticalMid : HorizontalMode = TextHorizontalMode.TextCenter
                 Case "MR", "右中央" : VerticalMode = TextVerticalMode.TextVerticalMid : HorizontalMode = TextHorizontalMode.TextRight
-                Case "BL", "左下", "L", "左寄せ" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextLeft
-                Case "BC", "下中心", "C", "中心" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextCenter
-                Case "BR", "右下", "R", "右寄せ" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextRight
+                Case "BL", "左下" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextLeft
+                Case "BC", "下中心" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextCenter
+                Case "BR", "右下" : VerticalMode = TextVerticalMode.TextBottom : HorizontalMode = TextHorizontalMode.TextRight
                 Case "L", "左寄せ" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextLeft
-                Case "C" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextCenter
+                Case "C", "中心" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextCenter
                 Case "R", "右寄せ" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextRight
                 Case "A", "両端揃え" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextAlign
                 Case "F", "フィット" : VerticalMode = TextVerticalMode.TextBase : HorizontalMode = TextHorizontalMode.TextFit
