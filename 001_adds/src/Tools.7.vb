@@ -314,19 +314,22 @@ Partial Public Class Tools
             Dim Ent2 As Entity = ent.Clone
 
             If IsBlockref(oId) Then
+                Ent2.Dispose()
                 'Метод симпле клон не работает для блоков
                 Dim idMap As New IdMapping()
                 Dim objIds As New ObjectIdCollection()
 
                 objIds.Add(oId)
 
-                ' oIdCopy ends as the value of the last pair in the map, in the map's order.
+                ' oIdCopy ends as the value of the BlockReference entry in the map.
                 mydb.DeepCloneObjects(objIds, GetoIdModelSpace(), idMap, False)
 
                 For Each ObjPair As IdPair In idMap
                     Dim objPairOId As ObjectId = ObjPair.Value
                     Dim entNew As DBObject = myT.GetObject(objPairOId, OpenMode.ForWrite, True)
-                    oIdCopy = objPairOId
+                    If TypeOf entNew Is BlockReference Then
+                        oIdCopy = objPairOId
+                    End If
                 Next
 
             Else
@@ -529,6 +532,7 @@ Partial Public Class Tools
 
                     atm.AddNewlyCreatedDBObject(curveClone(0), True)
                     myT.Commit()
+                    bRet = True
 
                 End If
 
