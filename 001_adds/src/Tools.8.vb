@@ -53,7 +53,7 @@ Partial Public Class Tools
         Using tr As Transaction = tMng.StartTransaction()
             Try
                 Dim oEnt As Entity
-                oEnt = CType(tr.GetObject(oId, OpenMode.ForWrite, True), Entity)
+                oEnt = CType(tr.GetObject(oId, OpenMode.ForRead, True), Entity)
                 GetEntLayer = oEnt.Layer
                 oEnt = Nothing
 
@@ -144,7 +144,7 @@ Partial Public Class Tools
             GetPLinePnt2ds = False
             Try
                 Dim oPL As Polyline
-                oPL = CType(tMng.GetObject(oId, OpenMode.ForWrite), Polyline)
+                oPL = CType(tMng.GetObject(oId, OpenMode.ForRead), Polyline)
 
                 For i As Integer = 0 To oPL.NumberOfVertices - 1
                     ' Points are appended, so the caller must pass an existing collection and
@@ -174,7 +174,7 @@ Partial Public Class Tools
             GetPLinePnt3ds = False
             Try
                 Dim oPL As Polyline
-                oPL = CType(tMng.GetObject(oId, OpenMode.ForWrite), Polyline)
+                oPL = CType(tMng.GetObject(oId, OpenMode.ForRead), Polyline)
 
                 For i As Integer = 0 To oPL.NumberOfVertices - 1
                     ' GetPoint3dAt gives WCS points, unlike the plane coordinates of

@@ -190,7 +190,7 @@ Partial Public Class Tools
                 Dim acBlkRef As BlockReference = acTransMan.GetObject(oId, OpenMode.ForRead)
                 Dim ListTmp As New ArrayList
                 For Each oAttID In acBlkRef.AttributeCollection
-                    oAttRef = acTransMan.GetObject(oAttID, OpenMode.ForWrite)
+                    oAttRef = acTransMan.GetObject(oAttID, OpenMode.ForRead)
                     ' Also case-insensitive through Option Compare Text; attributes with an empty
                     ' tag are skipped.
                     If oAttRef.Tag <> String.Empty Then

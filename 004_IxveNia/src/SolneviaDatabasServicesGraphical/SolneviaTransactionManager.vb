@@ -295,7 +295,7 @@ Public Class SolneviaTransactionManager
         Try
             Using ThisTransaction As Transaction = ThisTransactionManager.StartTransaction()
 
-                Dim Ent As Entity = CType(ThisTransaction.GetObject(Id, OpenMode.ForWrite), Entity)
+                Dim Ent As Entity = CType(ThisTransaction.GetObject(Id, OpenMode.ForRead), Entity)
                 Dim BlockName As String = Ent.BlockName
                 ' Option Compare Text makes this comparison case-insensitive. Any other owning
                 ' block, including a block definition, returns Nothing with Err 1.
