@@ -157,8 +157,10 @@ Partial Public Class Tools
                         If SId <> Nothing Then
                             mLdr.MLeaderStyle = SId
                             Dim Lst As MLeaderStyle = Tr.GetObject(SId, OpenMode.ForRead)
-                            mLdr.MText.TextStyleId = Lst.TextStyleId
-                            mLdr.MText.Color = Lst.TextColor
+                            Dim LTx As MText = mLdr.MText
+                            LTx.TextStyleId = Lst.TextStyleId
+                            LTx.Color = Lst.TextColor
+                            mLdr.MText = LTx
                         End If
                     End If
 
@@ -188,8 +190,10 @@ Partial Public Class Tools
                         mLdr.LineWeight = LineWeight
                     End If
 
-                    ' The text rotation is fixed at pi radians (180 degrees).
-                    mLdr.MText.Rotation = Math.PI
+                    ' The text rotation is taken from dRotate, in radians.
+                    Dim RTx As MText = mLdr.MText
+                    RTx.Rotation = dRotate
+                    mLdr.MText = RTx
 
                     If Annotation Then
                         mLdr.Annotative = AnnotativeStates.True
@@ -358,7 +362,7 @@ Partial Public Class Tools
             Dim Pnt1 As Point3d = UcsToWcs(New Point3d(1, 0, 0))
             '角度変換
             Dim Vec As New Vector2d(Pnt1.X - Pnt0.X, Pnt1.Y - Pnt0.Y)
-            Jg.RotationAngleValue = Vec.GetAngleTo(New Vector2d(1, 0))
+            Jg.RotationAngleValue = Vec.Angle
             Id = Jg.StartInsert(BlkName)
             Jg = Nothing
             ' The position must be read here, before EntDel is called on the reference.

@@ -22,7 +22,7 @@ Module Baloon
         Dim Vec As New acGe.Vector3d(1, 0, 0)
         Dim nVec = adds.Tools.UcsToWcs(Vec)
         Dim AppDir As New acGe.Vector3d(1, 0, 0)
-        Dim Rotation As Double = nVec.GetAngleTo(AppDir)
+        Dim Rotation As Double = AppDir.GetAngleTo(nVec, acGe.Vector3d.ZAxis)
 
         Try
             Dim Pnt1 As New acGe.Point3d

@@ -227,7 +227,7 @@ Public Class FrmDanmenKigo
         ' UcsToWcs did with the first vector.
         V = New Autodesk.AutoCAD.Geometry.Vector3d(1.0, 0.0, 0.0)
 
-        Dim Rotation As Double = Normal.GetAngleTo(V)
+        Dim Rotation As Double = V.GetAngleTo(Normal, Autodesk.AutoCAD.Geometry.Vector3d.ZAxis)
 
         Dim Kigo As String = TextBoxKigo.Text
 

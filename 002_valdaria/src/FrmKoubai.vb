@@ -77,9 +77,10 @@ Public Class FrmKoubai
         End If
 
         ' The UCS X axis is mapped to WCS, and its angle to WCS X becomes the block rotation.
-        ' GetAngleTo is unsigned (0 to π), so a UCS turned 90° gives π/2.
+        ' The angle is counter-clockwise about Z (0 to 2π), so a UCS turned 90° gives π/2 and one
+        ' turned -90° gives 3π/2.
         Dim vect As Autodesk.AutoCAD.Geometry.Vector3d = adds.Tools.UcsToWcs(New Autodesk.AutoCAD.Geometry.Vector3d(1, 0, 0))
-        Dim myRotate As Double = vect.GetAngleTo(New Autodesk.AutoCAD.Geometry.Vector3d(1, 0, 0))
+        Dim myRotate As Double = Autodesk.AutoCAD.Geometry.Vector3d.XAxis.GetAngleTo(vect, Autodesk.AutoCAD.Geometry.Vector3d.ZAxis)
 
         Try
             ' Hide the dialog so the point can be picked in the drawing. Finally shows it again

@@ -302,8 +302,7 @@ Public Class FrmStamp
                 Dim lastPt02 As Point3d = adds.Tools.UcsToWcs(stp2)
 
                 Dim vec As New Vector2d(lastPt02.X - lastPt01.X, lastPt02.Y - lastPt01.Y)
-                Dim vec2 As New Vector2d(1, 0)
-                ang = vec.GetAngleTo(vec2)
+                ang = vec.Angle
 
 
                 Dim ano As AnnotativeStates
