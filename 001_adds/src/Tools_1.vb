@@ -289,12 +289,13 @@ Public Class Views
                 ' When the current UCS is named, it is reused. Otherwise the origin and axes are
                 ' stored, and IsUcsName decides whether a UCS named after the view is created.
                 If vucsNM <> String.Empty And Not IsNothing(vucsID) Then
-                    CreateViewNow = CreateView(ViewName, VCwpnt, vHW, vsize, vucsNM, True)
+                    CreateViewNow = CreateView(ViewName, VCwpnt.RotateBy((Math.PI * 2) - (New Vector2d(db.Ucsxdir.X, db.Ucsxdir.Y)).Angle, Point2d.Origin), vHW, vsize, vucsNM, True)
                 Else
                     Dim Upnt As Point3d = db.Ucsorg
                     Dim Uxv As Vector3d = db.Ucsxdir
                     Dim Uyv As Vector3d = db.Ucsydir
-                    CreateViewNow = CreateView(ViewName, VCwpnt, vHW, vsize, Upnt, Uxv, Uyv, IsUcsName, True)
+                    Dim VCdpnt As Point2d = (New Point2d(Wpnt.X - Upnt.X, Wpnt.Y - Upnt.Y)).RotateBy((Math.PI * 2) - (New Vector2d(Uxv.X, Uxv.Y)).Angle, Point2d.Origin)
+                    CreateViewNow = CreateView(ViewName, VCdpnt, vHW, vsize, Upnt, Uxv, Uyv, IsUcsName, True)
                 End If
             Else
                 IxveNia.SolneviaEditorInput.SolneviaMessage.AcadMessage("ビュー '" & ViewName & "' は既に存在します")
