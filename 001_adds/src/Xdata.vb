@@ -28,7 +28,6 @@ Public Class Xdata
         Using objTools As New ComTools
             Try
                 blnret = objTools.SetXdata(_ObjectId, AppName, vntData)
-                blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "")
             End Try
@@ -41,7 +40,6 @@ Public Class Xdata
         Using objTools As New ComTools
             Try
                 blnret = objTools.SetXdata(_ObjectId, xDataType, xDataValue)
-                blnret = True
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 SolneviaMessage.ErrMessage(ex, "")
             End Try
