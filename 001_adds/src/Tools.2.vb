@@ -204,8 +204,8 @@ Partial Public Class Tools
             Dim psr As PromptSelectionResult
             Dim pselopt As New PromptSelectionOptions
             pselopt.MessageForAdding = Prompt '選択プロンプト
-            ' AllowDuplicates is set, so the returned ids need not be distinct.
-            pselopt.AllowDuplicates = True
+            ' AllowDuplicates is not set, so an object picked more than once is returned once.
+            pselopt.AllowDuplicates = False
 
             ed.WriteMessage(vbCrLf)
             If Not IsNothing(Values) Then
@@ -247,7 +247,7 @@ Partial Public Class Tools
             Dim pselopt As New PromptSelectionOptions
 
             pselopt.MessageForAdding = Prompt '選択プロンプト
-            pselopt.AllowDuplicates = True
+            pselopt.AllowDuplicates = False
 
             Dim Arg() As TypedValue = New TypedValue() _
             {

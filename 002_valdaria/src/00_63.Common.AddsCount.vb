@@ -40,9 +40,9 @@ Module DbCount
             Dim pso As New PromptSelectionOptions
 
             pso.MessageForAdding = "対象となるブロックを選択 :"
-            ' With duplicates allowed, a reference picked more than once appears more than once in
-            ' the set and is counted each time.
-            pso.AllowDuplicates = True
+            ' With duplicates not allowed, a reference picked more than once appears only once in
+            ' the set and is counted once.
+            pso.AllowDuplicates = False
 
             result = Ed.GetSelection(pso, sf)
 

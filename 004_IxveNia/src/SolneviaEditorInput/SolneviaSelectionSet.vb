@@ -178,7 +178,7 @@ Namespace SolneviaEditorInput
                     selOpts.SingleOnly = True
                 ElseIf Type = SolneviaRuntime.SolneviaDefine.SelectionType.MultiSelection _
                     Or Type = SolneviaRuntime.SolneviaDefine.SelectionType.DynamicBlockRefMultiSelection Then
-                    selOpts.AllowDuplicates = True
+                    selOpts.AllowDuplicates = False
                 End If
 
                 ' Starts the selection prompt on a fresh line.
