@@ -98,7 +98,7 @@ Module CommonAcad
             ' Block names starting with "*" are records without a user-given name, such as
             ' anonymous and layout blocks.
             For Each blk In m_objDoc.Blocks
-                If Mid(blk.Name, 1, 1) = "*" Then
+                If Mid(blk.Name, 1, 1) = "*" And Not blk.IsLayout Then
                     listBlock.Add(blk.Name)
                 End If
             Next

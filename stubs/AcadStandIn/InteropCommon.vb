@@ -313,6 +313,11 @@ Namespace Autodesk.AutoCAD.Interop.Common
                 Return DirectCast(Id.Obj, BlockTableRecord).Name
             End Get
         End Property
+        Public ReadOnly Property IsLayout As Boolean
+            Get
+                Return DirectCast(Id.Obj, BlockTableRecord).IsLayout
+            End Get
+        End Property
 
         ''' <summary>
         ''' Inserts a block reference on the current layer, with the attributes its definition asks for. Name is a block
