@@ -39,7 +39,7 @@ Module Baloon
                         Else
                             Bool = aeck.SolneviaPrompt.GetString("番号", NumberString, INumber.GetNextNumber(NumberString))
                         End If
-                        InsertBaloon(Pnt1, Pnt2, Rotation, NumberString)
+                        If Bool Then InsertBaloon(Pnt1, Pnt2, Rotation, NumberString)
                     End If
                 End If
             Loop
@@ -106,7 +106,7 @@ Module Baloon
         Dim Vec As New acGe.Vector2d(Pnt2_2D.X - Pnt1_2D.X, Pnt2_2D.Y - Pnt1_2D.Y)
         Dim xVec As New acGe.Vector2d(1, 0)
 
-        Dim Rotate As Double = Vec.GetAngleTo(xVec)
+        Dim Rotate As Double = Vec.Angle
         Dim Distance As Double = Pnt1_2D.GetDistanceTo(Pnt2_2D)
 
         Try
