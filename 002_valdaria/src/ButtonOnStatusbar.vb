@@ -12,6 +12,7 @@ Public Class ButtonOnStatusbar
         dockPane.Style = ac.Windows.PaneStyles.Command
         dockPane.Text = "TEST TEST"
         dockPane.ToolTipText = "テストです!"
+        AddHandler dockPane.MouseDown, AddressOf OnDocMouseDown
 
         acApp.DocumentManager.MdiActiveDocument.StatusBar.Panes.Add(dockPane)
         acApp.DocumentManager.MdiActiveDocument.StatusBar.Update()
