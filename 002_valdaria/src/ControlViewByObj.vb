@@ -109,8 +109,11 @@ Public Class ControlViewByObj
             End If
             CheckBox.Text = CheckBox.Text & " (" & pLst.Count.ToString & ")"
         Else
-            ' An empty list only disables the box. Its text is left as it was.
+            ' An empty list disables the box and drops the count from its text.
             CheckBox.Enabled = False
+            If InStr(CheckBox.Text, " ") > 0 Then
+                CheckBox.Text = Mid(CheckBox.Text, 1, InStr(CheckBox.Text, " ") - 1)
+            End If
         End If
 
     End Sub
@@ -193,8 +196,8 @@ Public Class ControlViewByObj
                     '非表示属性の編集
                     For Each obj As ObjectId In tmpLst
                         ' The ids come from the last ReadDwg. An object erased since then, or an
-                        ' id from another drawing after the active document changed, makes this
-                        ' throw.
+                        ' id from another drawing after the active document changed, is skipped.
+                        If obj.Database IsNot db OrElse obj.IsErased Then Continue For
                         Dim ent As Entity = tm.GetObject(obj, OpenMode.ForWrite, False, False)
                         If chkBx.Checked Then
                             ent.Visible = True
@@ -280,6 +283,7 @@ Public Class ControlViewByObj
                     "Autodesk.AutoCAD.DatabaseServices.ArcDimension", _
                     "Autodesk.AutoCAD.DatabaseServices.DiametricDimension", _
                     "Autodesk.AutoCAD.DatabaseServices.Point3AngularDimension", _
+                    "Autodesk.AutoCAD.DatabaseServices.LineAngularDimension2", _
                     "Autodesk.AutoCAD.DatabaseServices.OrdinateDimension", _
                     "Autodesk.AutoCAD.DatabaseServices.RadialDimension", _
                     "Autodesk.AutoCAD.DatabaseServices.RadialDimensionLarge", _
