@@ -187,18 +187,18 @@ Public Class FrmAnnotationScale
         '★:プロパティ未入力のためアル場合、追加できないようにする。============================================
 
         If Me.TextBoxSName1.Text = String.Empty Then
-            ' Only emptiness is checked; non-numeric text in the unit boxes makes the CType to
-            ' Double below throw, and this handler has no Try.
+            ' The unit boxes are checked below for text that is empty or not a number, before the
+            ' CType to Double.
             MsgBox("尺度名を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxSName1.Focus()
             Exit Sub
         End If
-        If Me.TextBoxPU1.Text = String.Empty Then
+        If Me.TextBoxPU1.Text = String.Empty OrElse Not IsNumeric(Me.TextBoxPU1.Text) Then
             MsgBox("尺度プロパティ(用紙単位)を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxPU1.Focus()
             Exit Sub
         End If
-        If Me.TextBoxDU1.Text = String.Empty Then
+        If Me.TextBoxDU1.Text = String.Empty OrElse Not IsNumeric(Me.TextBoxDU1.Text) Then
             MsgBox("尺度プロパティ(作図単位)を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxDU1.Focus()
             Exit Sub
@@ -215,18 +215,18 @@ Public Class FrmAnnotationScale
         '★:プロパティ未入力のためアル場合、追加できないようにする。============================================
 
         If Me.TextBoxSName2.Text = String.Empty Then
-            ' Only emptiness is checked; non-numeric unit text makes the CType to Double below
-            ' throw outside any Try.
+            ' The unit boxes are checked below for text that is empty or not a number, before the
+            ' CType to Double.
             MsgBox("尺度名を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxSName2.Focus()
             Exit Sub
         End If
-        If Me.TextBoxPU2.Text = String.Empty Then
+        If Me.TextBoxPU2.Text = String.Empty OrElse Not IsNumeric(Me.TextBoxPU2.Text) Then
             MsgBox("尺度プロパティ(用紙単位)を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxPU2.Focus()
             Exit Sub
         End If
-        If Me.TextBoxDU2.Text = String.Empty Then
+        If Me.TextBoxDU2.Text = String.Empty OrElse Not IsNumeric(Me.TextBoxDU2.Text) Then
             MsgBox("尺度プロパティ(作図単位)を入力してください", vbExclamation, "アドメニュー21")
             Me.TextBoxDU2.Focus()
             Exit Sub
@@ -248,7 +248,7 @@ Public Class FrmAnnotationScale
             If msgB = MsgBoxResult.Yes Then
 
                 ' The saved user list replaces the drawing's list. If the add fails after the
-                ' delete, the Catch hides it and the list view is not refreshed.
+                ' delete, the Catch reports it and refreshes the list view.
                 Dim inportList As List(Of AnnotationScale) = adds.Annotation.GetRegistAnnoScaleS
                 adds.Annotation.DeleteAnnoScales()
                 'インポートデータを登録する
@@ -256,6 +256,8 @@ Public Class FrmAnnotationScale
                 RefreshListView2()
             End If
         Catch ex As Exception
+            IxveNia.SolneviaEditorInput.SolneviaMessage.CriticalMessage(ex.Message)
+            RefreshListView2()
 
         End Try
 
