@@ -170,6 +170,13 @@ Public Class FrmAreaTri
                 newPnt = New Point3d(interPnt2.X, interPnt2.Y, 0)
             End If
 
+            Dim TextH As Double                                     '紙上テキスト高さ
+            If CheckBox1.Checked Then
+                ' The paper height is scaled by DIMSCALE, so 2.5 at DIMSCALE 100 gives 250 drawing
+                ' units. Non-numeric text throws here, before either side is drawn.
+                TextH = CDbl(TextBox1.Text) * SysVarDouble("DimScale")
+            End If
+
             '線を描く
             SolneviaAddLine(sPnt, newPnt)
             SolneviaAddLine(ePnt, newPnt)
@@ -179,10 +186,6 @@ Public Class FrmAreaTri
             If CheckBox1.Checked Then
 
                 Dim SelLineEntitiy As Line = GetEntity(LineOid)         '選択された線の線要素を取得
-                Dim TextH As Double                                     '紙上テキスト高さ
-                ' The paper height is scaled by DIMSCALE, so 2.5 at DIMSCALE 100 gives 250 drawing
-                ' units. Non-numeric text throws here, after both sides are already drawn.
-                TextH = CDbl(TextBox1.Text) * SysVarDouble("DimScale")
                 Dim txtVec As Vector2d = New Vector2d(ePnt.X - sPnt.X, ePnt.Y - sPnt.Y)
                 Dim angle As Double = txtVec.Angle               'テキスト描画角度取得
                 Dim LUPrec As Double = SysVarInteger("LUPREC")           '現在の単位精度取得
