@@ -56,10 +56,10 @@ Public Class FrmArrayEdge
             Try
                 xn = CInt(TextBoxXN.Text)
                 yn = CInt(TextBoxYN.Text)
-                ' Val gives 0 for text without a leading number, so only the counts raise the
-                ' error below.
-                x = Val(TextBoxX.Text)
-                y = Val(TextBoxY.Text)
+                ' CDbl raises for text that is not a number, as CInt does for the counts, and the
+                ' error is shown below.
+                x = CDbl(TextBoxX.Text)
+                y = CDbl(TextBoxY.Text)
 
                 ' Keeps xn - 2 at least 1 for the second array.
                 If (xn < 3) Or (yn < 3) Then
