@@ -114,6 +114,8 @@ Public Class FrmBeam
             ElseIf TextBoxSL1.Text <= 0 Or TextBoxSR1.Text <= 0 Then
                 inputMessage = "スラブの水平長さには 0 より大きな値を入力してください"
             End If
+        ElseIf TextBoxSL.Text = String.Empty Then
+            inputMessage = "スラブ厚を入力してください"
         End If
         If inputMessage <> String.Empty Then
             IxveNia.SolneviaEditorInput.SolneviaMessage.InformationMessage(inputMessage)
@@ -181,7 +183,7 @@ Public Class FrmBeam
             '寸法設定文字列を取得
             stSunpo = AcadReg.GetEnv("SUNPO")
             If SysVarInteger("Dimanno") = 1 Then
-                annoScale = AnnotativeStates.False
+                annoScale = AnnotativeStates.True
                 ' For annotative dimensions the row spacing is DIMDLI divided by the current
                 ' annotation scale. For example, 3.75 at a scale of 0.01 gives 375.
                 sunpo = (1 / SysVarDouble("CANNOSCALEVALUE")) * SysVarDouble("DIMDLI")

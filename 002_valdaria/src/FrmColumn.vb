@@ -239,7 +239,7 @@ Public Class FrmColumn
             current_layer = AcadReg.GetEnv("SUNPO")
 
             If adds.SysVar.SysVarInteger("Dimanno") = 1 Then
-                DimAnnoType = AnnotativeStates.False
+                DimAnnoType = AnnotativeStates.True
                 ' Annotative dimensions space rows by DIMDLI over the annotation scale value,
                 ' otherwise by DIMDLI times DIMSCALE. For example, DIMDLI 3.75 at scale value 0.01
                 ' gives 375, and at DIMSCALE 100 it also gives 375.

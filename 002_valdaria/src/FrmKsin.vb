@@ -657,7 +657,7 @@ Public Class FrmKsin
         Scl = 1
         Annoat = AnnotativeStates.NotApplicable
         If SysVar.SysVarInteger("DIMANNO") = 1 Then
-            Annoat = AnnotativeStates.False
+            Annoat = AnnotativeStates.True
             ' Annotative dimensions scale their offset by the inverse of the current annotation
             ' scale.
             Scl = 1 / SysVar.SysVarDouble("CANNOSCALEVALUE")
