@@ -135,6 +135,8 @@ Public Class FrmBlockExplodable
                                 End If
                             Next
 
+                            EntDel(ed)
+
                             cnt += 1
                         Catch ex As Exception
                             SolneviaMessage.ErrMessage(ex, "ファイル名：" & dwgFl)
