@@ -271,7 +271,7 @@ Module AeckDimension
 			If Not IsNothing(SS_Select) Then
 				' 選択した寸法がある場合、
 				For Each id As ObjectId In SS_Select
-					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForWrite)
+					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForRead)
 					If TypeOf LO_Enti Is RotatedDimension Then
 						Dim LO_Dim As RotatedDimension = LO_Enti
 						If LO_Dim.Rotation = 0 Then
@@ -381,9 +381,10 @@ Module AeckDimension
 					' 選択した寸法がある場合、
 					Dim id As ObjectId
 					For Each id In SS_Select
-						Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForWrite)
+						Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForRead)
 						If TypeOf LO_Enti Is Dimension Then
 							Dim LO_Dim As Dimension = LO_Enti
+							LO_Dim.UpgradeOpen()
 							' An empty override is replaced with "<>", which stands for the
 							' measured value. Without it, the added text would replace the number
 							' instead of joining it.
@@ -438,9 +439,10 @@ Module AeckDimension
 				' 選択した寸法がある場合、
 				Dim id As ObjectId
 				For Each id In SS_Select
-					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForWrite)
+					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForRead)
 					If TypeOf LO_Enti Is Dimension Then
 						Dim LO_Dim As Dimension = LO_Enti
+						LO_Dim.UpgradeOpen()
 						If IsAdd Then
 							'ADTK-0009 2011/10/11 桁区切りをカンマ
 							FrmChgDim.SetThousandSep(",")
@@ -498,9 +500,10 @@ Module AeckDimension
 				Dim LD_Dist As Double = 0.0#
 				Dim IsDimExt As Boolean = False
 				For Each id As ObjectId In SS_Select
-					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForWrite)
+					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForRead)
 					If TypeOf LO_Enti Is RotatedDimension Then
 						Dim LO_Dim As RotatedDimension = LO_Enti
+						LO_Dim.UpgradeOpen()
 						' The length is asked for only once, at the first rotated dimension, and
 						' that one distance is applied to every selected dimension.
 						If IsDimExt = False Then
@@ -678,9 +681,10 @@ Module AeckDimension
 				End If
 
 				For Each id As ObjectId In SS_Select
-					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForWrite)
+					Dim LO_Enti As Entity = LO_TR.GetObject(id, OpenMode.ForRead)
 					If TypeOf LO_Enti Is RotatedDimension Then
 						Dim LO_Dim As RotatedDimension = LO_Enti
+						LO_Dim.UpgradeOpen()
 						' Dimtmove 2 lets the text be moved off its default spot without a leader.
 						' It is set for every rotated dimension even when no keyword was chosen,
 						' and then no Case below matches.

@@ -169,9 +169,8 @@ Public Class FrmChgDim
                 Label5.Text = "314159"
                 Exit Sub
             End If
-            ' Answering Yes closes the dialog here. The registry is written only from
+            ' Answering Yes keeps the dialog open. The registry is written only from
             ' ButtonOK_Click.
-            Me.Close()
         End If
         If RadioButton13.Checked = True Then
             Label5.Text = "314,159"
@@ -230,8 +229,9 @@ Public Class FrmChgDim
                 Dim MyObjectId As ObjectId
                 Dim MyEnt As Entity
                 For Each MyObjectId In sSet
-                    MyEnt = acTrans.GetObject(MyObjectId, OpenMode.ForWrite)
+                    MyEnt = acTrans.GetObject(MyObjectId, OpenMode.ForRead)
                     If TypeOf MyEnt Is Dimension Then
+                        MyEnt.UpgradeOpen()
                         With CType(MyEnt, Dimension)
                             ' DimSah is set True again by both side branches below. With one
                             ' button always checked per side, it always ends True.
@@ -293,12 +293,12 @@ Public Class FrmChgDim
                                 .DimensionText = "<>"
                             End If
 
-                            ' Option Compare Text makes this match case-insensitively. Only the
-                            ' first three characters are removed, so a leading "%%U%%O" loses just
-                            ' "%%U".
-                            If Mid(.DimensionText, 1, 3) Like "%%U" Or Mid(.DimensionText, 1, 3) Like "%%O" Then
+                            ' Option Compare Text makes this match case-insensitively. Leading
+                            ' prefixes are removed three characters at a time, so "%%U%%O" is
+                            ' removed whole.
+                            While Mid(.DimensionText, 1, 3) Like "%%U" Or Mid(.DimensionText, 1, 3) Like "%%O"
                                 .DimensionText = Mid(.DimensionText, 4)
-                            End If
+                            End While
 
                             ' When "<>" is present, the whole text is rebuilt and any other
                             ' override text is dropped. An empty combo resets it to plain "<>".
@@ -387,6 +387,8 @@ Public Class FrmChgDim
             ' If the lookup fails, ObjectId.Null is returned, which gives the default arrowhead.
             GetArrowObjectId = Tools.GetBlockId(newArrName)
         Catch ex As System.Exception
+        Finally
+            Application.SetSystemVariable("DIMBLK", oldArrName)
         End Try
     End Function
 
