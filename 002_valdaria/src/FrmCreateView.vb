@@ -14,6 +14,7 @@ Public Class FrmCreateView
                 IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビュー一覧の読込みに失敗しました")
             End If
         Catch ex As Exception
+            IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("ビュー一覧の読込みに失敗しました")
         End Try
     End Sub
 
