@@ -66,15 +66,17 @@ Public Class FrmReplaceBlocks
 
                             For i As Integer = 0 To 9
                                 ' Option Compare Text makes this name comparison case-insensitive.
-                                ' A row only acts when its new-name box is not empty.
+                                ' A row only acts when its new-name box is not empty, and the
+                                ' first row that acts replaces the reference.
                                 If blockname = ComboBoxes(i).Text And Len(ComboBoxes(i + 10).Text) > 0 Then
                                     ReplaceBlock(Oid, ComboBoxes(i + 10).Text)
+                                    Exit For
                                 End If
                             Next
 
                         End If
                     Catch
-
+                        Throw
                     End Try
 
                 Next
@@ -133,7 +135,7 @@ Public Class FrmReplaceBlocks
             Using tr As Transaction = manager.StartTransaction
                 Try
                     BlockTable = tr.GetObject(database.BlockTableId, OpenMode.ForRead) '識別子
-                    ' Item throws if no block of that name exists, and the Catch below reports it.
+                    ' Item throws if no block of that name exists, and the Catch below passes it to the caller.
                     SourseBlock = tr.GetObject(BlockTable.Item(BlockName), OpenMode.ForRead)
                     nid = SourseBlock.Id
 
@@ -174,7 +176,7 @@ Public Class FrmReplaceBlocks
 
                 Catch Ex As Exception
                     tr.Abort()
-                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(Ex, "")
+                    Throw
                 End Try
             End Using
 
