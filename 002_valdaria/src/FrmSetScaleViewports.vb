@@ -49,6 +49,7 @@ Public Class FrmSetScaleViewports
                 SolneviaMessage.CriticalMessage("｢ビューポート尺度設定｣はモデルタブでは使えません" & vbCr & _
                              "レイアウトタブに切り替えてから、実行してください")
                 Me.Close()
+                Exit Sub
             End If
 
             'ペーパースペース上のビューポートを抽出（ビューポートが無い場合は、NOTHINGを返す）
@@ -137,7 +138,7 @@ Public Class FrmSetScaleViewports
                                         New TypedValue(CInt(DxfCode.Start), "VIEWPORT"), _
                                         New TypedValue(CInt(DxfCode.Operator), "or>")}
             Dim id As ObjectId = adds.Tools.SelectOnScreenSingle(type, "ビューポートを選択")
-            If Not IsNothing(id) Then
+            If Not id.IsNull Then
                 'Tools.SelectOnScreenSingleの返り値がペーパー空間に依存しないオブジェクトIDなのでアクティブビューポートに変換する
                 adds.Tools.SetActivePViewport(id)
                 CheckCurrentViewport()
@@ -161,7 +162,7 @@ Public Class FrmSetScaleViewports
         Try
             ' 変更前のアクティブビューポートを取得する
             Dim activeViewport As ObjectId = GetCurrentViewPort()
-            If Not IsNothing(activeViewport) Then
+            If Not activeViewport.IsNull Then
                 ' スケールを設定する前に、アクティブビューポートのロックを解除する
                 SetViewPortLocked(activeViewport, False)
                 Select Case ComboBoxScl.Text
@@ -201,12 +202,12 @@ Public Class FrmSetScaleViewports
 
     ''' <summary>
     ''' Copies the active viewport's lock state (vpInfo(3)) and scale (vpInfo(1)) into the controls.
-    ''' The checkbox is only ever set, never cleared.
+    ''' The checkbox is set or cleared to match the lock state.
     ''' </summary>
     Private Sub CheckCurrentViewport()
         ' アクティブなビューポートの情報を取得する
         Dim activeViewport As ObjectId = GetCurrentViewPort()
-        If Not IsNothing(activeViewport) Then
+        If Not activeViewport.IsNull Then
             ' ビューポートの情報を入れるListオブジェクトを作成し、初期化する
             Dim vpInfo As ArrayList = Nothing
             ' ビューポートの情報を取得する
@@ -216,6 +217,8 @@ Public Class FrmSetScaleViewports
                 ' ロックされていた場合
                 If lockInfo = True Then
                     CheckBox2.Checked = True
+                Else
+                    CheckBox2.Checked = False
                 End If
                 ' 配列の中から、ビューポートの尺度情報を取り出す
                 Dim vpScaleNumber As Double = CDbl(vpInfo(1))
