@@ -247,9 +247,6 @@ Public Class FrmSet_ViewPorts
 
         Dim tr() As String = Nothing 'テキストボックス内の文字列配列
 
-        'Undo開始マーク
-        tools.StartUndoMark()
-
         '  ビューポートの項目のチェック
         If CheckBoxV1.Checked = True And TextBoxScale1.Text = "" Then
             MsgBox("ビューポート1 の尺度を設定してください。", MsgBoxStyle.Critical, My.Settings.AppName)
@@ -271,6 +268,9 @@ Public Class FrmSet_ViewPorts
             MsgBox("ビューポート5 の尺度を設定してください。", MsgBoxStyle.Critical, My.Settings.AppName)
             Exit Sub
         End If
+
+        'Undo開始マーク
+        tools.StartUndoMark()
 
         'ビューポートが1つも無い場合
         If blnViewPorts = False Then
@@ -1007,11 +1007,11 @@ Public Class FrmSet_ViewPorts
 
                 ' ビューポートサイズのチェック
                 oLap = False
-                ' If either scaled dimension fits in the preview, the box is drawn at its computed
-                ' place, with its top kept no higher than 170, the preview's top edge. Only when
-                ' both exceed it is the box clamped to the full preview and marked as larger than
+                ' If both scaled dimensions fit in the preview, the box is drawn at its computed
+                ' place, with its top kept no higher than 170, the preview's top edge. When
+                ' either exceeds it, the box is clamped to the full preview and marked as larger than
                 ' the paper.
-                If dblWidth <= intWidth Or dblHeight <= intHeight Then
+                If dblWidth <= intWidth And dblHeight <= intHeight Then
                     oLap = True
                     If dblY < 170 Then dblY = 170
                 Else
@@ -1573,6 +1573,7 @@ Public Class FrmSet_ViewPorts
             CScale = -1
         Else
             tools.SetViewPortAnnotationScale(ViewportOid, STC)
+            CScale = 1 / STC.Scale
         End If
 
         If CheckBoxVL.Checked = True Then
