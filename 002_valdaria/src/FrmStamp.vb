@@ -178,9 +178,11 @@ Public Class FrmStamp
                         ' which the file must be written in.
                         sw = New StreamWriter(strPath, True, System.Text.Encoding.Default)
                         sw.WriteLine(strCombo)
+                        sw.Flush()
                     Else
                     End If
                 Catch ex As System.Exception
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "データファイルへの保存に失敗しました")
                 Finally
                     If sw IsNot Nothing Then
                         sw.Close()
@@ -210,14 +212,16 @@ Public Class FrmStamp
                 Dim sw As StreamWriter = Nothing
                 ' False overwrites the file, which is rebuilt from the list left after the
                 ' removal. This runs only when CheckTextData returns True.
-                sw = New StreamWriter(strPath, False, System.Text.Encoding.Default)
                 Try
+                    sw = New StreamWriter(strPath, False, System.Text.Encoding.Default)
                     For Each tItem As String In ComboBoxText.Items
                         sw.WriteLine(tItem)
                     Next
+                    sw.Flush()
                 Catch ex As System.Exception
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "データファイルの書込みに失敗しました")
                 Finally
-                    sw.Close()
+                    If sw IsNot Nothing Then sw.Close()
                 End Try
             Else
             End If

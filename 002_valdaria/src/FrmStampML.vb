@@ -159,8 +159,10 @@ Public Class FrmStampML
                     If strPath <> String.Empty Then
                         streams = New StreamWriter(strPath, True)
                         streams.WriteLine(newStr)
+                        streams.Flush()
                     End If
                 Catch ex As Exception
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "データファイルへの保存に失敗しました")
                 Finally
                     If streams IsNot Nothing Then streams.Close()
                 End Try
@@ -189,16 +191,18 @@ Public Class FrmStampML
             If adds.Tools.CheckTextData(strPath, delStr) Then
                 '該当データ存在〇の場合はファイルをオープンしコンボボックスのデータを書き込む
                 Dim streams As StreamWriter = Nothing
-                streams = New StreamWriter(strPath, False)
                 Try
+                    streams = New StreamWriter(strPath, False)
                     Dim stmp As String
                     For Each stmp In ComboBoxText.Items
                         streams.WriteLine(stmp)
                     Next
+                    streams.Flush()
 
                 Catch ex As Exception
+                    IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "データファイルの書込みに失敗しました")
                 Finally
-                    streams.Close()
+                    If streams IsNot Nothing Then streams.Close()
                 End Try
             Else
             End If
