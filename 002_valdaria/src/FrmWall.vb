@@ -87,6 +87,9 @@ Public Class FrmWall
         ' Only the wall width is required; the other thicknesses default to 0 when left empty.
         If TextBoxW.Text = String.Empty Then
             ChkMsg = "壁幅を入力してください"
+        ElseIf Not IsNumeric(TextBoxW.Text) OrElse Not IsNumOrEmpty(TextBoxW1.Text) OrElse Not IsNumOrEmpty(TextBoxW2.Text) _
+                OrElse Not IsNumOrEmpty(TextBoxWU.Text) OrElse Not IsNumOrEmpty(TextBoxWD.Text) Then
+            ChkMsg = "数値を入力してください"
         ElseIf CDbl(TextBoxW.Text) <= 0 Then
             ChkMsg = "壁幅には 0 より大きな値を入力してください"
         End If
@@ -266,7 +269,7 @@ Public Class FrmWall
     Private Sub TextBoxWD_TextChanged(ByVal sender As System.Object, _
                             ByVal e As System.EventArgs) Handles TextBoxWD.TextChanged
         ' 下入力テキストセット時に上に値をセット
-        If Not TextBoxW.Text = String.Empty AndAlso Not TextBoxWD.Text = String.Empty Then
+        If IsNumeric(TextBoxW.Text) AndAlso IsNumeric(TextBoxWD.Text) Then
             ' WU and WD are kept summing to W, so entering one side derives the other.
             TextBoxWU.Text = (CDbl(TextBoxW.Text) - CDbl(TextBoxWD.Text)).ToString
         End If
@@ -275,7 +278,7 @@ Public Class FrmWall
     Private Sub TextBoxWU_TextChanged(ByVal sender As System.Object, _
                             ByVal e As System.EventArgs) Handles TextBoxWU.TextChanged
         ' 上入力テキストセット時に下に値をセット
-        If Not TextBoxW.Text = String.Empty AndAlso Not TextBoxWU.Text = String.Empty Then
+        If IsNumeric(TextBoxW.Text) AndAlso IsNumeric(TextBoxWU.Text) Then
             TextBoxWD.Text = (CDbl(TextBoxW.Text
                           ) - CDbl(TextBoxWU.Text)).ToString
         End If
@@ -286,7 +289,7 @@ Public Class FrmWall
         ' 中央入力に値があった場合に発生
 
         ' 下入力エリア設定時は中央と上下の差分を上へ設定
-        If Not TextBoxWD.Text = String.Empty AndAlso Not TextBoxW.Text = String.Empty Then
+        If IsNumeric(TextBoxWD.Text) AndAlso IsNumeric(TextBoxW.Text) Then
             ' A new wall width keeps WD and recomputes WU.
             TextBoxWU.Text = (CDbl(TextBoxW.Text
                          ) - CDbl(TextBoxWD.Text)).ToString
@@ -322,4 +325,8 @@ Public Class FrmWall
         AcadReg.SetEnvA("Wall_Layer1", ComboBoxLyr.Text)
         AcadReg.SetEnvA("Wall_Layer2", ComboBoxLyr2.Text)
     End Sub
+
+    Private Function IsNumOrEmpty(ByVal s As String) As Boolean
+        Return s = String.Empty OrElse IsNumeric(s)
+    End Function
 End Class
