@@ -57,6 +57,7 @@ Public Class FrmXrecord
                     Exit Sub
                 End If
                 Call getNode(nd.Nodes, FullPath, RetNode)
+                If RetNode IsNot Nothing Then Exit Sub
             Next nd
         End If
     End Sub
@@ -192,7 +193,7 @@ Public Class FrmXrecord
 
         ' The DxfCode.Start filter limits the pick to LINE entities.
         Dim Os As ObjectId = adds.Tools.SelectOnScreenSingle(New TypedValue() {New TypedValue(DxfCode.Start, "Line")}, "線分を選択：")
-        If IsNothing(Os) Then Exit Sub
+        If Os.IsNull Then Exit Sub
         If adds.Xdata.SetXrecord(Os, "Asiba", New String() {TextBox1.Text}) Then
             TextBox2.Text = "○"
             ' A successful write clears TextBox1, so the text is seen again only by reading it
@@ -213,7 +214,7 @@ Public Class FrmXrecord
         TextBox3.Text = ""
 
         Dim Os As ObjectId = adds.Tools.SelectOnScreenSingle(New TypedValue() {New TypedValue(DxfCode.Start, "Line")}, "線分を選択：")
-        If IsNothing(Os) Then Exit Sub
+        If Os.IsNull Then Exit Sub
         Dim Str() As String = Nothing
 
         If adds.Xdata.GetXrecord(Os, "Asiba", Str) Then
