@@ -83,19 +83,19 @@ Public Class ListViewItemComparer
     Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
 Implements System.Collections.IComparer.Compare
         Dim result As Integer = 0
-        ' A non-ListViewItem, a missing sub-item or text that will not parse throws, and result
-        ' stays 0, so the pair counts as equal.
+        ' A non-ListViewItem or a missing sub-item throws, and result stays 0, so the pair counts
+        ' as equal. Text that will not parse sorts before text that does.
         Try
             Dim itemx As ListViewItem = CType(x, ListViewItem)
             Dim itemy As ListViewItem = CType(y, ListViewItem)
 
-            ' A per-column mode is written into _mode, so Mode reports the last column's mode
-            ' after a sort.
+            ' A per-column mode is used for that column only; Mode keeps the value that was set.
+            Dim colMode As ComparerMode = _mode
             If _columnModes IsNot Nothing AndAlso _columnModes.Length > _column Then
-                _mode = _columnModes(_column)
+                colMode = _columnModes(_column)
             End If
 
-            Select Case _mode
+            Select Case colMode
                 ' String.Compare with no options is culture-aware and case-sensitive.
                 Case ComparerMode.String
                     '文字列として並び替え
@@ -103,12 +103,26 @@ Implements System.Collections.IComparer.Compare
                                             itemy.SubItems(_column).Text)
                 Case ComparerMode.Integer
                     '数値にして大小を比較する
-                    result = Int32.Parse(itemx.SubItems(_column).Text) - _
-                             Int32.Parse(itemy.SubItems(_column).Text)
+                    Dim ix As Integer
+                    Dim iy As Integer
+                    Dim okx As Boolean = Int32.TryParse(itemx.SubItems(_column).Text, ix)
+                    Dim oky As Boolean = Int32.TryParse(itemy.SubItems(_column).Text, iy)
+                    If okx AndAlso oky Then
+                        result = ix.CompareTo(iy)
+                    Else
+                        result = okx.CompareTo(oky)
+                    End If
                 Case ComparerMode.DateTime
                     '日付にして大小を比較する 
-                    result = DateTime.Compare(DateTime.Parse(itemx.SubItems(_column).Text), _
-                                              DateTime.Parse(itemy.SubItems(_column).Text))
+                    Dim dx As DateTime
+                    Dim dy As DateTime
+                    Dim dokx As Boolean = DateTime.TryParse(itemx.SubItems(_column).Text, dx)
+                    Dim doky As Boolean = DateTime.TryParse(itemy.SubItems(_column).Text, dy)
+                    If dokx AndAlso doky Then
+                        result = DateTime.Compare(dx, dy)
+                    Else
+                        result = dokx.CompareTo(doky)
+                    End If
             End Select
             If _order = SortOrder.Descending Then
                 result = -result   'マイナスをかけるとソート順が逆になる
