@@ -123,7 +123,7 @@ Public Module Module1
                 ss = Path.GetDirectoryName(Tools.FindFile("add.lsp"))
                 If Not IsNothing(ss) Then
                     SolneviaMessage.AcadMessage("アドメニュー プログラムのディレクトリは " & ss)
-                ElseIf Directory.Exists(System.IO.Path.Combine(AddsDir, "LISP")) Then
+                ElseIf Not IsNothing(AddsDir) AndAlso Directory.Exists(System.IO.Path.Combine(AddsDir, "LISP")) Then
                     Tools.AcadSupportPathAdd(System.IO.Path.Combine(AddsDir, "LISP"))
                     ss = Path.GetDirectoryName(Tools.FindFile("add.lsp"))
                     If Not IsNothing(ss) Then
@@ -436,9 +436,9 @@ Public Module Module1
             CopyFiles(Path.Combine(strAddsLocation, "UserDataCache"), strAddsAppData)
         End If
 
-        If Not File.Exists(Path.Combine(strAddsAppData & "\UDEF", "UDEF.ID")) _
+        If Not File.Exists(Path.Combine(strAddsAppData & "Data", "UDEF.ID")) _
         Or File.GetLastWriteTime(Path.Combine(strAddsAppData & "Data", "UDEF.ID")) _
-        < File.GetLastWriteTime(Path.Combine(strAddsLocation & "UserDataCache\UDEF", "UDEF.ID")) Then
+        < File.GetLastWriteTime(Path.Combine(strAddsLocation & "UserDataCache\Data", "UDEF.ID")) Then
             CopyFiles(Path.Combine(strAddsLocation, "UserDataCache\Data"), Path.Combine(strAddsAppData, "Data"))
         End If
 
