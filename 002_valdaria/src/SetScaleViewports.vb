@@ -40,6 +40,7 @@ Module SetScaleViewports
                     SolneviaMessage.CriticalMessage(
                         "｢ビューポートのロック切り替え｣ はモデルタブでは使えません" & vbCr &
                         "レイアウトタブに切り替えてから、実行してください")
+                    Exit Sub
                 End If
                 ' Exit Sub here leaves the Using block, so the transaction is disposed without
                 ' a commit.
