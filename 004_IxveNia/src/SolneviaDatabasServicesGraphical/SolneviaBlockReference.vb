@@ -331,9 +331,13 @@ Namespace SolneviaDatabasServicesGraphical
                         Dim Btr As BlockTableRecord = Tr.GetObject(Bid, OpenMode.ForRead)
 
                         If Btr.IsDynamicBlock Then
-                            ' Only references to the anonymous variants of each dynamic definition
-                            ' are gathered; references held by the definition record itself are
-                            ' not added here.
+                            ' References held by the definition record itself are gathered first,
+                            ' then references to the anonymous variants of each dynamic definition.
+                            Dim DirectRefs As ObjectIdCollection = Btr.GetBlockReferenceIds(True, True)
+                            For Each DirectRef As ObjectId In DirectRefs
+                                AllRef.Add(DirectRef)
+                            Next DirectRef
+
                             Dim AnonActiveIds As ObjectIdCollection = Btr.GetAnonymousBlockIds()
 
                             For Each AnonId As ObjectId In AnonActiveIds
