@@ -684,7 +684,10 @@ Namespace SolneviaDatabasServicesGraphical
 
                         If TypeOf _ent Is MLeader Then
                             _originalObject = CType(_ent, MLeader)
-                            _originalObject.MText.Contents = Contents
+                            Using leaderText As MText = _originalObject.MText
+                                leaderText.Contents = Contents
+                                _originalObject.MText = leaderText
+                            End Using
 
                             ' Err is set to OK only when ID is an MLeader. Otherwise it keeps the
                             ' caller's value, although the transaction is still committed.
