@@ -305,6 +305,10 @@ Namespace SolneviaDatabasServicesGraphical
                 '
             Finally
                 '
+                If Not _transaction AndAlso _tr IsNot Nothing Then
+                    _tr.Dispose()
+                    _tr = Nothing
+                End If
             End Try
 
         End Sub
