@@ -281,6 +281,7 @@ Namespace SolneviaDatabasServicesGraphical
                     If TypeOf ent Is Polyline Then
                         Dim plt As Polyline = CType(ent, Polyline)
                         Dim pltc As DBObjectCollection = plt.GetOffsetCurves(OffsetDist)
+                        Try
                         ' Only the first offset curve is used. If none are returned, Item(0)
                         ' throws and Err becomes 32 or 64.
                         Dim entoff As Entity = CType(pltc.Item(0), Entity)
@@ -321,6 +322,12 @@ Namespace SolneviaDatabasServicesGraphical
 
                             End If
                         End If
+                        Finally
+                            ' Offset curves that were not added to the database are disposed here.
+                            For Each o As DBObject In pltc
+                                If o.ObjectId.IsNull Then o.Dispose()
+                            Next
+                        End Try
                     Else
                         Call SolneviaMessage.ErrMessage(_CLASS_NAME & ": Offset.err002 Entity is not Polyline.")
 
