@@ -139,6 +139,7 @@ Namespace SolneviaDatabasServicesGraphical
                     Dim P3d As New Autodesk.AutoCAD.Geometry.Point3d(P.X, P.Y, 0)
                     Dim V2d As New Vertex2d(P3d, Bulge, 0, 0, 0)
                     AppendVertex(V2d)
+                    _tr.AddNewlyCreatedDBObject(V2d, True)
                     I += 1
                 Next
                 Me.Closed = IsClosed
@@ -244,12 +245,12 @@ Namespace SolneviaDatabasServicesGraphical
         ''' <remarks></remarks>
         Public WriteOnly Property UseLayer() As String
             Set(ByVal value As String)
-                ' Runs through its own object and Commit. Err is not passed on, so ErrorCode does
-                ' not reflect the layer result.
+                ' Runs through its own object and Commit, and ErrorCode reflects the layer result.
                 Using L As New SolneviaLayerTableRecord
                     Dim Err As Integer = 1
                     L.SetLayer(Me.ObjectId, value, Err)
                     L.Commit()
+                    _errorCode = Err
                 End Using
             End Set
         End Property
@@ -276,7 +277,7 @@ Namespace SolneviaDatabasServicesGraphical
         ''' <remarks></remarks>
         Public WriteOnly Property UseACIColor() As Short
             Set(ByVal value As Short)
-                ' Unlike UseLayer and UseLinetype, the colour setters hand _errorCode to the call,
+                ' Unlike UseLinetype, the colour setters hand _errorCode to the call,
                 ' so ErrorCode reflects the colour result.
                 SolneviaColor.SetACIColor(Me.ObjectId, value, _errorCode)
             End Set
