@@ -84,6 +84,7 @@ Namespace SolneviaDatabasServicesGraphical
                     Dim p3d As New Autodesk.AutoCAD.Geometry.Point3d(V.X, V.Y, V.Z)
                     Dim V3d As New Autodesk.AutoCAD.DatabaseServices.PolylineVertex3d(p3d)
                     AppendVertex(V3d)
+                    _tr.AddNewlyCreatedDBObject(V3d, True)
                     I += 1
                 Next
                 Me.Closed = IsClosed
