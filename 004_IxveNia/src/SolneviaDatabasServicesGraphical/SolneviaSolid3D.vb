@@ -127,7 +127,13 @@ Namespace SolneviaDatabasServicesGraphical
                 End If
 
                 ' Extrude runs only after the entity is in the database and opened for write.
-                Call MyBase.Extrude(BaseRegion, Height, TaperAngle)
+                Try
+                    Call MyBase.Extrude(BaseRegion, Height, TaperAngle)
+                Catch
+                    _tr.Dispose()
+                    _transaction = False
+                    Throw
+                End Try
 
                 _errorCode = 0
                 AcadDebugMessage("SolneviaSolid3D: New.scc001")
