@@ -121,6 +121,7 @@ Namespace SolneviaDatabasServicesGraphical
                 Err = 64
                 ErrMessage("SolneviaText: StartTransaction.err003")
             Finally
+                If Not _transaction AndAlso _tr IsNot Nothing Then _tr.Dispose()
             End Try
         End Sub
         ''' <summary>

@@ -112,6 +112,7 @@ Namespace SolneviaDatabasServicesGraphical
                 Err = 4
                 ErrMessage("SolneviaViewport: StartTransaction")
             Finally
+                If Not _transaction AndAlso _tr IsNot Nothing Then _tr.Dispose()
             End Try
         End Sub
         ''' <summary>
