@@ -125,6 +125,8 @@ Public Class SolneviaWall
 
                     SolneviaEditorInput.SolneviaMessage.ErrMessage(_CLASS_NAME & ": New.err002")
 
+                    Exit Sub
+
                 End If
 
             End If
