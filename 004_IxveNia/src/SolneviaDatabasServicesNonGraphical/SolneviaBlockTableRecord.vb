@@ -148,20 +148,26 @@ Public Class SolneviaBlockTableRecord
       _tr.AddNewlyCreatedDBObject(Me, True)
 
       'Add the object in the block
-      For Each id As ObjectId In ObjectIDs
+      Try
+        For Each id As ObjectId In ObjectIDs
 
-        'Get the source object
-        Dim ent0 As Entity = _tr.GetObject(id, OpenMode.ForWrite)
+          'Get the source object
+          Dim ent0 As Entity = _tr.GetObject(id, OpenMode.ForWrite)
 
-        'Clone objects
-        Dim ent1 As Entity = ent0.Clone
+          'Clone objects
+          Dim ent1 As Entity = ent0.Clone
 
-        'Add the object in the block
-        Me.AppendEntity(ent1)
+          'Add the object in the block
+          Me.AppendEntity(ent1)
 
-        'Interconnects Transaction
-        _tr.AddNewlyCreatedDBObject(ent1, True)
-      Next
+          'Interconnects Transaction
+          _tr.AddNewlyCreatedDBObject(ent1, True)
+        Next
+      Catch
+        _tr.Dispose()
+        _transaction = False
+        Throw
+      End Try
 
       _errorCode = 0
       SolneviaMessage.AcadDebugMessage(_CLASS_NAME & ": New")
@@ -713,7 +719,7 @@ Public Class SolneviaBlockTableRecord
   ''' If 'False', the block is inserted into ModelSpace.
   ''' </param>
   ''' <param name="Err">Error code</param>
-  ''' <returns>BlockReference ObjectID</returns>
+  ''' <returns>BlockTableRecord ObjectId</returns>
   ''' <history>
   ''' <log date="2010/08/14">
   ''' Initial date
@@ -764,16 +770,16 @@ Public Class SolneviaBlockTableRecord
 
         Else
 
-          Dim db2 As New Database
-          db2.ReadDwgFile(DwgFileName, System.IO.FileShare.Read, True, "")
+          Using db2 As New Database
+            db2.ReadDwgFile(DwgFileName, System.IO.FileShare.Read, True, "")
 
-          ' This adds a new block definition under blockName, built from the contents of the read
-          ' drawing.
-          idBtr = db.Insert(blockName, _
-                            db2, _
-                            False)
+            ' This adds a new block definition under blockName, built from the contents of the read
+            ' drawing.
+            idBtr = db.Insert(blockName, _
+                              db2, _
+                              False)
 
-          db2.Dispose()
+          End Using
 
         End If
 
