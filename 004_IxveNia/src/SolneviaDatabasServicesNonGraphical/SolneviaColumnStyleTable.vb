@@ -133,6 +133,7 @@ Namespace SolneviaDatabasServicesNonGraphical
         Private Sub StartTransaction(Optional ByRef Err As Int32 = SolneviaErrorCodesEnum.ERR)
             Try
                 _tr = _tm.StartTransaction()
+                _transaction = True
                 _dst = _tr.GetObject(_db.DimStyleTableId, OpenMode.ForWrite)
 
                 ' Every record is compared with the database's current dimension style id. If none
@@ -143,7 +144,6 @@ Namespace SolneviaDatabasServicesNonGraphical
                         _dstr = dstr
                     End If
                 Next
-                _transaction = True
                 Err = SolneviaErrorCodesEnum.NONE
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Err = SolneviaErrorCodesEnum.ETR_ERROR
@@ -178,7 +178,7 @@ Namespace SolneviaDatabasServicesNonGraphical
             End If
         End Sub
         ''' <summary>
-        ''' Uses its own transaction, and erased objects can be opened. Only a DimStyleTable is
+        ''' Uses its own transaction, and erased objects can be opened. Only a DimStyleTableRecord is
         ''' copied into this record and erased. Any other object type still commits but leaves Err
         ''' at its incoming value.
         ''' </summary>
@@ -187,9 +187,9 @@ Namespace SolneviaDatabasServicesNonGraphical
                 Dim tr As AutoCAD.DatabaseServices.Transaction = _tm.StartTransaction()
                 Using (tr)
                     Dim obj As AutoCAD.DatabaseServices.DBObject = tr.GetObject(Id, OpenMode.ForWrite, True)
-                    If TypeOf obj Is AutoCAD.DatabaseServices.DimStyleTable Then
-                        Dim dimStyleTable As AutoCAD.DatabaseServices.DimStyleTable = obj
-                        Me.CopyFrom(dimStyleTable)
+                    If TypeOf obj Is AutoCAD.DatabaseServices.DimStyleTableRecord Then
+                        Dim dimStyleRecord As AutoCAD.DatabaseServices.DimStyleTableRecord = obj
+                        Me.CopyFrom(dimStyleRecord)
                         obj.Erase()
                         Err = SolneviaErrorCodesEnum.NONE
                     End If
@@ -339,10 +339,10 @@ Namespace SolneviaDatabasServicesNonGraphical
         Private Sub StartTransaction(Optional ByRef Err As Int32 = SolneviaErrorCodesEnum.ERR)
             Try
                 _tr = _tm.StartTransaction()
+                _transaction = True
                 ' Opens the database's current multileader style ForWrite in the long-lived
                 ' transaction. On failure _mls stays Nothing.
                 _mls = _tr.GetObject(_db.MLeaderstyle, OpenMode.ForWrite)
-                _transaction = True
                 Err = SolneviaErrorCodesEnum.NONE
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Err = SolneviaErrorCodesEnum.ETR_ERROR
@@ -418,10 +418,12 @@ Namespace SolneviaDatabasServicesNonGraphical
             Try
                 Dim tr As AutoCAD.DatabaseServices.Transaction = _tm.StartTransaction()
                 Using (tr)
-                    Dim mls As AutoCAD.DatabaseServices.MLeaderStyle = tr.GetObject(_db.MLeaderstyle, OpenMode.ForWrite)
-                    Dim ID As Autodesk.AutoCAD.DatabaseServices.ObjectId = mls.PostMLeaderStyleToDb(_db, MLeaderStyleName)
+                    Dim dict As AutoCAD.DatabaseServices.DBDictionary = tr.GetObject(_db.MLeaderStyleDictionaryId, OpenMode.ForRead)
+                    Dim ID As Autodesk.AutoCAD.DatabaseServices.ObjectId = New Autodesk.AutoCAD.DatabaseServices.ObjectId
+                    If dict.Contains(MLeaderStyleName) Then ID = dict.GetAt(MLeaderStyleName)
                     ' Comparing with Nothing tests against the null ObjectId.
                     If ID <> Nothing Then
+                        _db.MLeaderstyle = ID
                         SetCurrentMLeaderStyle = ID
                         Err = SolneviaErrorCodesEnum.NONE
                     Else
