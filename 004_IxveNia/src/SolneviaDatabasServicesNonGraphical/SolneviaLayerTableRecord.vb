@@ -122,10 +122,12 @@ Public Class SolneviaLayerTableRecord
         Catch exp As Autodesk.AutoCAD.Runtime.Exception
             Err = 4
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(exp, "SolneviaLayerTable: StartTransaction")
+            If _tr IsNot Nothing Then _tr.Dispose()
             Exit Sub
         Catch
             Err = 4
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage("SolneviaLayerTable: StartTransaction")
+            If _tr IsNot Nothing Then _tr.Dispose()
             Exit Sub
         End Try
     End Sub
