@@ -136,6 +136,10 @@ Namespace SolneviaDatabasServicesNonGraphical
                 Err = 4
                 SolneviaMessage.ErrMessage(_CLASS_NAME & ": StartTransaction")
             Finally
+                If Not _transaction AndAlso _tr IsNot Nothing Then
+                    _tr.Dispose()
+                    _tr = Nothing
+                End If
             End Try
 
         End Sub
