@@ -85,6 +85,7 @@ Namespace SolneviaDatabasServicesNonGraphical
 
             Try
                 _tr = _tm.StartTransaction()
+                _transaction = True
 
                 ' The table is opened for write in the long-lived transaction, while each record
                 ' is opened only for read. If no record matches the current viewport id, _vtr
@@ -188,6 +189,7 @@ Namespace SolneviaDatabasServicesNonGraphical
             Dim vtr As ViewportTableRecord = vt.GetCurrentViewportTableRecord()
 
             vt.Commit()
+            vt.SolneviaDispose()
 
             Return vtr
         End Function
