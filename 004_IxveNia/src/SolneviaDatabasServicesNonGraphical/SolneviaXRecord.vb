@@ -327,6 +327,7 @@ Public Class SolneviaXRecord
                     Dim fontDictDict As DBDictionary = CType(trans.GetObject(fontDictDictID, OpenMode.ForRead, False), DBDictionary)
                     ' Get the SGP_MyDATA entry (most likely an Xrecord)
                     fontXR = CType(trans.GetObject(fontDictDict.GetAt(XRecordName), OpenMode.ForRead, False), Xrecord)
+                    Return fontXR.Data
                 End If
             End Using
         End If
