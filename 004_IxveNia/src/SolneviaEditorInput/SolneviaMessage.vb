@@ -96,7 +96,7 @@ Namespace SolneviaEditorInput
                     MsgBox(Msg, MsgBoxStyle.Information Or vbMsgBoxSetForeground, My.Settings.AppName)
                 Case _
                     IxveNia.SolneviaRuntime.SolneviaDefine.WriteMode.EventLog
-                    Dim evtLog As New EventLog()
+                    Using evtLog As New EventLog()
 
                     'ソースが存在しないなら
                     If (Not EventLog.SourceExists("SolneviaLibrary")) Then
@@ -111,6 +111,7 @@ Namespace SolneviaEditorInput
                     evtLog.Source = "SolneviaLibrary" 'イベントログのソース設定
                     ' The entry is written at the default level, with no event ID or category.
                     evtLog.WriteEntry(Msg) 'ソースに対してエントリ設定
+                    End Using
             End Select
         End Sub
 
