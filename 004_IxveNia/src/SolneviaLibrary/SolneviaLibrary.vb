@@ -376,9 +376,9 @@ Public Module SolneviaLibrary
             nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
             br = SolneviaBlockReference.GetBlockReference(ObjectID, nErr1)
             If States Then
-                br.Annotative = AnnotativeStates.False
-            Else
                 br.Annotative = AnnotativeStates.True
+            Else
+                br.Annotative = AnnotativeStates.False
             End If
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
         Else
@@ -641,7 +641,7 @@ Public Module SolneviaLibrary
                 xpt2 = XLine2Point
                 dimpt = DimLinePoint
             End If
-            objRotateDimension = New SolneviaRotateDimension(xpt1, xpt2, dimpt, False)
+            objRotateDimension = New SolneviaRotateDimension(xpt1, xpt2, dimpt, IsPaperSpace)
             Using objRotateDimension
                 If objRotateDimension.ErrorCode = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok Then
                     Try
@@ -737,7 +737,7 @@ Public Module SolneviaLibrary
                 xpt2 = FarChordPoint
             End If
             objDiametricDimension = New SolneviaDiametricDimension(xpt1, xpt2, _
-                                                               False)
+                                                               IsPaperSpace)
             Using objDiametricDimension
                 If objDiametricDimension.ErrorCode = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok Then
                     Try
@@ -2048,6 +2048,7 @@ Public Module SolneviaLibrary
                         .Explodable = Explodable
 
                     End With
+                    ret = objBlkTableRec.ObjectId
                     Err = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
                 Catch ex As Autodesk.AutoCAD.Runtime.Exception
                     Err = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.AcadException
