@@ -584,12 +584,12 @@ Public Class Annotation
             Else
                 If Len(Tools.FindFile(FullBlkFile)) <= 0 Then Return Nothing
 
-                Dim BlkSrcDb As Autodesk.AutoCAD.DatabaseServices.Database = New Autodesk.AutoCAD.DatabaseServices.Database
-                BlkSrcDb.ReadDwgFile(Tools.FindFile(FullBlkFile), System.IO.FileShare.ReadWrite, True, "")
-                ' The block is copied into this drawing under justBlkrecName, after which the
-                ' source database is no longer needed.
-                BlkID = acCurDb.Insert(justBlkrecName, BlkSrcDb, False)
-                BlkSrcDb.Dispose()
+                Using BlkSrcDb As Autodesk.AutoCAD.DatabaseServices.Database = New Autodesk.AutoCAD.DatabaseServices.Database
+                    BlkSrcDb.ReadDwgFile(Tools.FindFile(FullBlkFile), System.IO.FileShare.ReadWrite, True, "")
+                    ' The block is copied into this drawing under justBlkrecName, after which the
+                    ' source database is no longer needed.
+                    BlkID = acCurDb.Insert(justBlkrecName, BlkSrcDb, False)
+                End Using
             End If
             If Not BlkID.IsNull Then
                 '切り替え先が注釈尺度なら
