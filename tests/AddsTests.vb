@@ -107,7 +107,7 @@ Public Class AddsTests
         Assert.Equal(4, starts.Count)
         Assert.Contains(starts, Function(p) p.IsEqualTo(New Point3d(-10, 0, 0)))
         Assert.Contains(starts, Function(p) p.IsEqualTo(New Point3d(0, -10, 0)))
-        Tools.EntOffset(id, 5)
+        Assert.True(Tools.EntOffset(id, 5))
         Assert.Equal(5, Model(Of Line)().Count)
     End Sub
 
@@ -167,6 +167,7 @@ Public Class AddsTests
         Dim color As Autodesk.AutoCAD.Colors.Color = Nothing, lt As String = Nothing, lid As ObjectId
         Assert.True(Tools.CheckLayerProp("通り芯", color, lt, lid))
         Assert.Equal(CShort(1), color.ColorIndex)
+        Assert.Equal(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, color.ColorMethod)
         Assert.Equal("Continuous", lt)
         Assert.False(Tools.CheckLayerProp("無い画層", color, lt, lid))
     End Sub
@@ -216,6 +217,8 @@ Public Class AddsTests
         Assert.Equal((TextVerticalMode.TextTop, TextHorizontalMode.TextRight), modes("TR"))
         Assert.Equal((TextVerticalMode.TextVerticalMid, TextHorizontalMode.TextCenter), modes("mc"))
         Assert.Equal((TextVerticalMode.TextBottom, TextHorizontalMode.TextLeft), modes("BL"))
+        Assert.Equal((TextVerticalMode.TextBase, TextHorizontalMode.TextLeft), modes("L"))
+        Assert.Equal((TextVerticalMode.TextBase, TextHorizontalMode.TextCenter), modes("C"))
     End Sub
 
     <Fact>
@@ -306,6 +309,8 @@ Public Class AddsTests
         Assert.True(Tools.WcsToUcs(New Point3d(100, 10, 0)).IsEqualTo(New Point3d(10, 0, 0)))
         Assert.True(Tools.UcsToWcs(New Vector3d(1, 0, 0)).IsEqualTo(Vector3d.YAxis))
         Assert.True(Tools.UcsToWcs(New Point3d(1, 0, 0), New Point2d(1, 1), New Point2d(1, 5)).IsEqualTo(New Point3d(1, 2, 0)))
+        ' Equal origin and axis points keep the world axes and only move the origin.
+        Assert.True(Tools.WcsToUcs(New Point3d(3, 4, 0), New Point2d(1, 1), New Point2d(1, 1)).IsEqualTo(New Point3d(2, 3, 0)))
         Dim ucsId = Tools.CreateUcs("通り", New Point3d(5, 5, 0), Vector3d.XAxis, Vector3d.YAxis)
         Assert.Equal(ucsId, Tools.GetUCS("通り"))
         Assert.Equal("通り", Tools.getUcsName(ucsId))
@@ -511,6 +516,7 @@ Public Class AddsTests
         Assert.True(Tools.CheckTextData("DRAWING.DAT", CStr(lines(0))))
         Assert.False(Tools.CheckTextData("DRAWING.DAT", "無い語句"))
         Assert.False(Tools.readTxtFile("no-such-file.dat", lines))
+        Assert.False(Tools.CheckTextData("no-such-file.dat", "x"))
         Assert.Equal("C:/a/b", Tools.Bs2S("C:\a\b"))
         Assert.Equal(System.Drawing.Color.FromArgb(255, 0, 0), Tools.Aci2Rgb(1))
     End Sub

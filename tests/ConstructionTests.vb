@@ -154,7 +154,8 @@ Public Class ConstructionTests
 
     <Fact>
     Public Sub WallFacesLieOnTheLabelledSideAndItsCoreLinesOnTheSecondLayer()
-        TestHost.Start("アドメニュー", "@ComboBoxLyr=壁", "@ComboBoxLyr2=壁芯", "@TextBoxW=200", "@TextBoxWU=100", "@TextBoxW1=20", "@TextBoxW2=10",
+        Dim output = TestHost.Start("アドメニュー", "@TextBoxW=abc", "@ButtonOK", "@OK",
+                       "@ComboBoxLyr=壁", "@ComboBoxLyr2=壁芯", "@TextBoxW=200", "@TextBoxWU=100", "@TextBoxW1=20", "@TextBoxW2=10",
                        "@CheckBoxTxt=1", "@TextBoxKigo=W1", "@CheckBoxDim=0", "@RadioButton1=1", "@ButtonOK", "0,0", "5000,0", "ESC", "@ButtonCancel")
         adds.Tools.GetLayer("壁", 7)
         adds.Tools.GetLayer("壁芯", 1)
@@ -166,6 +167,7 @@ Public Class ConstructionTests
         Dim label = Assert.Single(Ents(Of DBText)())
         Assert.Equal("W1", label.TextString)
         Assert.Equal(New Point3d(2500, 220, 0), label.AlignmentPoint)
+        Assert.Contains("数値を入力してください", output.ToString())
     End Sub
 
     ' ---------------------------------------------------------------- triangle, arrays, division
@@ -200,7 +202,9 @@ Public Class ConstructionTests
     Public Sub EdgeArrayCopiesOnThePerimeterOfTheGrid()
         TestHost.Start()
         Dim item = SolneviaAddCircle(New Point3d(0, 0, 0), 50)
-        Feed("@TextBoxX=455", "@TextBoxY=910", "@TextBoxXN=5", "@TextBoxYN=3", "@ButtonOK", H(item))
+        ' A spacing that is no number is refused before anything is copied.
+        Feed("@TextBoxX=abc", "@TextBoxY=910", "@TextBoxXN=5", "@TextBoxYN=3", "@ButtonOK", "@OK", "@OK",
+             "@TextBoxX=455", "@ButtonOK", H(item))
         Show(New FrmArrayEdge)
         Dim centres = Ents(Of Circle)().Select(Function(c) New Point2d(c.Center.X, c.Center.Y)).ToList()
         Assert.Equal(12, centres.Count)
@@ -298,6 +302,10 @@ Public Class ConstructionTests
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(100, 0, 0)}, refs.Select(Function(b) b.Position))
         Assert.Equal(Math.PI / 6, refs(1).Rotation, 9)
         Assert.Equal(2.0, refs(1).ScaleFactors.X, 9)
+        ' A new name that is no block of the drawing replaces nothing and loses no reference.
+        Feed("@ComboBox0=C", "@ComboBox10=NOPE", "@CheckBoxSelect=0", "@ButtonOK", "@OK")
+        Show(New FrmReplaceBlocks)
+        Assert.Equal({"C", "C"}, Ents(Of BlockReference)().Select(Function(b) b.Name))
     End Sub
 
     <Fact>

@@ -112,6 +112,11 @@ Public Class DrawingSetupTests
         Assert.Equal({0.01, 0.02}, vps.Select(Function(v) Math.Round(v.CustomScale, 9)))
         Assert.Equal({True, False}, vps.Select(Function(v) v.Locked))
         Assert.Equal({False, True}, vps.Select(Function(v) Tools.IsLayerFrozenInViewport(v.ObjectId, "DIM")))
+        Assert.Equal({"0.01", "0.02"}, vps.Select(Function(v)
+                                                      Dim scale As String() = Nothing
+                                                      Xdata.GetXdata(v.ObjectId, "AddMenu", scale)
+                                                      Return scale(0)
+                                                  End Function))
 
         Show(New FrmSet_ViewPorts)
         Assert.Empty(Floating("Layout1"))
@@ -131,6 +136,11 @@ Public Class DrawingSetupTests
         Dim v = Assert.Single(Floating("Layout1"))
         Assert.Equal(0.02, v.CustomScale, 9)
         Assert.True(v.Locked)
+        ' Picking the locked viewport and then an unlocked one clears the lock box again.
+        Dim w = Tools.CreateViewPort(1, False, False, 100, 100, New Point3d(350, 100, 0), "0")
+        HostIO.Input = New StringReader(String.Join(vbLf, "@ButtonSelect", vp.Handle.ToString(), "@ButtonSelect", w.Handle.ToString(), "@ComboBoxScl=1:50", "@ButtonOK"))
+        Show(New FrmSetScaleViewports)
+        Assert.Equal({True, False}, Floating("Layout1").Select(Function(x) x.Locked))
     End Sub
 
     <Fact>

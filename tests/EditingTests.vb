@@ -225,6 +225,8 @@ Public Class EditingTests
         Assert.Equal("[<>]", ra.DimensionText)
         Assert.Equal(6, ra.Dimlunit)
         Assert.Equal("(<>)", Ent(Of RotatedDimension)(b).DimensionText)
+        ' The drawing's own arrow setting, used while the arrows were applied, is given back.
+        Assert.Equal("", Application.GetSystemVariable("DIMBLK"))
     End Sub
 
     ' ---- FandR: ADDS_FandR, ADDS_FandR2

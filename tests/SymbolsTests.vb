@@ -83,6 +83,10 @@ Public Class SymbolsTests
         Dim balloons = Refs("BALOON")
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(100, 0, 0)}, balloons.Select(Function(b) b.Position))
         Assert.Equal({"7", "8"}, balloons.Select(Function(b) AttText(b, "番号")))
+        ' Cancelling at the number inserts no balloon.
+        AcadStandIn.HostIO.Input = New StringReader(String.Join(vbLf, "200,0", "220,20", "ESC"))
+        Baloon.AECK_Baloon()
+        Assert.Equal(2, Refs("BALOON").Count)
     End Sub
 
     ' ---------------------------------------------------------------- stamps
