@@ -13,9 +13,8 @@ Imports IxveNia.aeck_BlockOperation
 
 Partial Public Class Tools
 
-#Region "Part 22"
+#Region "Fence selection on the database"
 
-    '*** 22 ***
     ''' ENHANCED FENCE SELECTION ON DATABASE
     ''' 1. SelectFenceDB
     ''' selects entities with fence
@@ -127,10 +126,9 @@ Partial Public Class Tools
 
 #End Region
 
-#Region "Part 23"
+#Region "Polygon selection"
 
 #Region "Selection set and filtering with polygon related routines"
-    '*** 23 ***
     ''' SELECTION SET AND FILTERING WITH POLYGON
     ''' 1. SelectPolygon
     ''' 2. SelectPolygonDB
@@ -325,8 +323,7 @@ Partial Public Class Tools
 
 #End Region
 
-#Region "part24"
-    '*** 24 ***
+#Region "Lowest and highest points"
     ''' returns minimum point in a Point3dCollection
     ''' <param name="PntCols"></param>
     ''' <returns></returns>
@@ -396,8 +393,7 @@ Partial Public Class Tools
 
 #End Region
 
-#Region "Part 26"
-    '*** 26 ***
+#Region "Layer lists"
     ''' Layer Related Filtering relating Functions
     ''' 1.  getLayerNames 
     ''' 2.  getLayerNameIds
@@ -408,7 +404,6 @@ Partial Public Class Tools
     ''' <returns>LayerNames as Arraylist</returns>
     ''' <remarks></remarks>
     Public Shared Function getLayerNames(ByRef LayerNames As ArrayList) As Boolean
-        '*** 26 ***
         Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
         Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
         Dim myT As Transaction = tm.StartTransaction()
@@ -458,7 +453,6 @@ Partial Public Class Tools
     ''' <returns>LayerIds As Arraylist</returns>
     ''' <remarks></remarks>
     Public Shared Function getLayerNameIds(ByRef LayerNames As ArrayList, ByRef LayerIds As ArrayList) As Boolean
-        '*** 26 ***
         Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
         Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
         Dim myT As Transaction = tm.StartTransaction()
@@ -509,7 +503,6 @@ Partial Public Class Tools
     ''' <returns>LayerNames As Arraylist</returns>
     ''' <remarks></remarks>
     Public Shared Function getLayerNameVPDefaults(ByRef LayerNames As ArrayList) As Boolean
-        '*** 26 ***
         Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
         Dim tm As Autodesk.AutoCAD.DatabaseServices.TransactionManager = db.TransactionManager
         Dim myT As Transaction = tm.StartTransaction()

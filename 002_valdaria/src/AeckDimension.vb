@@ -444,7 +444,7 @@ Module AeckDimension
 						Dim LO_Dim As Dimension = LO_Enti
 						LO_Dim.UpgradeOpen()
 						If IsAdd Then
-							'ADTK-0009 2011/10/11 桁区切りをカンマ
+							'桁区切りをカンマ
 							FrmChgDim.SetThousandSep(",")
 							' Dimlunit 6 selects Windows desktop units and 2 selects decimal
 							' units.
