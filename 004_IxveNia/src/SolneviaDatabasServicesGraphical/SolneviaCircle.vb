@@ -257,7 +257,7 @@ Namespace SolneviaDatabasServicesGraphical
                     myTransaction.Commit()
                 Finally
                     If Not myTransaction Is Nothing Then
-                        DirectCast(myTransaction, IDisposable).Dispose()
+                        myTransaction.Dispose()
                     End If
                 End Try
             Catch ae As Autodesk.AutoCAD.Runtime.Exception
@@ -331,7 +331,7 @@ Namespace SolneviaDatabasServicesGraphical
                     myTransaction.Commit()
                 Finally
                     If Not myTransaction Is Nothing Then
-                        CType(myTransaction, IDisposable).Dispose()
+                        myTransaction.Dispose()
                     End If
                 End Try
             Catch ae As Autodesk.AutoCAD.Runtime.Exception

@@ -227,7 +227,7 @@ Namespace SolneviaDatabasServicesGraphical
                     myTransaction.Commit()
                 Finally
                     If Not myTransaction Is Nothing Then
-                        DirectCast(myTransaction, IDisposable).Dispose()
+                        myTransaction.Dispose()
                     End If
                 End Try
             Catch ae As Autodesk.AutoCAD.Runtime.Exception

@@ -353,7 +353,7 @@ Public Class SolneviaBlockTableRecord
 
       Finally
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
       End Try
 
@@ -405,7 +405,7 @@ Public Class SolneviaBlockTableRecord
 
       Finally
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
       End Try
 
@@ -471,7 +471,7 @@ Public Class SolneviaBlockTableRecord
 
       Finally
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
       End Try
 
@@ -578,7 +578,7 @@ Public Class SolneviaBlockTableRecord
 
       Finally
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
       End Try
 
@@ -661,7 +661,7 @@ Public Class SolneviaBlockTableRecord
                   tr2.Commit()
                 Finally
                   If tr2 IsNot Nothing Then
-                    CType(tr2, IDisposable).Dispose()
+                    tr2.Dispose()
                   End If
                 End Try
 
@@ -697,7 +697,7 @@ Public Class SolneviaBlockTableRecord
 
       Finally
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
       End Try
 
@@ -793,7 +793,7 @@ Public Class SolneviaBlockTableRecord
       Finally
 
         If tr IsNot Nothing Then
-          CType(tr, IDisposable).Dispose()
+          tr.Dispose()
         End If
 
       End Try
