@@ -58,26 +58,22 @@ Public Class FrmReplaceBlocks
                 End If
 
                 For Each Oid As ObjectId In Oids
-                    Try
-                        If adds.Tools.IsBlockref(Oid) Then
-                            Dim blockname As String
+                    If adds.Tools.IsBlockref(Oid) Then
+                        Dim blockname As String
 
-                            blockname = adds.Tools.GetBlockName(Oid)
+                        blockname = adds.Tools.GetBlockName(Oid)
 
-                            For i As Integer = 0 To 9
-                                ' Option Compare Text makes this name comparison case-insensitive.
-                                ' A row only acts when its new-name box is not empty, and the
-                                ' first row that acts replaces the reference.
-                                If blockname = ComboBoxes(i).Text And Len(ComboBoxes(i + 10).Text) > 0 Then
-                                    ReplaceBlock(Oid, ComboBoxes(i + 10).Text)
-                                    Exit For
-                                End If
-                            Next
+                        For i As Integer = 0 To 9
+                            ' Option Compare Text makes this name comparison case-insensitive.
+                            ' A row only acts when its new-name box is not empty, and the
+                            ' first row that acts replaces the reference.
+                            If blockname = ComboBoxes(i).Text And Len(ComboBoxes(i + 10).Text) > 0 Then
+                                ReplaceBlock(Oid, ComboBoxes(i + 10).Text)
+                                Exit For
+                            End If
+                        Next
 
-                        End If
-                    Catch
-                        Throw
-                    End Try
+                    End If
 
                 Next
 
