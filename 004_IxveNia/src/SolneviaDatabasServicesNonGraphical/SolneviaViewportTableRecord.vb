@@ -98,7 +98,6 @@ Namespace SolneviaDatabasServicesNonGraphical
                     End If
                 Next
 
-                _transaction = True
                 Err = 0
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 Err = 4
