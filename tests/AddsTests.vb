@@ -202,6 +202,7 @@ Public Class AddsTests
         Assert.False(Tools.getDimStyleAnno("Standard"))
         Assert.True(Tools.SetDimStyleAnno("Standard", True) And Tools.SetTextStyleAnno("Standard", True) And Tools.SetMLeaderStyleAnno("Standard", True))
         Assert.True(Tools.getDimStyleAnno("Standard") And Tools.getTextStyleAnno("Standard") And Tools.getMLeaderStyleAnno("Standard"))
+        Assert.Equal(AnnotativeStates.True, Annotation.DimAnno)
         Assert.False(Tools.SetDimStyleAnno("無いスタイル", True))
         Assert.True(Tools.getMLeaderStyle("無いスタイル").IsNull)
         Assert.Equal(TestHost.Db.Dimstyle, Tools.GetDimStyleOid())

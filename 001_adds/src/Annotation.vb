@@ -50,8 +50,8 @@ Public Class Annotation
                 Dim DimStId As ObjectId = Tools.GetDimStyleOid()
                 ' Nothing is opened for write, so disposing the transaction without Commit loses
                 ' nothing.
-                Dim dimStTbl As DimStyleTable = CType(myT.GetObject(Db.DimStyleTableId, OpenMode.ForRead), DimStyleTable)
-                DimS = dimStTbl.Annotative
+                Dim dimStRec As DimStyleTableRecord = CType(myT.GetObject(DimStId, OpenMode.ForRead), DimStyleTableRecord)
+                DimS = dimStRec.Annotative
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 myT.Abort()
                 IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex)
