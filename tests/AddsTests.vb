@@ -290,6 +290,7 @@ Public Class AddsTests
         Assert.True(Tools.WBlock("adds_h_kobai", file))
         Assert.False(Tools.WBlock("無いブロック", file))
         Assert.True(Tools.EntDel(id))
+        Assert.True(Tools.CreateBlock({id}, "消えた参照", Point3d.Origin, True).IsNull)
         TestHost.Start()
         Tools.InsertBlk(file, Point3d.Origin, False, "", 1, 0)
         Using tr = TestHost.Db.TransactionManager.StartTransaction()

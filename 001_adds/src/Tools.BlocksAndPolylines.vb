@@ -282,6 +282,8 @@ Partial Public Class Tools
                 tr.Commit()
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
                 tr.Abort()
+                ' The block record is rolled back with the transaction, so its id is not returned.
+                BlkId = Nothing
                 Call SolneviaMessage.ErrMessage(ex, "")
             End Try
             Return BlkId
