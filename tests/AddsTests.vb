@@ -425,6 +425,7 @@ Public Class AddsTests
         Dim canon As System.Collections.Specialized.StringCollection = Nothing, local As System.Collections.Specialized.StringCollection = Nothing
         Assert.True(PlotTools.GetMediaNames("DWG To PDF.pc3", canon, local))
         Assert.Equal(canon.Count, local.Count)
+        Assert.False(PlotTools.GetMediaNames("無いプロッタ.pc3", canon, local))
         Dim a3 = canon.Cast(Of String)().First(Function(m) m.Contains("A3"))
         Assert.Equal(New Point2d(420, 297), PlotTools.GetMediaSize("DWG To PDF.pc3", a3))
         Dim layoutId = LayoutManager.Current.GetLayoutId("Layout1")

@@ -65,11 +65,11 @@ Public Class PlotTools
             Dim ValidatorObj As PlotSettingsValidator = PlotSettingsValidator.Current
 
             Try
-                ' A4 is only used to get the device accepted. If the device or that media is
-                ' rejected, the error is ignored and the lists come from whatever configuration
-                ' the new settings object holds.
-                ValidatorObj.SetPlotConfigurationName(plotSettings, DeviceName, "A4")
+                ' No media is named, so the device's own media list is read. A rejected device
+                ' returns False with no lists.
+                ValidatorObj.SetPlotConfigurationName(plotSettings, DeviceName, Nothing)
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
+                Return Status
             End Try
 
             CanonicalMediaNameList = ValidatorObj.GetCanonicalMediaNameList(plotSettings)
@@ -81,8 +81,6 @@ Public Class PlotTools
             Next
             LocaleMediaNameList = col
 
-            ' True is returned whenever the lists are read; a rejected device name does not make
-            ' it False.
             Status = True
 
 
