@@ -568,6 +568,11 @@ Public Class AddsTests
             Assert.True(x2.LoadXML("<Sections><Section><Name>L-50</Name></Section></Sections>"))
             Dim child = XMLadds2.AddChildElem(x2.XmlDoc, x2.RootXmlNode, "Section", "")
             Assert.Equal(2, x2.RootXmlNode.ChildNodes.Count)
+            Dim sec As Xml.XmlNode = x2.RootXmlNode.FirstChild
+            DirectCast(sec, Xml.XmlElement).SetAttribute("type", "1")
+            Assert.Same(sec, XMLadds2.CheckChildElem(x2.XmlDoc, sec, {"Name"}, "type"))
+            Assert.Same(sec, XMLadds2.CheckChildElem(x2.XmlDoc, sec, {"Name", "A"}, "type"))
+            Assert.Equal("1", DirectCast(sec, Xml.XmlElement).GetAttribute("type"))
         End Using
     End Sub
 

@@ -137,9 +137,9 @@ Public Class XMLadds2
                 swRet = False
             End If
             If swRet = False Then
-                ' RemoveAll on an element clears its attributes as well as its children, so
-                ' AttName is set to "0" after every rebuild.
-                PNode.RemoveAll()
+                ' Only the children are cleared, so PNode keeps its attributes and an AttName it
+                ' already has keeps its value.
+                PNode.InnerXml = String.Empty
                 For i = 0 To UBound(Name)
                     MyElem = mainXmlDoc.CreateElement(Name(i))
                     ' Fix for "Asset_ not saved in XML file " problem.
@@ -154,10 +154,10 @@ Public Class XMLadds2
                     End If
                 End If
 
-                ' Only the rebuild path returns PNode. When the children already match, no Return
-                ' runs and the result is Nothing, as on failure.
                 Return PNode
             End If
+            ' Children that already match are kept as they are.
+            Return PNode
         Catch
             Return Nothing
         End Try

@@ -133,8 +133,8 @@ Public Class FrmXrecord
     End Function
 
     ''' <summary>
-    ''' Returns PNode only when its children did not match Name in count, order and name
-    ''' (case-insensitive) and were rebuilt. When they match, or on error, it returns Nothing.
+    ''' Returns PNode, its children rebuilt when they did not match Name in count, order and name
+    ''' (case-insensitive). On error it returns Nothing.
     ''' </summary>
     Friend Function CheckChildElem(ByRef PNode As System.Xml.XmlNode, _
                                    ByVal Name() As String, _
@@ -156,9 +156,8 @@ Public Class FrmXrecord
             End If
 
             If Not RetNd Then
-                ' RemoveAll also drops PNode's attributes, so AttName is always reset to "0" and
-                ' other attributes are lost.
-                PNode.RemoveAll()
+                ' Only the children are cleared, so PNode keeps its attributes.
+                PNode.InnerXml = String.Empty
                 For m As Integer = 0 To UBound(Name)
                     ChNode = XmlDoc.CreateElement(Name(m))
                     ' Each rebuilt child holds a single space, not empty text.
@@ -175,6 +174,7 @@ Public Class FrmXrecord
 
                 Return PNode
             End If
+            Return PNode
         Catch
             Return Nothing
         End Try
