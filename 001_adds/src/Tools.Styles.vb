@@ -335,7 +335,8 @@ Partial Public Class Tools
                     ' Under Option Compare Text the match ignores case. The first style with a
                     ' matching name is returned, and the loop stops there.
                     If MLeaderStyleName = acMLeaderDimstyleObj.Name Then
-                        result = acMLeaderDimstyleObj
+                        ' A copy is returned: the style itself closes with this transaction.
+                        result = acMLeaderDimstyleObj.Clone()
                         Exit For
                     End If
                 Next
