@@ -327,7 +327,8 @@ Partial Public Class Tools
             Try
                 Dim tmpobj As DBObject = acTransMan.GetObject(oId, OpenMode.ForRead)
                 If TypeOf tmpobj Is BlockReference Then
-                    acBlockRef = tmpobj
+                    ' A copy is returned: the reference itself closes with this transaction.
+                    acBlockRef = tmpobj.Clone()
                     Return acBlockRef
                 End If
                 acTrans.Commit()
