@@ -31,6 +31,8 @@ Public Class IxveNiaTests
         Assert.True(pl.Closed)
         Assert.Equal(3, pl.NumberOfVertices)
         Assert.Equal(15 + Math.Sqrt(125), pl.Length, 9)
+        SolneviaAddArc(New Point3d(0, 0, 0), 0, 0, Math.PI, "0", Nothing, "", 1, LineWeight.ByLayer, False, err)
+        Assert.NotEqual(0, err)
     End Sub
 
     <Fact>

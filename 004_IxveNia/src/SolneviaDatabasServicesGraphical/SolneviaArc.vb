@@ -108,7 +108,7 @@ Namespace SolneviaDatabasServicesGraphical
             Dim Err As Int32
             StartTransaction(IsPaperSpace, Err)
             If Err = ERR_NOERR Then
-                ' A zero or negative radius only logs a message, and the arc keeps the default
+                ' A zero or negative radius is reported in ErrorCode, and the arc keeps the default
                 ' geometry it was added with.
                 If Radius <= 0.0 Then
                     _errorCode = ERR_TRANSACTION_FAIL
@@ -119,9 +119,9 @@ Namespace SolneviaDatabasServicesGraphical
                     Me.Radius = Radius
                     Me.StartAngle = StartAngle
                     Me.EndAngle = EndAngle
+                    _errorCode = ERR_NOERR
+                    SolneviaMessage.AcadDebugMessage(_CLASS_NAME & ": New." & SCC001)
                 End If
-                _errorCode = ERR_NOERR
-                SolneviaMessage.AcadDebugMessage(_CLASS_NAME & ": New." & SCC001)
             Else
                 _errorCode = ERR_TRANSACTION_FAIL
                 SolneviaMessage.ErrMessage(_CLASS_NAME & ": New." & ERR001)
