@@ -36,6 +36,21 @@ Public Class IxveNiaTests
     End Sub
 
     <Fact>
+    Public Sub AnInsertedBlockReferenceTakesTheRotationScaleAndAnnotativeFlagSetOnIt()
+        TestHost.Start()
+        Dim err As Integer = 1
+        Dim id = SolneviaInsertBlockReferenceFromDWG(adds.Tools.FindFile("kobai.DWG"), New Point3d(10, 20, 0), False, "0", 1, 0, err)
+        Assert.Equal(0, err)
+        SolneviaSetBlockReferenceRotation(id, 0.5, err)
+        SolneviaSetBlockReferenceScaleFactors(id, New Scale3d(2), err)
+        SolneviaSetBlockReferenceAnnotativeStates(id, True, err)
+        Dim br = SolneviaGetBlockReference(id, err)
+        Assert.Equal(0.5, br.Rotation, 9)
+        Assert.Equal(2.0, br.ScaleFactors.X, 9)
+        Assert.Equal(AnnotativeStates.True, br.Annotative)
+    End Sub
+
+    <Fact>
     Public Sub AMissingLayerIsCreatedAMissingTextStyleGivesItsErrorCode()
         TestHost.Start()
         Dim err As Integer = 1

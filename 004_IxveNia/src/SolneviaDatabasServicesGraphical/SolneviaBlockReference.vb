@@ -261,7 +261,8 @@ Namespace SolneviaDatabasServicesGraphical
 
                     If TypeOf Ent Is BlockReference Then
                         Dim BlkRef As BlockReference = Ent
-                        Value = BlkRef
+                        ' A copy is returned: the reference itself closes with this transaction.
+                        Value = BlkRef.Clone()
                         Err = 0
                     Else
                         ' 16 means the object exists but is not a block reference.

@@ -325,10 +325,13 @@ Public Module SolneviaLibrary
             Dim br As BlockReference
             Dim nErr1 As Integer
             nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
-            br = SolneviaBlockReference.GetBlockReference(ObjectID, nErr1)
-            ' Angle goes straight to BlockReference.Rotation, which is in radians. No conversion
-            ' from degrees happens here.
-            br.Rotation = Angle
+            Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
+                ' Angle goes straight to BlockReference.Rotation, which is in radians. No conversion
+                ' from degrees happens here.
+                br.Rotation = Angle
+                Tr.Commit()
+            End Using
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
         Else
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Unknown
@@ -351,8 +354,11 @@ Public Module SolneviaLibrary
             Dim br As BlockReference
             Dim nErr1 As Integer
             nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
-            br = SolneviaBlockReference.GetBlockReference(ObjectID, nErr1)
-            br.ScaleFactors = ScaleFactors
+            Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
+                br.ScaleFactors = ScaleFactors
+                Tr.Commit()
+            End Using
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
         Else
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Unknown
@@ -374,12 +380,15 @@ Public Module SolneviaLibrary
             Dim br As BlockReference
             Dim nErr1 As Integer
             nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
-            br = SolneviaBlockReference.GetBlockReference(ObjectID, nErr1)
-            If States Then
-                br.Annotative = AnnotativeStates.True
-            Else
-                br.Annotative = AnnotativeStates.False
-            End If
+            Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
+                br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
+                If States Then
+                    br.Annotative = AnnotativeStates.True
+                Else
+                    br.Annotative = AnnotativeStates.False
+                End If
+                Tr.Commit()
+            End Using
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
         Else
             Err = SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Unknown
