@@ -51,6 +51,17 @@ Public Class IxveNiaTests
     End Sub
 
     <Fact>
+    Public Sub AddSunPlacesTheSunForTheGivenLocationsOwnTime()
+        TestHost.Start()
+        Dim err As Integer = 1
+        Dim id = SolneviaAddSun(51.5, 0, 0, New DateTime(2026, 6, 21, 13, 0, 0), False, err)
+        Assert.Equal(0, err)
+        Using tr = TestHost.Db.TransactionManager.StartTransaction()
+            Assert.InRange(DirectCast(tr.GetObject(id, OpenMode.ForRead), Sun).Altitude * 180 / Math.PI, 60, 64)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AMissingLayerIsCreatedAMissingTextStyleGivesItsErrorCode()
         TestHost.Start()
         Dim err As Integer = 1

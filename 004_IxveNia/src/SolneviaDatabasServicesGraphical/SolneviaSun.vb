@@ -60,9 +60,9 @@ Namespace SolneviaDatabasServicesGraphical
                     Me.IsDaylightSavingsOn = True
                     Me.Intensity = 1000
                     Me.IsOn = True
-                    ' The time zone is always set to Tokyo, whatever latitude and longitude are
-                    ' passed.
-                    Me.Database.TimeZone = Autodesk.AutoCAD.DatabaseServices.TimeZone.Tokyo
+                    ' The time zone is the whole-hour zone of Longitude (15 degrees an hour), so
+                    ' 139.7 gives Tokyo.
+                    Me.Database.TimeZone = CType(Math.Round(Longitude / 15) * 1000, Autodesk.AutoCAD.DatabaseServices.TimeZone)
                     ' These are drawing-wide database settings, so they change every sun in the
                     ' drawing, not only this one.
                     Me.Database.Latitude = Latitude
