@@ -185,7 +185,8 @@ Namespace SolneviaDatabasServicesNonGraphical
         <Obsolete("This Function may not be supported in the future.")> _
         Public Shared Function _GetCurrentViewportTableRecord() As ViewportTableRecord
             Dim vt As New SolneviaViewportTableRecord
-            Dim vtr As ViewportTableRecord = vt.GetCurrentViewportTableRecord()
+            ' A copy is returned: the record itself closes with the class transaction.
+            Dim vtr As ViewportTableRecord = vt.GetCurrentViewportTableRecord()?.Clone()
 
             vt.Commit()
             vt.SolneviaDispose()
