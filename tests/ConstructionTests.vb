@@ -287,6 +287,15 @@ Public Class ConstructionTests
         Assert.Equal(5, Ents(Of BlockReference)().Where(Function(b) b.Name = "TORISIN").Count())
     End Sub
 
+    <Fact>
+    Public Sub ALevelSpanRepeatedOnceIsKept()
+        TestHost.Start("アドメニュー", "@TextBoxX=2000,3000", "@TextBoxY=150,3200*1,2900", "@CheckBoxTsin2=1", "@CheckBoxKR=0", "@CheckBoxSR=0",
+                       "@CheckBoxKL=0", "@CheckBoxSL=0", "@CheckBoxKB=0", "@CheckBoxSB=0", "@CheckBoxKG=0", "@CheckBoxKP=0", "@CheckBoxKT=0", "@ButtonOK", "0,0")
+        Show(New FrmKsin)
+        Dim levels = Ents(Of Line)().Where(Function(l) l.StartPoint.Y = l.EndPoint.Y).Select(Function(l) l.StartPoint.Y + 3125).ToList()
+        Assert.Equal({0.0, 150, 3350, 6250}, levels)
+    End Sub
+
     ' ---------------------------------------------------------------- blocks
 
     <Fact>

@@ -602,7 +602,7 @@ Public Class FrmKsin
             aSlice2 = strSlice.Split("*")
             If aSlice2.Length = 1 Then
                 aData.Add(aSlice2(0))
-            ElseIf CInt(aSlice2(1)) > 1 Then
+            ElseIf CInt(aSlice2(1)) >= 1 Then
                 For b As Integer = 0 To CInt(aSlice2(1)) - 1
                     aData.Add(aSlice2(0))
                 Next
