@@ -296,6 +296,23 @@ Public Class ConstructionTests
         Assert.Equal({0.0, 150, 3350, 6250}, levels)
     End Sub
 
+    <Fact>
+    Public Sub ANonNumericDetailEndsTheGridDialogsWithTheirUndoGroupClosed()
+        TestHost.Start("アドメニュー", "@TextBoxL1=abc", "@ButtonOK", "@OK", "@TextBoxL1=abc", "@ButtonOK", "@OK")
+        Dim doc = DirectCast(Application.AcadApplication, Autodesk.AutoCAD.Interop.AcadApplication).ActiveDocument
+        Dim depth = doc.GetType().GetField("UndoMarkDepth", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Try
+            Show(New FrmTsin)
+            Assert.Equal(0, depth.GetValue(doc))
+            Show(New FrmKsin)
+            Assert.Equal(0, depth.GetValue(doc))
+            Assert.Empty(Ents(Of Line)())
+        Finally
+            ' The dialogs store what was typed; the next grid starts from the default again.
+            adds.AcadRegistry.GetInstance().SetEnvA("TsinL1", "")
+        End Try
+    End Sub
+
     ' ---------------------------------------------------------------- blocks
 
     <Fact>

@@ -251,6 +251,7 @@ Public Class FrmKsin
             dblLL6 = CDbl(TextBoxL6.Text) * dblDimScale
         Catch ex As System.Exception
             SolneviaMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
+            EndUndoMark()
             Exit Sub
         End Try
 
@@ -301,6 +302,7 @@ Public Class FrmKsin
         Dim ptCenterto As Point3d = New Point3d
 
         If GetPointRectJig(dblTotalL, dblTotalH, ptCenter) = False Then
+            EndUndoMark()
             Exit Sub
         Else
             ' Every line is built with its lower-left corner at the UCS origin. Moving each line

@@ -149,6 +149,7 @@ Public Class FrmTsin
             dblDimL4 = CDbl(TextBoxL4.Text) * dblDimScale
         Catch ex As Exception
             SolneviaMessage.InformationMessage("記号と寸法の詳細には半角数値を入力してください")
+            EndUndoMark()
             Exit Sub
         End Try
         ' This is the symbol block scale. L2 = 10 with DIMSCALE 100 gives 125.
@@ -370,6 +371,8 @@ Public Class FrmTsin
             AcadReg.SetEnvA("KIJUN", strTsin)
             EndUndoMark()
             Me.Close()
+        Else
+            EndUndoMark()
         End If
     End Sub
 #End Region
