@@ -125,6 +125,20 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub SideDimensionsOfAColumnStayAtItsEdgesInAMovedUcs()
+        TestHost.Start("アドメニュー", "@RadioButton1=1", "@TextBoxX=600", "@TextBoxY=600", "@TextBoxX1=300", "@TextBoxY1=300",
+                       "@CheckDimU=0", "@CheckDimD=0", "@CheckDimL=1", "@CheckDimR=1", "@CheckBoxDraw=0", "@ButtonOK", "0,0")
+        Application.SetSystemVariable("DIMSCALE", 100.0)
+        Application.SetSystemVariable("DIMDLI", 3.75)
+        Application.DocumentManager.MdiActiveDocument.Editor.CurrentUserCoordinateSystem = Matrix3d.Displacement(New Vector3d(1000, 0, 0))
+        Show(New FrmColumn)
+        Dim dims = Ents(Of RotatedDimension)()
+        Assert.Equal({700.0, 700, 700, 1300, 1300, 1300}, dims.Select(Function(d) Math.Round(d.XLine1Point.X, 6)))
+        Assert.Equal({325.0, 325, -50, 1675, 1675, 2050}, dims.Select(Function(d) Math.Round(d.DimLinePoint.X, 6)))
+        Assert.Equal({300.0, 300, 600, 300, 300, 600}, dims.Select(Function(d) Math.Round(d.Measurement, 6)))
+    End Sub
+
+    <Fact>
     Public Sub DashedColumnOutlineTakesEachSidesDistanceAndARoundColumnItsDiameterBothWays()
         TestHost.Start("アドメニュー", "@RadioButton2=1", "@TextBoxX=600", "@TextBoxY=400", "@TextBoxX1=300", "@TextBoxY1=200",
                        "@TextBoxXL=50", "@TextBoxXR=100", "@TextBoxYU=150", "@TextBoxYD=80",

@@ -363,15 +363,15 @@ Public Class FrmColumn
 
                     If CheckDimL.Checked Then
 
-                        sp = UcsToWcs(ptl(0))
-                        ep = UcsToWcs(ptl(3))
+                        sp = ptl(0)
+                        ep = ptl(3)
 
                         'Y寸法作図
-                        ep1 = UcsToWcs(New Point3d(sp.X, sp.Y + int_col_mk_y, sp.Z))
+                        ep1 = New Point3d(sp.X, sp.Y + int_col_mk_y, sp.Z)
 
-                        spd = UcsToWcs(New Point3d(sp.X - dim_offset, sp.Y, sp.Z))
+                        spd = New Point3d(sp.X - dim_offset, sp.Y, sp.Z)
 
-                        epd = UcsToWcs(New Point3d(sp.X - (dim_offset * 2), sp.Y, sp.Z))
+                        epd = New Point3d(sp.X - (dim_offset * 2), sp.Y, sp.Z)
 
                         ' 3π/2 makes the dimension vertical, and the right side uses π/2 for the
                         ' same purpose.
@@ -392,16 +392,16 @@ Public Class FrmColumn
 
                     If CheckDimR.Checked Then
 
-                        sp2 = UcsToWcs(ptl(1))
-                        ep2 = UcsToWcs(ptl(2))
+                        sp2 = ptl(1)
+                        ep2 = ptl(2)
 
 
                         'Y寸法作図
-                        ep3 = UcsToWcs(New Point3d(sp2.X, sp2.Y + int_col_mk_y, sp2.Z))
+                        ep3 = New Point3d(sp2.X, sp2.Y + int_col_mk_y, sp2.Z)
 
-                        sp2d = UcsToWcs(New Point3d(sp2.X + dim_offset, sp2.Y, sp2.Z))
+                        sp2d = New Point3d(sp2.X + dim_offset, sp2.Y, sp2.Z)
 
-                        ep2d = UcsToWcs(New Point3d(sp2.X + (dim_offset * 2), sp2.Y, sp2.Z))
+                        ep2d = New Point3d(sp2.X + (dim_offset * 2), sp2.Y, sp2.Z)
 
                         SolneviaAddRotateDimension(sp2, ep3, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
                         SolneviaAddRotateDimension(ep3, ep2, sp2d, -1, "", "", Math.PI / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
