@@ -103,6 +103,20 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub ACancelledTemplateBrowseKeepsTheTemplateThatOKWrites()
+        Dim template = Path.Combine(TestHost.SupportFolder, "add.ver")
+        StartWithAddsMenu("アドメニュー", "+OPTIONS", "10", "@CheckBoxOK=1", "@CheckBoxUseAddmenu=1", "@Button1", "ESC", "@OK")
+        adds.Tools.AcadQNewTemplateFile = template
+        valdaria.ControlOptions.AddTabDialog()
+        Try
+            CommandRegistry.RunInput()
+        Finally
+            valdaria.ControlOptions.RemoveTabDialog()
+        End Try
+        Assert.Equal(template, adds.Tools.AcadQNewTemplateFile)
+    End Sub
+
+    <Fact>
     Public Sub TheTrialShowsItsDaysLeftAndRequestCodeAndAWrongACodeIsRefused()
         Const wrongCode As String = "001002003004005006"
         Using gate As New valdaria.LorreLio

@@ -307,13 +307,13 @@ Public Class ControlOptions
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        TextBoxTemplateFile.Text = ""
         With OpenFileDialog1
             .Filter = "図面テンプレート (*.dwt)|*.dwt"
             .Title = "テンプレートを選択"
             .CheckFileExists = True
 
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+                TextBoxTemplateFile.Text = ""
 
                 If Len(.FileName) = 0 Then
                     CriticalMessage("テンプレートの選択に失敗しました")
