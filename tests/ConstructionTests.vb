@@ -311,7 +311,7 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
-    Public Sub ANonNumericDetailEndsTheGridDialogsWithTheirUndoGroupClosed()
+    Public Sub ANonNumericDetailOrACancelledPickEndsTheGridDialogsWithTheirUndoGroupClosed()
         TestHost.Start("アドメニュー", "@TextBoxL1=abc", "@ButtonOK", "@OK", "@TextBoxL1=abc", "@ButtonOK", "@OK")
         Dim doc = DirectCast(Application.AcadApplication, Autodesk.AutoCAD.Interop.AcadApplication).ActiveDocument
         Dim depth = doc.GetType().GetField("UndoMarkDepth", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -319,6 +319,10 @@ Public Class ConstructionTests
             Show(New FrmTsin)
             Assert.Equal(0, depth.GetValue(doc))
             Show(New FrmKsin)
+            Assert.Equal(0, depth.GetValue(doc))
+            Assert.Empty(Ents(Of Line)())
+            Feed("@TextBoxL1=50", "@ButtonOK", "ESC")
+            Show(New FrmTsin)
             Assert.Equal(0, depth.GetValue(doc))
             Assert.Empty(Ents(Of Line)())
         Finally

@@ -368,7 +368,8 @@ Partial Public Class Tools
             ' The position must be read here, before EntDel is called on the reference.
             Ret = GetBlockPosition(Id)
             EntDel(Id)
-            flg = True
+            ' A cancelled drag inserts nothing, and no point was picked.
+            flg = Not Id.IsNull
 
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             IxveNia.SolneviaEditorInput.SolneviaMessage.ErrMessage(ex, "")
