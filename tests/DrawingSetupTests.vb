@@ -53,6 +53,11 @@ Public Class DrawingSetupTests
         Assert.Equal({Rect(0, 0, 21000, 14850), Rect(850, 600, 20150, 14250)}, frames.Select(Function(p) Vertices(p).ToArray()))
         ' The current layer for dimensions and text is saved without an error for each colour value.
         Assert.DoesNotContain("を設定できません", output.ToString())
+        ' A drawing set up upright opens upright and keeps its limits.
+        Application.SetSystemVariable("LIMMAX", New Point2d(14850, 21000))
+        HostIO.Input = New StringReader(String.Join(vbLf, "@CheckBoxDIM2=1", "@CheckBoxTXT2=1", "@CheckBoxLyr=1", "@CommandButtonOK"))
+        Show(New FrmSetDwg_Model)
+        Assert.Equal(New Point2d(14850, 21000), CType(Application.GetSystemVariable("LIMMAX"), Point2d))
     End Sub
 
     <Fact>

@@ -1036,14 +1036,14 @@ Public Class FrmSetDwg_Model
                     TextBoxW.Text = dblH.ToString
                     TextBoxH.Text = dblW.ToString
                 Else
-                    OptionButtonV.Checked = True
+                    OptionButtonH.Checked = True
                 End If
             Else
                 If OptionButtonH.Checked Then
                     TextBoxW.Text = dblH.ToString
                     TextBoxH.Text = dblW.ToString
                 Else
-                    OptionButtonH.Checked = True
+                    OptionButtonV.Checked = True
                 End If
             End If
 
