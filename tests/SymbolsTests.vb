@@ -93,9 +93,15 @@ Public Class SymbolsTests
 
     <Fact>
     Public Sub StampPutsThePhraseAtEachPickAtHeightTimesDimscale()
-        TestHost.Start("アドメニュー", "@ComboBoxText=検図済", "@TextBoxH=5", "@RadioButtonBL", "@CheckBoxLine=0", "@ComboBoxLyr=0",
-                       "@ButtonOK", "0,0", "1000,0", "ESC")
+        Dim output = TestHost.Start("アドメニュー", "@TextBoxH=", "@ButtonOK", "@OK",
+                                    "@ComboBoxText=検図済", "@TextBoxH=5", "@RadioButtonBL", "@CheckBoxLine=0", "@ComboBoxLyr=0",
+                                    "@ButtonOK", "0,0", "1000,0", "ESC")
         Application.SetSystemVariable("DIMSCALE", 100.0)
+        ' An empty height is refused with the height message.
+        Using frm As New FrmStamp
+            Application.ShowModalDialog(frm)
+        End Using
+        Assert.Contains("文字高さは 0 より大きい数字を入れてください", output.ToString())
         Using frm As New FrmStamp
             frm.TypeDrawing.Checked = True
             Application.ShowModalDialog(frm)

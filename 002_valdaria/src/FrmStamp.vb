@@ -108,8 +108,8 @@ Public Class FrmStamp
 
     'OK ボタンのクリック処理
     Private Sub ButtonOK_Click(sender As System.Object, e As System.EventArgs) Handles ButtonOK.Click
-        ' The height must be greater than zero.
-        If CDbl(TextBoxH.Text) <= 0.0 Then
+        ' The height must be a number greater than zero.
+        If Not IsNumeric(TextBoxH.Text) OrElse CDbl(TextBoxH.Text) <= 0.0 Then
             SolneviaMessage.CriticalMessage("文字高さは 0 より大きい数字を入れてください")
             Return
         End If
