@@ -61,8 +61,8 @@ Public Class SymbolsTests
 
     <Fact>
     Public Sub SlopeMarkBelowDropsTwentyTimesDimscaleAndAZeroRiseIsRefused()
-        TestHost.Start("アドメニュー", "@RadioButtonBR", "@TextBoxRise=0", "@ButtonOK", "@OK",
-                       "@TextBoxRise=3", "@ComboBoxLyr=記号", "@ButtonOK", "500,0", "@ButtonCancel")
+        Dim output = TestHost.Start("アドメニュー", "@RadioButtonBR", "@TextBoxRise=0", "@ButtonOK", "@OK", "@TextBoxRise=a", "@ButtonOK", "@OK",
+                                    "@TextBoxRise=3", "@ComboBoxLyr=記号", "@ButtonOK", "500,0", "@ButtonCancel")
         adds.Tools.GetLayer("記号", 7)
         Application.SetSystemVariable("DIMSCALE", 100.0)
         Using frm As New FrmKoubai
@@ -74,6 +74,8 @@ Public Class SymbolsTests
         Assert.Equal("10", AttText(mark, "底辺"))
         Assert.Equal("3", AttText(mark, "高さ"))
         Assert.Equal("記号", mark.Layer)
+        ' A rise that is no number is refused with the same message as a zero rise.
+        Assert.Equal(2, output.ToString().Split({"高さ、底辺は 0 より大きな値を入力してください"}, StringSplitOptions.None).Length - 1)
     End Sub
 
     <Fact>

@@ -63,7 +63,7 @@ Public Class FrmKoubai
             Return
         End If
 
-        If Not (CDbl(TextBoxRise.Text) > 0 And CDbl(TextBoxBase.Text) > 0) Then
+        If Not (IsNumeric(TextBoxRise.Text) AndAlso IsNumeric(TextBoxBase.Text) AndAlso CDbl(TextBoxRise.Text) > 0 AndAlso CDbl(TextBoxBase.Text) > 0) Then
             SolneviaMessage.CriticalMessage("高さ、底辺は 0 より大きな値を入力してください")
             Return
         End If
