@@ -136,6 +136,11 @@ Public Class ConstructionTests
         Assert.Equal({700.0, 700, 700, 1300, 1300, 1300}, dims.Select(Function(d) Math.Round(d.XLine1Point.X, 6)))
         Assert.Equal({325.0, 325, -50, 1675, 1675, 2050}, dims.Select(Function(d) Math.Round(d.DimLinePoint.X, 6)))
         Assert.Equal({300.0, 300, 600, 300, 300, 600}, dims.Select(Function(d) Math.Round(d.Measurement, 6)))
+        Feed("@TabControl1=TabPage2", "@RadioButton1=1", "@TextBoxX=500", "@TextBoxX1=150", "@TextBoxY1=250", "@CheckDimL=1", "@ButtonOK", "0,0")
+        Show(New FrmColumn)
+        Assert.Equal(New Point3d(1100, 0, 0), Assert.Single(Ents(Of Circle)()).Center)
+        Dim roundDim = Assert.Single(Ents(Of RotatedDimension)().Skip(6))
+        Assert.Equal({1100.0, 1000, 575}, {roundDim.XLine1Point.X, roundDim.XLine2Point.X, roundDim.DimLinePoint.X})
     End Sub
 
     <Fact>

@@ -434,7 +434,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X, pt.Y + dim_offset + CDbl(TextBoxY2.Text), pt.Z)
 
                         ' 寸法の記入
-                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(UcsToWcs(pt), UcsToWcs(retPT), UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -447,7 +447,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X, pt.Y - dim_offset - CDbl(TextBoxY1.Text), pt.Z)
 
                         ' 寸法の記入
-                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(UcsToWcs(pt), UcsToWcs(retPT), UcsToWcs(sp), -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -460,7 +460,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X - dim_offset - CDbl(TextBoxX1.Text), pt.Y, pt.Z)
 
                         ' 寸法の記入
-                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(UcsToWcs(pt), UcsToWcs(retPT), UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     End If
 
@@ -473,7 +473,7 @@ Public Class FrmColumn
                         sp = New Point3d(pt.X + dim_offset + CDbl(TextBoxX2.Text), pt.Y, pt.Z)
 
                         ' 寸法の記入
-                        SolneviaAddRotateDimension(pt, retPT, UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
+                        SolneviaAddRotateDimension(UcsToWcs(pt), UcsToWcs(retPT), UcsToWcs(sp), -1, "", "", Math.PI * 3 / 2, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
                     End If
 
 
@@ -492,7 +492,7 @@ Public Class FrmColumn
                     x1 = SolneviaAddDiametricDimension(p1, p2, -1, "", "", 0, current_layer, Nothing, "", 1, LineWeight.ByLayer, DimAnnoType, False, False, 1)
 
                     '文字回転・水平
-                    EntRotate(x1, pt, Math.PI / 4)
+                    EntRotate(x1, UcsToWcs(pt), Math.PI / 4)
 
                 End If
 

@@ -669,12 +669,12 @@ Public Module Module1
             Dim id As ObjectId = New ObjectId
             Dim id2 As ObjectId
 
-            id = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(CPnt, dblX / 2, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
+            id = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(Tools.UcsToWcs(CPnt), dblX / 2, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
             DrawingColumnC.Add(id)
 
             If blnHasen Then
                 Tools.EntLayer(id, LyrHasen)
-                id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(CPnt, dblX / 2 + dblXL, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
+                id2 = IxveNia.SolneviaLibrary.SolneviaLibrary.SolneviaAddCircle(Tools.UcsToWcs(CPnt), dblX / 2 + dblXL, LyrHashira, Nothing, "", 1.0, LineWeight.ByLayer, False, 1)
                 DrawingColumnC.Add(id2)
             End If
 
