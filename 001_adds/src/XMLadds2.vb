@@ -153,10 +153,8 @@ Public Class XMLadds2
                         elem.SetAttribute(AttName, "0")
                     End If
                 End If
-
-                Return PNode
             End If
-            ' Children that already match are kept as they are.
+            ' Rebuilt or already matching, PNode is returned.
             Return PNode
         Catch
             Return Nothing

@@ -171,8 +171,6 @@ Public Class FrmXrecord
                         XEl.SetAttribute(AttName, "0")
                     End If
                 End If
-
-                Return PNode
             End If
             Return PNode
         Catch

@@ -323,8 +323,6 @@ Public Module SolneviaLibrary
         ret = SolneviaBlockReference.IsBlockReference(ObjectID, nErr)
         If nErr = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok And ret = True Then
             Dim br As BlockReference
-            Dim nErr1 As Integer
-            nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
             Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
                 br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
                 ' Angle goes straight to BlockReference.Rotation, which is in radians. No conversion
@@ -352,8 +350,6 @@ Public Module SolneviaLibrary
         ret = SolneviaBlockReference.IsBlockReference(ObjectID, nErr)
         If nErr = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok And ret = True Then
             Dim br As BlockReference
-            Dim nErr1 As Integer
-            nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
             Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
                 br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
                 br.ScaleFactors = ScaleFactors
@@ -378,8 +374,6 @@ Public Module SolneviaLibrary
         ret = SolneviaBlockReference.IsBlockReference(ObjectID, nErr)
         If nErr = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok And ret = True Then
             Dim br As BlockReference
-            Dim nErr1 As Integer
-            nErr1 = IxveNia.SolneviaRuntime.SolneviaDefine.SolneviaErrorCode.Ok
             Using Tr As Transaction = HostApplicationServices.WorkingDatabase.TransactionManager.StartTransaction()
                 br = CType(Tr.GetObject(ObjectID, OpenMode.ForWrite), BlockReference)
                 If States Then
