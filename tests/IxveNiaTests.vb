@@ -94,6 +94,29 @@ Public Class IxveNiaTests
     End Sub
 
     <Fact>
+    Public Sub LeadersKeepTheGivenLayerAndATextKeepsItsAlignmentWhenOnlyItsLayerIsSet()
+        TestHost.Start()
+        Dim err As Integer = 1
+        Dim lId = SolneviaAddLeader(New Point3d(0, 0, 0), New Point3d(10, 10, 0), New Point3d(12, 10, 0), "A", "", 0, "壁", Nothing, "", 1, LineWeight.ByLayer, AnnotativeStates.NotApplicable, False, False, 0, err)
+        Assert.Equal(0, err)
+        Dim mId = SolneviaAddMLeader(New Point3d(0, 0, 0), New Point3d(10, 20, 0), New Point3d(12, 20, 0), "B", "", 0, "壁", Nothing, "", 1, LineWeight.ByLayer, AnnotativeStates.NotApplicable, False, 0, err)
+        Assert.Equal(0, err)
+        Dim tId = SolneviaAddText(New Point3d(0, 0, 0), "C", 2.5, 0, "0", "Standard", TextVerticalMode.TextVerticalMid, TextHorizontalMode.TextCenter, {5.0, 5.0, 0.0}, AnnotativeStates.False, False, LineWeight.ByLayer, Nothing, err)
+        ' As SolneviaAddText calls it: inside an open transaction.
+        Using tr = TestHost.Db.TransactionManager.StartTransaction()
+            IxveNia.SolneviaDatabasServicesGraphical.SolneviaTransactionManager.SetDBTextProperty(tId, "壁", Err:=err)
+            tr.Commit()
+        End Using
+        Assert.Equal(0, err)
+        Dim ents = TestHost.ModelEntities()
+        Assert.Equal({"壁", "壁", "壁"}, {lId, mId, tId}.Select(Function(id) ents.Single(Function(e) e.ObjectId = id).Layer))
+        ' The leader's text is its annotation; the multileader holds a copy of its own.
+        Assert.Equal({"A"}, ents.OfType(Of MText)().Select(Function(t) t.Contents))
+        Dim txt = ents.OfType(Of DBText)().Single()
+        Assert.Equal((TextVerticalMode.TextVerticalMid, TextHorizontalMode.TextCenter), (txt.VerticalMode, txt.HorizontalMode))
+    End Sub
+
+    <Fact>
     Public Sub PromptsReturnTheFedInputAndEscGivesFalse()
         TestHost.Start("アドメニュー", "10,20", "ESC", "abc", "ESC")
         Dim pt As Point3d

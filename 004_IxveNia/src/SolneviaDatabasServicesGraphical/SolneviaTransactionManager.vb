@@ -698,8 +698,8 @@ Public Class SolneviaTransactionManager
                               Optional ByVal Height As Double = 0.0R, _
                               Optional ByVal Rotation As Double = 0.0R, _
                               Optional ByVal StyleName As String = "", _
-                              Optional ByVal VerticalMode As TextVerticalMode = Nothing, _
-                              Optional ByVal HorizontalMode As TextHorizontalMode = Nothing, _
+                              Optional ByVal VerticalMode As TextVerticalMode? = Nothing, _
+                              Optional ByVal HorizontalMode As TextHorizontalMode? = Nothing, _
                               Optional ByVal AlignmentPoint() As Double = Nothing, _
                               Optional ByVal IsAnnotative As AnnotativeStates = CType(-1, AnnotativeStates), _
                               Optional ByRef Err As Integer = 1)
@@ -732,9 +732,8 @@ Public Class SolneviaTransactionManager
                     ' leaves the current value in place. A rotation of 0 cannot be set through
                     ' this call.
                     If Rotation > 0.0R Then objDBText.Rotation = Rotation
-                    ' IsNothing is always False for an enum value, so both modes are always
-                    ' written. When they are omitted they arrive as 0, which is TextBase and
-                    ' TextLeft, and they overwrite the text's current alignment.
+                    ' A mode that is omitted arrives as Nothing and leaves the text's alignment
+                    ' as it is.
                     If Not IsNothing(VerticalMode) Then objDBText.VerticalMode = VerticalMode
                     If Not IsNothing(HorizontalMode) Then objDBText.HorizontalMode = HorizontalMode
                     If Not IsNothing(AlignmentPoint) Then
@@ -1058,6 +1057,9 @@ Public Class SolneviaTransactionManager
                 If TypeOf (Ent) Is Leader Then
 
                     Dim objLeader As Leader = CType(Ent, Leader)
+                    ' The drawing's defaults come first, so the layer, colour and linetype set
+                    ' below stay.
+                    objLeader.SetDatabaseDefaults()
 
                     Dim lngResult1 As Integer = 0
                     SetCommonProperty(Id, LayerName, Color, lngResult1)
@@ -1139,7 +1141,6 @@ Public Class SolneviaTransactionManager
 
                     ' The MText whose id SolneviaAddMText returned becomes the leader's annotation.
                     objLeader.Annotation = TextID
-                    objLeader.SetDatabaseDefaults()
 
                     Dim bwDimStyleID As Boolean = False
                     Dim DimStyleID As ObjectId
@@ -1254,6 +1255,9 @@ Public Class SolneviaTransactionManager
                 If TypeOf (Ent) Is MLeader Then
 
                     Dim objMLeader As MLeader = CType(Ent, MLeader)
+                    ' The drawing's defaults come first, so the layer, colour and linetype set
+                    ' below stay.
+                    objMLeader.SetDatabaseDefaults()
 
                     Dim lngResult1 As Integer = 0
                     SetCommonProperty(Id, LayerName, Color, lngResult1)
@@ -1328,7 +1332,8 @@ Public Class SolneviaTransactionManager
                     End If
 
                     objMLeader.MText = objMtext
-                    objMLeader.SetDatabaseDefaults()
+                    ' The leader holds its own copy of the text, so the one added above is erased.
+                    objMtext.Erase()
                     Err = 0
                 Else
                     SolneviaMessage.ErrMessage("SolneviaTransactionManager: SetMLeaderProperty.err007 (Entity type is not MLeader)")
