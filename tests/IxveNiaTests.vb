@@ -117,6 +117,38 @@ Public Class IxveNiaTests
     End Sub
 
     <Fact>
+    Public Sub EditTakesOverAViewportOrAnXrecordOfItsOwnKindAndErasesIt()
+        TestHost.Start()
+        Dim err As Integer = 1
+        Dim vpId As ObjectId, xId As ObjectId
+        Using src As New IxveNia.SolneviaDatabasServicesGraphical.SolneviaViewport(30, 20, New Point3d(200, 100, 0))
+            vpId = src.ObjectId
+            src.Commit()
+        End Using
+        Using vp As New IxveNia.SolneviaDatabasServicesGraphical.SolneviaViewport(100, 50, New Point3d(10, 10, 0))
+            vp.Edit(vpId, err)
+            Assert.Equal(0, err)
+            Assert.Equal(30.0, vp.Width)
+            vp.Commit()
+        End Using
+        Using tr = TestHost.Db.TransactionManager.StartTransaction()
+            Dim nod = DirectCast(tr.GetObject(TestHost.Db.NamedObjectsDictionaryId, OpenMode.ForWrite), DBDictionary)
+            Dim xr As New Xrecord With {.Data = New ResultBuffer(New TypedValue(1, "abc"))}
+            xId = nod.SetAt("X", xr)
+            tr.AddNewlyCreatedDBObject(xr, True)
+            tr.Commit()
+        End Using
+        Using x As New IxveNia.SolneviaDatabasServicesNonGraphical.SolneviaXRecord
+            err = 1
+            x.Edit(xId, err)
+            Assert.Equal(0, err)
+            Assert.Equal("abc", x.Data.AsArray()(0).Value)
+            x.Commit()
+        End Using
+        Assert.True(vpId.IsErased And xId.IsErased)
+    End Sub
+
+    <Fact>
     Public Sub PromptsReturnTheFedInputAndEscGivesFalse()
         TestHost.Start("アドメニュー", "10,20", "ESC", "abc", "ESC")
         Dim pt As Point3d

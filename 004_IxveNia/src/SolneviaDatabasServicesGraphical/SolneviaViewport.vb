@@ -171,16 +171,16 @@ Namespace SolneviaDatabasServicesGraphical
             End Set
         End Property
         ''' <summary>
-        ''' Copies from the object only when it is an MText, then erases that object. For any other
-        ''' type, including a Viewport, Err is left unchanged and the transaction still commits.
+        ''' Copies from the object only when it is a Viewport, then erases that object. For any other
+        ''' type Err is left unchanged and the transaction still commits.
         ''' </summary>
         Public Overloads Sub Edit(ByVal Id As ObjectId, Optional ByRef Err As Integer = 1)
             Try
                 Dim tr As Transaction = _tm.StartTransaction()
                 Using tr
                     Dim obj As DBObject = tr.GetObject(Id, OpenMode.ForWrite, True)
-                    If TypeOf obj Is MText Then
-                        Dim ent As MText
+                    If TypeOf obj Is Viewport Then
+                        Dim ent As Viewport
                         ent = obj
                         Me.CopyFrom(ent)
                         obj.Erase()

@@ -261,25 +261,25 @@ Public Class SolneviaXRecord
 
 #Region "XRecord Function"
     ''' <summary>
-    ''' Works in its own transaction. When Id refers to a text style record, its contents are copied
+    ''' Works in its own transaction. When Id refers to an Xrecord, its contents are copied
     ''' into this object and the record is erased. For any other type nothing changes and Err keeps
     ''' its incoming value.
     ''' </summary>
     Public Sub Edit(ByVal Id As ObjectId, Optional ByRef Err As Integer = 1)
-        Dim tt As TextStyleTableRecord
+        Dim tt As Xrecord
         Try
             ' This local _tr hides the field, so the transaction opened by the constructor is left
             ' untouched.
             Using _tr As Transaction = _tm.StartTransaction                                 'Start Transaction
                 ' Passing True lets an already erased object be opened.
                 Dim _my As DBObject = _tr.GetObject(Id, OpenMode.ForWrite, True)
-                If TypeOf (_my) Is TextStyleTableRecord Then
+                If TypeOf (_my) Is Xrecord Then
                     tt = _my
                     Me.CopyFrom(tt)
                     _my.Erase()
                     Err = 0
                 End If
-                ' Also committed when the object was not a text style record; the commit then only
+                ' Also committed when the object was not an Xrecord; the commit then only
                 ' ends the transaction.
                 _tr.Commit()
             End Using
