@@ -610,8 +610,9 @@ Public Class Annotation
 
                     Dim acEnt As Entity
                     Dim BlkRef As BlockReference = New BlockReference(Pnt, BlkID)
-                    ' Taken before Rotation is set, so it holds only the insertion point with
-                    ' rotation 0 and scale 1.
+                    If BlkRotation <> Nothing Then BlkRef.Rotation = BlkRotation
+                    ' Taken after Rotation is set, so the attributes below stand where the turned
+                    ' block puts them.
                     Dim BlkXform As Matrix3d = BlkRef.BlockTransform
 
                     EntID = acBlkTblRec.AppendEntity(BlkRef)
@@ -644,7 +645,6 @@ Public Class Annotation
                         End If
                     Next
                     If BlkLayer <> String.Empty Then BlkRef.Layer = BlkLayer
-                    If BlkRotation <> Nothing Then BlkRef.Rotation = BlkRotation
                     CannoScale = OldAnnoScale
                     Application.UpdateScreen()
                 End If
