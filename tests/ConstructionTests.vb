@@ -109,8 +109,8 @@ Public Class ConstructionTests
 
     <Fact>
     Public Sub ColumnIsCentredOnThePickWithSplitAndOverallDimensions()
-        ' An empty width box that loses focus throws in its handler; the dialog goes on to its own check.
-        Dim output = TestHost.Start("アドメニュー", "@TextBoxX=", "@TextBoxY=600", "@ButtonOK", "@OK",
+        ' An empty or non-numeric width box is refused by the dialog's own check.
+        Dim output = TestHost.Start("アドメニュー", "@TextBoxX=", "@TextBoxY=600", "@ButtonOK", "@OK", "@TextBoxX=abc", "@ButtonOK", "@OK",
                        "@RadioButton1=1", "@TextBoxX=600", "@TextBoxY=600", "@TextBoxX1=300", "@TextBoxY1=300",
                        "@CheckDimU=1", "@CheckDimD=0", "@CheckDimL=0", "@CheckDimR=0", "@CheckBoxDraw=0", "@ButtonOK", "0,0")
         Application.SetSystemVariable("DIMSCALE", 100.0)
@@ -122,6 +122,8 @@ Public Class ConstructionTests
         Assert.Equal({300.0, 300.0, 600.0}, dims.Select(Function(d) Math.Round(d.Measurement, 6)))
         Assert.Equal({675.0, 675.0, 1050.0}, dims.Select(Function(d) Math.Round(d.DimLinePoint.Y, 6)))
         Assert.Contains("柱の幅(X)を入力してください", output.ToString())
+        Assert.Contains("柱の幅(X)には 0 より大きな値を入力してください", output.ToString())
+        Assert.DoesNotContain("InvalidCastException", output.ToString())
     End Sub
 
     <Fact>

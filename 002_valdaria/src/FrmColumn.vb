@@ -115,7 +115,7 @@ Public Class FrmColumn
 
         If TextBoxX.Text = String.Empty Then
             errorMessage = "柱の幅(X)を入力してください"
-        ElseIf TextBoxX.Text <= 0 Then
+        ElseIf Not IsNumeric(TextBoxX.Text) OrElse TextBoxX.Text <= 0 Then
             errorMessage = "柱の幅(X)には 0 より大きな値を入力してください"
         Else
             ' A later check overwrites an earlier message, so when both are missing only the Y
@@ -140,7 +140,7 @@ Public Class FrmColumn
         If TabControl1.SelectedIndex = 0 Then
             If TextBoxY.Text = String.Empty Then
                 errorMessage = "柱の幅(Y)を入力してください"
-            ElseIf TextBoxY.Text <= 0 Then
+            ElseIf Not IsNumeric(TextBoxY.Text) OrElse TextBoxY.Text <= 0 Then
                 errorMessage = "柱の幅(Y)には 0 より大きな値を入力してください"
             ElseIf RadioButton2.Checked Then
                 If TextBoxXL.Text = String.Empty Or TextBoxXR.Text = String.Empty Then
@@ -155,7 +155,7 @@ Public Class FrmColumn
             If RadioButton2.Checked Then
                 If TextBoxXL.Text = String.Empty Then
                     errorMessage = "外側から破線までの距離を入力してください"
-                ElseIf TextBoxXL.Text <= 0 Then
+                ElseIf Not IsNumeric(TextBoxXL.Text) OrElse TextBoxXL.Text <= 0 Then
                     errorMessage = "外側から破線までの距離には 0 より大きな値を入力してください"
                 End If
             End If
@@ -613,14 +613,16 @@ Public Class FrmColumn
 
     ''' <summary>
     ''' Runs on LostFocus, not TextChanged, so leaving the width box resets X1 and X2 to halves and
-    ''' discards custom values.
+    ''' discards custom values. A width that is no number leaves them, for OK's check to refuse.
     ''' </summary>
     Private Sub TextBoxX_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxX.LostFocus
+        If Not IsNumeric(TextBoxX.Text) Then Exit Sub
         TextBoxX1.Text = CDbl(TextBoxX.Text) / 2
         TextBoxX2.Text = TextBoxX1.Text
     End Sub
 
     Private Sub TextBoxY_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxY.LostFocus
+        If Not IsNumeric(TextBoxY.Text) Then Exit Sub
         TextBoxY1.Text = CDbl(TextBoxY.Text) / 2
         TextBoxY2.Text = TextBoxY1.Text
     End Sub
@@ -630,26 +632,26 @@ Public Class FrmColumn
     ''' handlers keep the same rule.
     ''' </summary>
     Private Sub TextBoxX1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxX1.LostFocus
-        If Not (TextBoxX.Text = String.Empty Or TextBoxX1.Text = String.Empty) Then
+        If IsNumeric(TextBoxX.Text) AndAlso IsNumeric(TextBoxX1.Text) Then
             TextBoxX2.Text = (CDbl(TextBoxX.Text) - CDbl(TextBoxX1.Text))
 
         End If
     End Sub
 
     Private Sub TextBoxX2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxX2.LostFocus
-        If Not (TextBoxX.Text = String.Empty Or TextBoxX2.Text = String.Empty) Then
+        If IsNumeric(TextBoxX.Text) AndAlso IsNumeric(TextBoxX2.Text) Then
             TextBoxX1.Text = CDbl(TextBoxX.Text) - CDbl(TextBoxX2.Text)
         End If
     End Sub
 
     Private Sub TextBoxY1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxY1.LostFocus
-        If Not (TextBoxY.Text = String.Empty Or TextBoxY1.Text = String.Empty) Then
+        If IsNumeric(TextBoxY.Text) AndAlso IsNumeric(TextBoxY1.Text) Then
             TextBoxY2.Text = CDbl(TextBoxY.Text) - CDbl(TextBoxY1.Text)
         End If
     End Sub
 
     Private Sub TextBoxY2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxY2.LostFocus
-        If Not (TextBoxY.Text = String.Empty Or TextBoxY2.Text = String.Empty) Then
+        If IsNumeric(TextBoxY.Text) AndAlso IsNumeric(TextBoxY2.Text) Then
             TextBoxY1.Text = CDbl(TextBoxY.Text) - CDbl(TextBoxY2.Text)
         End If
     End Sub
