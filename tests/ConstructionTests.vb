@@ -318,6 +318,23 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub ANewGridLayerTakesTheTrueColourChosenForIt()
+        TestHost.Start("アドメニュー", "@CheckBoxTsin=1", "@TextBoxTsin=通芯A", "@ButtonTsin", "@TextBoxColor=10,20,30", "@ButtonOK", "@ButtonOK", "0,0",
+                       "@CheckBoxTsin=1", "@TextBoxTsin=通芯B", "@ButtonTsin", "@TextBoxColor=40,50,60", "@ButtonOK", "@ButtonOK", "0,0")
+        Try
+            Show(New FrmTsin)
+            Show(New FrmKsin)
+            Using tr = TestHost.Db.TransactionManager.StartTransaction()
+                Dim lt = DirectCast(tr.GetObject(TestHost.Db.LayerTableId, OpenMode.ForRead), LayerTable)
+                Assert.Equal({System.Drawing.Color.FromArgb(10, 20, 30).ToArgb(), System.Drawing.Color.FromArgb(40, 50, 60).ToArgb()},
+                             {"通芯A", "通芯B"}.Select(Function(n) DirectCast(tr.GetObject(lt(n), OpenMode.ForRead), LayerTableRecord).Color.ColorValue.ToArgb()))
+            End Using
+        Finally
+            adds.AcadRegistry.GetInstance().SetEnvA("KIJUN", "")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ANonNumericDetailOrACancelledPickEndsTheGridDialogsWithTheirUndoGroupClosed()
         TestHost.Start("アドメニュー", "@TextBoxL1=abc", "@ButtonOK", "@OK", "@TextBoxL1=abc", "@ButtonOK", "@OK")
         Dim doc = DirectCast(Application.AcadApplication, Autodesk.AutoCAD.Interop.AcadApplication).ActiveDocument

@@ -903,7 +903,7 @@ Public Class FrmKsin
             ElseIf Check_LayerName(TextBoxTsin.Text) = True Then
                 SolneviaMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & TextBoxTsin.Text & " 画層の設定は変更されません。")
 
-            ElseIf CInt(TextBoxTsinC.Text) = 0 Then
+            ElseIf TextBoxTsinC.Text <> "---" AndAlso CInt(TextBoxTsinC.Text) = 0 Then
                 SolneviaMessage.InformationMessage("1～255までの色番号を指定してください。")
                 TextBoxTsinC.Text = ""
                 TextBoxTsinC.Focus()
@@ -919,7 +919,8 @@ Public Class FrmKsin
             '通芯画層操作
             If CheckBoxTsin.Checked = True Then
                 strTsin = TextBoxTsin.Text
-                GetLayer(strTsin, CShort(TextBoxTsinC.Text))
+                ' "---" in the colour box marks a true colour taken from its BackColor.
+                If TextBoxTsinC.Text = "---" Then CreateLayer(strTsin, Autodesk.AutoCAD.Colors.Color.FromRgb(TextBoxTsinC.BackColor.R, TextBoxTsinC.BackColor.G, TextBoxTsinC.BackColor.B), "Continuous") Else GetLayer(strTsin, CShort(TextBoxTsinC.Text))
 
             ElseIf CheckBoxTsin2.Checked = True Then
                 strTsin = ""

@@ -583,8 +583,8 @@ Public Class FrmTsin
                 SolneviaMessage.InformationMessage("画層名 " & TextBoxTsin.Text & " が重複しています。" & vbCrLf & _
                         TextBoxTsin.Text & " 画層の設定は変更されません。")
 
-            ElseIf CInt(TextBoxTsinC.Text) = 0 Then
-                ' Colour 0 is refused; valid numbers are 1 to 255.
+            ElseIf TextBoxTsinC.Text <> "---" AndAlso CInt(TextBoxTsinC.Text) = 0 Then
+                ' Colour 0 is refused; valid numbers are 1 to 255. "---" is a true colour.
                 SolneviaMessage.InformationMessage("1～255までの色番号を指定してください。")
                 TextBoxTsinC.Text = "" : TextBoxTsinC.Focus() : mRet = False
             End If
@@ -596,7 +596,9 @@ Public Class FrmTsin
 
         '通芯用画層/寸法用画層TextBoxDIMの値はCLAYERとなる場合がある。
         If CheckBoxTsin.Checked Then
-            strTsin = TextBoxTsin.Text : GetLayer(strTsin, CShort(TextBoxTsinC.Text))
+            strTsin = TextBoxTsin.Text
+            ' "---" in the colour box marks a true colour taken from its BackColor.
+            If TextBoxTsinC.Text = "---" Then CreateLayer(strTsin, Autodesk.AutoCAD.Colors.Color.FromRgb(TextBoxTsinC.BackColor.R, TextBoxTsinC.BackColor.G, TextBoxTsinC.BackColor.B), "Continuous") Else GetLayer(strTsin, CShort(TextBoxTsinC.Text))
         ElseIf CheckBoxTsin2.Checked Then : strTsin = ""
         Else : strTsin = ComboBoxLyrTsin.Text
         End If
@@ -812,7 +814,7 @@ Public Class FrmTsin
         ElseIf TextBoxC.Text = "---" Then
             NowColor = Autodesk.AutoCAD.Colors.Color.FromRgb(StartcColor.R, StartcColor.G, StartcColor.B)
         ElseIf TextBoxC.Text <> "" AndAlso _
-                0 < CInt(TextBoxC.Text) And CInt(TextBoxC.Text) < 256 Then
+                (0 < CInt(TextBoxC.Text) And CInt(TextBoxC.Text) < 256) Then
             NowColor = Autodesk.AutoCAD.Colors.Color.FromColorIndex(Autodesk.AutoCAD.Colors.ColorMethod.ByAci, CShort(TextBoxC.Text))
         End If
 
