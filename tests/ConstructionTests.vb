@@ -95,6 +95,17 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub RectangleKeepsATypedCentreOffsetAcrossPointsAndTakesAWidthBeforeItsArea()
+        Dim output = TestHost.Start("アドメニュー", "@CheckBoxArea=0", "@CheckBoxDraw=0", "@RadioButtonCM=1", "@TextBoxX2=100", "@TextBoxY2=50", "@RadioButtonCB=1",
+                                    "@TextBoxArea=", "@CheckBoxArea=1", "@RadioButtonAW=1", "@TextBoxX=400", "@TextBoxArea=80000", "@ButtonOK", "1000,1000")
+        Dim frm As New FrmRectan
+        frm.RadioButtonRc.Checked = True
+        Show(frm)
+        Assert.Equal({New Point2d(900, 1000), New Point2d(1300, 1000), New Point2d(1300, 1200), New Point2d(900, 1200)}, Vertices(Assert.Single(Ents(Of Polyline)())))
+        Assert.DoesNotContain("InvalidCastException", output.ToString())
+    End Sub
+
+    <Fact>
     Public Sub TopCentreRectangleByAreaAndWidthNeedsNoYOffset()
         TestHost.Start("アドメニュー", "@CheckBoxDraw=0", "@RadioButtonCT=1", "@TextBoxArea=800", "@CheckBoxArea=1", "@RadioButtonAW=1", "@TextBoxX2=5",
                        "@TextBoxX=41", "@TextBoxX=40", "@ButtonOK", "0,100")

@@ -363,7 +363,8 @@ Public Class FrmRectan
 
         ' The box value is stashed before clearing, and only while the box is still enabled, so
         ' clearing it twice does not overwrite the stash with an empty value. When the offset is
-        ' needed again, the stashed value comes back.
+        ' needed again, the stashed value comes back into a box that was cleared; a box that is
+        ' still in use keeps what was typed.
         If bln1 = True Then
             If TextBoxX2.Enabled = True Then
                 If TextBoxX2.Text <> String.Empty Then dblXX = CDbl(TextBoxX2.Text)
@@ -371,7 +372,7 @@ Public Class FrmRectan
                 TextBoxX2.Enabled = False
             End If
         Else
-            TextBoxX2.Text = dblXX.ToString
+            If TextBoxX2.Enabled = False OrElse TextBoxX2.Text = String.Empty Then TextBoxX2.Text = dblXX.ToString
             TextBoxX2.Enabled = True
         End If
 
@@ -382,7 +383,7 @@ Public Class FrmRectan
                 TextBoxY2.Enabled = False
             End If
         Else
-            TextBoxY2.Text = dblYY.ToString
+            If TextBoxY2.Enabled = False OrElse TextBoxY2.Text = String.Empty Then TextBoxY2.Text = dblYY.ToString
             TextBoxY2.Enabled = True
         End If
 
@@ -457,14 +458,14 @@ Public Class FrmRectan
                 TextBoxArea.Text = ""
 
             Else
-                If RadioButtonAW.Checked = True AndAlso CDbl(TextBoxX.Text) > 0 Then
+                If RadioButtonAW.Checked = True AndAlso IsNumeric(TextBoxX.Text) AndAlso CDbl(TextBoxX.Text) > 0 Then
                     ' With area 200 and width 40, Y becomes 5. This assignment fires
                     ' TextBoxY_TextChanged, which acts only in height mode, so the two handlers do
                     ' not feed each other.
                     TextBoxY.Text = Format(dblArea / CDbl(TextBoxX.Text))
                 End If
 
-                If RadioButtonAH.Checked = True AndAlso CDbl(TextBoxY.Text) > 0 Then
+                If RadioButtonAH.Checked = True AndAlso IsNumeric(TextBoxY.Text) AndAlso CDbl(TextBoxY.Text) > 0 Then
                     TextBoxX.Text = (dblArea / CDbl(TextBoxY.Text)).ToString
                 End If
             End If
@@ -474,14 +475,16 @@ Public Class FrmRectan
 
     Private Sub TextBoxX_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxX.TextChanged
         ' In width mode, editing X recomputes Y from the area. Otherwise a square copies X to Y.
+        ' Nothing is worked out while the area or the width is no number (yet).
         If CheckBoxArea.Checked = True And RadioButtonAW.Checked = True Then
+            If Not IsNumeric(TextBoxArea.Text) Then Exit Sub
             Dim dblArea As Double = CDbl(TextBoxArea.Text)
 
             If dblArea <= 0 Then
                 Call SolneviaEditorInput.SolneviaMessage.CriticalMessage("面積は0以上の値を入力してください。")
                 TextBoxArea.Text = ""
             Else
-                If CDbl(TextBoxX.Text) > 0 Then TextBoxY.Text = Format(dblArea / CDbl(TextBoxX.Text))
+                If IsNumeric(TextBoxX.Text) AndAlso CDbl(TextBoxX.Text) > 0 Then TextBoxY.Text = Format(dblArea / CDbl(TextBoxX.Text))
             End If
         Else
             If RadioButtonSq.Checked = True Then TextBoxY.Text = TextBoxX.Text
@@ -492,13 +495,14 @@ Public Class FrmRectan
         ' In height mode, editing Y recomputes X from the area. The new X does not come back here
         ' because TextBoxX_TextChanged acts only in width mode.
         If CheckBoxArea.Checked = True And RadioButtonAH.Checked = True Then
+            If Not IsNumeric(TextBoxArea.Text) Then Exit Sub
             Dim dblArea As Double = CDbl(TextBoxArea.Text)
 
             If dblArea <= 0 Then
                 Call SolneviaEditorInput.SolneviaMessage.CriticalMessage("面積は0以上の値を入力してください。")
                 TextBoxArea.Text = ""
             Else
-                If CDbl(TextBoxY.Text) > 0 Then TextBoxX.Text = (dblArea / CDbl(TextBoxY.Text)).ToString
+                If IsNumeric(TextBoxY.Text) AndAlso CDbl(TextBoxY.Text) > 0 Then TextBoxX.Text = (dblArea / CDbl(TextBoxY.Text)).ToString
             End If
         End If
     End Sub
