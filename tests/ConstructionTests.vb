@@ -268,6 +268,13 @@ Public Class ConstructionTests
         Assert.Equal({New Point3d(300, 300, 0), New Point3d(500, 0, 0), New Point3d(550, 50, 0)},
                      {made.Center, Ents(Of Line)().Last().StartPoint, Round(Ents(Of Line)().Last().EndPoint)})
         Assert.Equal(15.0, made.Radius, 9)
+        ' On a layout the arc copies go to its paper space, as the circle and line copies do.
+        LayoutManager.Current.CurrentLayout = "Layout1"
+        Dim a1 = SolneviaAddArc(New Point3d(0, 0, 0), 10, 0, Math.PI / 2, "0", Nothing, "", 1, LineWeight.ByLayer, True)
+        Dim a2 = SolneviaAddArc(New Point3d(0, 0, 0), 20, 0, Math.PI / 2, "0", Nothing, "", 1, LineWeight.ByLayer, True)
+        Feed(H(a1), H(a2), "2")
+        EntEdit.SOLNEVIA_CopyDev()
+        Assert.Empty(Ents(Of Arc)())
     End Sub
 
     <Fact>

@@ -257,7 +257,7 @@ Module EntEdit
                                         secAng += newAngST
                                         fisAng += newAngED
 
-                                        SolneviaAddArc(arcSp, fisArcRad, secAng, fisAng, "", Nothing, "", 1, LineWeight.ByLayer, False, 1)
+                                        SolneviaAddArc(arcSp, fisArcRad, secAng, fisAng, "", Nothing, "", 1, LineWeight.ByLayer, adds.Tools.IsPaperSpace(), 1)
 
                                     Next
                                     Application.UpdateScreen()
