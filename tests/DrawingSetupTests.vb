@@ -44,7 +44,7 @@ Public Class DrawingSetupTests
     <Fact>
     Public Sub SetDwgOnModelSetsLimitsAndDimscaleAndDrawsPaperAndInnerFrame()
         Dim output = TestHost.Start("アドメニュー", "@ComboSize=A3  420×297 mm", "@OptionButtonH=1", "@ComboScale=1:50",
-                                    "@CheckBoxDIM2=1", "@CheckBoxTXT2=1", "@OptBtn2=1", "@CheckBoxLyr=1", "@CommandButtonOK")
+                                    "@CheckBoxDIM2=1", "@CheckBoxTXT2=1", "@OptBtn2=1", "@CheckBoxLyr=1", "@TextBoxTextsize=", "@TextBoxTextsize=3", "@CommandButtonOK")
         Show(New FrmSetDwg_Model)
         Assert.Equal(New Point2d(21000, 14850), CType(Application.GetSystemVariable("LIMMAX"), Point2d))
         Assert.Equal(50.0, CDbl(Application.GetSystemVariable("DIMSCALE")), 9)
@@ -53,6 +53,8 @@ Public Class DrawingSetupTests
         Assert.Equal({Rect(0, 0, 21000, 14850), Rect(850, 600, 20150, 14250)}, frames.Select(Function(p) Vertices(p).ToArray()))
         ' The current layer for dimensions and text is saved without an error for each colour value.
         Assert.DoesNotContain("を設定できません", output.ToString())
+        ' A text height box left empty while it is retyped.
+        Assert.DoesNotContain("InvalidCastException", output.ToString())
         ' A drawing set up upright opens upright and keeps its limits.
         Application.SetSystemVariable("LIMMAX", New Point2d(14850, 21000))
         HostIO.Input = New StringReader(String.Join(vbLf, "@CheckBoxDIM2=1", "@CheckBoxTXT2=1", "@CheckBoxLyr=1", "@CommandButtonOK"))

@@ -908,9 +908,9 @@ Public Class FrmSetDwg_Model
     Private Sub TextBoxTextsize_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxTextsize.TextChanged
         If Not getDimStyleAnno(ComboDim.Text) Then
             ' The drawing height is the paper height times the scale, for example 2.5 x 50 = 125.
-            ' Annotative styles keep the paper height. Both boxes must hold numbers, or CDbl
-            ' throws.
-            TextBoxTextsizeVar.Text = CDbl(TextBoxTextsize.Text) * CDbl(TextBoxScale.Text)
+            ' Annotative styles keep the paper height. While either box holds no number (as while
+            ' it is retyped), the drawing height is left as it is.
+            If IsNumeric(TextBoxTextsize.Text) AndAlso IsNumeric(TextBoxScale.Text) Then TextBoxTextsizeVar.Text = CDbl(TextBoxTextsize.Text) * CDbl(TextBoxScale.Text)
         Else
             TextBoxTextsizeVar.Text = TextBoxTextsize.Text
         End If
