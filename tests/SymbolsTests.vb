@@ -201,6 +201,16 @@ Public Class SymbolsTests
     End Sub
 
     <Fact>
+    Public Sub SteelParametersOrARotationThatAreNoNumbersAreRefusedWithTheParameterMessage()
+        Dim text = ShowSteel(0, "0", "@ComboBoxName=H-200x100x5.5x8", "@TextBoxP1=abc", "@ButtonOK", "@OK", "@TextBoxP1=200", "@TextBoxP5=", "@ButtonOK", "@OK",
+                             "@TextBoxP5=8", "@TextBoxRotate=", "@ButtonOK", "@OK", "@ButtonCancel").ToString() &
+                   ShowSteel(2, "0", "@ComboBoxName=L-40x40x3", "@TextBoxP1=", "@ButtonOK", "@OK", "@ButtonCancel").ToString()
+        Assert.Equal(4, text.Split({"パラメータは 0 より大きい数字を入れてください"}, StringSplitOptions.None).Length - 1)
+        Assert.DoesNotContain("InvalidCastException", text)
+        Assert.Empty(TestHost.ModelEntities())
+    End Sub
+
+    <Fact>
     Public Sub SteelChannelIsFiftyWideAndAHundredHighFromThePick()
         ShowSteel(3, "0", "@ComboBoxName=C-100x50x5x7.5", "@TypeSec", "@RadioButtonBL", "@ComboBoxLyr=0", "@ButtonOK", "1000,0", "ESC", "@ButtonCancel")
         Dim pl = Assert.Single(TestHost.ModelEntities().OfType(Of Polyline)())

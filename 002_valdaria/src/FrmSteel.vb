@@ -216,7 +216,8 @@ Public Class FrmSteel
     'OK
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
-        If CheckInputData() = False Then
+        ' The rotation is read only when drawing, so it is checked here and not on Save.
+        If CheckInputData() = False Or Not IsNumeric(TextBoxRotate.Text) Then
             SolneviaMessage.CriticalMessage("パラメータは 0 より大きい数字を入れてください")
             Return
         End If
@@ -520,10 +521,16 @@ Public Class FrmSteel
 
         Dim Index As Integer = Me.TabControl1.SelectedIndex
 
+        ' Each parameter box the tab's section reads must hold a number: H P1-P5, pipe P1-P2,
+        ' angle P1-P5, channel P1-P6. The angle and channel take 0 where they have no rounding.
+        Dim Boxes() As System.Windows.Forms.TextBox = {TextBoxP1, TextBoxP2, TextBoxP3, TextBoxP4, TextBoxP5, TextBoxP6}
+        For i As Integer = 0 To New Integer() {4, 1, 4, 5}(Index)
+            If Not IsNumeric(Boxes(i).Text) Then Return False
+        Next
+
         'H形鋼
         If Index = 0 Then
-            ' Only the H and pipe tabs are range-checked. Or evaluates every CDbl, and CDbl throws
-            ' on empty or non-numeric text rather than returning False.
+            ' Only the H and pipe tabs are range-checked.
             If CDbl(TextBoxP1.Text) <= 0 Or CDbl(TextBoxP2.Text) <= 0 Or CDbl(TextBoxP3.Text) <= 0 Or CDbl(TextBoxP4.Text) <= 0 Then bChk = False
         End If
         '鋼管
