@@ -799,7 +799,8 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Shared ReadOnly Media As String() = {
             "ISO_full_bleed_A4_(297.00_x_210.00_MM)", "ISO_full_bleed_A3_(420.00_x_297.00_MM)", "ISO_full_bleed_A2_(594.00_x_420.00_MM)",
             "ISO_full_bleed_A1_(841.00_x_594.00_MM)", "ISO_full_bleed_A0_(1189.00_x_841.00_MM)", "ISO_full_bleed_B4_(353.00_x_250.00_MM)",
-            "ISO_A4_(297.00_x_210.00_MM)", "ISO_A3_(420.00_x_297.00_MM)", "ISO_A2_(594.00_x_420.00_MM)", "ISO_A1_(841.00_x_594.00_MM)"}
+            "ISO_A4_(297.00_x_210.00_MM)", "ISO_A3_(420.00_x_297.00_MM)", "ISO_A2_(594.00_x_420.00_MM)", "ISO_A1_(841.00_x_594.00_MM)",
+            "ISO_A4_(210.00_x_297.00_MM)"}
         Friend Shared Function PaperSize(media As String) As Point2d
             Dim m = System.Text.RegularExpressions.Regex.Match(If(media, ""), "\(([\d.]+)_x_([\d.]+)_MM\)")
             If m.Success Then Return New Point2d(Double.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), Double.Parse(m.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
