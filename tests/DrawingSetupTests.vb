@@ -92,9 +92,13 @@ Public Class DrawingSetupTests
         Assert.Equal(297.0, vp.Height, 9)
 
         ' A new layout is made current, and its frame goes into its own paper space.
-        HostIO.Input = New StringReader(String.Join(vbLf, "@CheckBoxLayout=1", "@TextBoxLayout=A4縦", "@OptionButtonV=1", "@OptBtn2=1", "@CheckBoxVP=0", "@CommandButtonOK"))
+        ' A paper the device gives upright stays upright, so it is plotted unturned.
+        HostIO.Input = New StringReader(String.Join(vbLf, "@CheckBoxLayout=1", "@TextBoxLayout=A4縦", "@ComboSize=ISO A4 (210.00 x 297.00 MM)", "@OptBtn2=1", "@CheckBoxVP=0", "@CommandButtonOK"))
         Show(New FrmSetDwg_Layout)
         Assert.Equal("A4縦", LayoutManager.Current.CurrentLayout)
+        Using tr = TestHost.Db.TransactionManager.StartTransaction()
+            Assert.Equal(PlotRotation.Degrees000, DirectCast(tr.GetObject(LayoutManager.Current.GetLayoutId("A4縦"), OpenMode.ForRead), Layout).PlotRotation)
+        End Using
         Assert.Single(SpaceEntities(Of Polyline)("A4縦"))
         Assert.Single(SpaceEntities(Of Polyline)("A3横"))
     End Sub

@@ -719,7 +719,7 @@ Public Class FrmSetDwg_Layout
                 Me.Image2.Visible = True
             End If
         Else
-            If FLG Then Me.OptionButtonH.Checked = True
+            If FLG Then Me.OptionButtonV.Checked = True
             If Me.OptionButtonH.Checked Then
                 Me.Image3.Visible = True
             Else
