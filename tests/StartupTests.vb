@@ -14,6 +14,16 @@ Public Class StartupTests
         Return output
     End Function
 
+    ''' <summary>Runs the fed commands with the add-in's Options tab added, and removes it after.</summary>
+    Private Shared Sub RunWithOptionsTab()
+        valdaria.ControlOptions.AddTabDialog()
+        Try
+            CommandRegistry.RunInput()
+        Finally
+            valdaria.ControlOptions.RemoveTabDialog()
+        End Try
+    End Sub
+
     Private Shared Function OptionTabs() As List(Of String)
         Dim e As New TabbedDialogEventArgs()
         Application.RaiseDisplayingOptionDialog(e)
@@ -85,12 +95,7 @@ Public Class StartupTests
         ' Loaded into the box the designer ticks, then left alone: OK writes it back and asks nothing.
         reg.SetEnvA("adds_UseAnno", "0")
         reg.SetEnvA("adds_UseRibbon", "0")
-        valdaria.ControlOptions.AddTabDialog()
-        Try
-            CommandRegistry.RunInput()
-        Finally
-            valdaria.ControlOptions.RemoveTabDialog()
-        End Try
+        RunWithOptionsTab()
         Assert.Equal("2", reg.GetEnvA("adds_UseAddmenu"))
         Assert.Equal("0", reg.GetEnvA("adds_UseAnno"))
         Assert.Equal("1", reg.GetEnvA("adds_UseToolbar"))
@@ -107,12 +112,7 @@ Public Class StartupTests
         Dim template = Path.Combine(TestHost.SupportFolder, "add.ver")
         StartWithAddsMenu("アドメニュー", "+OPTIONS", "10", "@CheckBoxOK=1", "@CheckBoxUseAddmenu=1", "@Button1", "ESC", "@OK")
         adds.Tools.AcadQNewTemplateFile = template
-        valdaria.ControlOptions.AddTabDialog()
-        Try
-            CommandRegistry.RunInput()
-        Finally
-            valdaria.ControlOptions.RemoveTabDialog()
-        End Try
+        RunWithOptionsTab()
         Assert.Equal(template, adds.Tools.AcadQNewTemplateFile)
     End Sub
 
