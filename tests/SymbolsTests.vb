@@ -211,6 +211,25 @@ Public Class SymbolsTests
     End Sub
 
     <Fact>
+    Public Sub SteelDeleteSavesTheCatalogWithoutTheNameAndPassesOverANameThatIsNotThere()
+        Dim catalog = Path.GetTempFileName()
+        File.Copy(Path.Combine(TestHost.SupportFolder, "LISP", "Catalog", "H形鋼.xml"), catalog, True)
+        Dim text = TestHost.Start("アドメニュー", "@ComboBoxName=XYZ", "@ButtonDel1", "@Yes", "@ComboBoxName=H-1'2", "@ButtonSave1",
+                                  "@ComboBoxName=H-200x100x5.5x8", "@ButtonDel1", "@Yes", "@ComboBoxName=H-1'2", "@ButtonDel1", "@Yes", "@ButtonCancel")
+        adds.AcadRegistry.GetInstance().SetEnvA("SteelDname1", catalog)
+        Using frm As New FrmSteel
+            Application.ShowModalDialog(frm)
+            Assert.Equal(6, frm.ComboBoxName.Items.Count)
+        End Using
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(catalog)
+        Dim names = doc.SelectNodes("Sections/Section/Name").Cast(Of Xml.XmlNode)().Select(Function(n) n.InnerText).ToList()
+        Assert.Equal(6, names.Count)
+        Assert.DoesNotContain("H-200x100x5.5x8", names)
+        Assert.DoesNotContain("Exception", text.ToString())
+    End Sub
+
+    <Fact>
     Public Sub SteelChannelIsFiftyWideAndAHundredHighFromThePick()
         ShowSteel(3, "0", "@ComboBoxName=C-100x50x5x7.5", "@TypeSec", "@RadioButtonBL", "@ComboBoxLyr=0", "@ButtonOK", "1000,0", "ESC", "@ButtonCancel")
         Dim pl = Assert.Single(TestHost.ModelEntities().OfType(Of Polyline)())

@@ -382,14 +382,17 @@ Public Class FrmSteel
         Dim sName As String = ComboBoxName.Text
         Dim Result As MsgBoxResult = MsgBox("部材名：" & sName & vbCrLf & "を削除します", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo, Nothing)
         If Result = MsgBoxResult.Yes Then
-            ' The name is placed inside single quotes in the XPath, so names must not contain a
-            ' quote character. Only the first matching Section is removed.
-            Dim xPath As String = "Sections/Section[Name='" & sName & "']"
-            Dim XmlNode As XmlNode = _XmlDoc.SelectSingleNode(xPath)
+            ' The name is compared as text with each Name, so it may hold any character. Only the
+            ' first matching Section is removed; a name that is not in the catalog removes nothing.
+            Dim XmlNode As XmlNode = Nothing
+            For Each xName As XmlNode In _XmlDoc.SelectNodes("Sections/Section/Name")
+                If String.Equals(xName.InnerText, sName) Then XmlNode = xName.ParentNode : Exit For
+            Next
+            If XmlNode Is Nothing Then Exit Sub
             XmlNode.ParentNode.RemoveChild(XmlNode)
 
             'コンボボックス
-            ComboBoxName.Items.RemoveAt(ComboBoxName.SelectedIndex)
+            ComboBoxName.Items.Remove(sName)
             Call SaveSteelData()
         End If
     End Sub
@@ -1317,8 +1320,12 @@ Public Class FrmSteel
     '鋼材変更
     Private Sub NameChanged(ByVal strName As String)
         Try
-            Dim xPath As String = "Sections/Section[Name='" & strName & "']"
-            Dim XmlNode As XmlNode = _XmlDoc.SelectSingleNode(xPath)
+            Dim XmlNode As XmlNode = Nothing
+            For Each xName As XmlNode In _XmlDoc.SelectNodes("Sections/Section/Name")
+                If String.Equals(xName.InnerText, strName) Then XmlNode = xName.ParentNode : Exit For
+            Next
+            ' A name that is not in the catalog (the one just deleted, or typed text) leaves the boxes.
+            If XmlNode Is Nothing Then Exit Sub
             Dim xElement As XmlElement = CType(XmlNode, XmlElement)
             ' Each Section needs all of A to F; a missing tag throws after the earlier boxes are
             ' already updated.
