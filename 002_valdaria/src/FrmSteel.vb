@@ -384,10 +384,7 @@ Public Class FrmSteel
         If Result = MsgBoxResult.Yes Then
             ' The name is compared as text with each Name, so it may hold any character. Only the
             ' first matching Section is removed; a name that is not in the catalog removes nothing.
-            Dim XmlNode As XmlNode = Nothing
-            For Each xName As XmlNode In _XmlDoc.SelectNodes("Sections/Section/Name")
-                If String.Equals(xName.InnerText, sName) Then XmlNode = xName.ParentNode : Exit For
-            Next
+            Dim XmlNode As XmlNode = FindSection(sName)
             If XmlNode Is Nothing Then Exit Sub
             XmlNode.ParentNode.RemoveChild(XmlNode)
 
@@ -1317,13 +1314,17 @@ Public Class FrmSteel
         End Try
 
     End Sub
+    ' The first Section whose Name is the given text, compared exactly; Nothing when there is none.
+    Private Function FindSection(ByVal sName As String) As XmlNode
+        For Each xName As XmlNode In _XmlDoc.SelectNodes("Sections/Section/Name")
+            If String.Equals(xName.InnerText, sName) Then Return xName.ParentNode
+        Next
+        Return Nothing
+    End Function
     '鋼材変更
     Private Sub NameChanged(ByVal strName As String)
         Try
-            Dim XmlNode As XmlNode = Nothing
-            For Each xName As XmlNode In _XmlDoc.SelectNodes("Sections/Section/Name")
-                If String.Equals(xName.InnerText, strName) Then XmlNode = xName.ParentNode : Exit For
-            Next
+            Dim XmlNode As XmlNode = FindSection(strName)
             ' A name that is not in the catalog (the one just deleted, or typed text) leaves the boxes.
             If XmlNode Is Nothing Then Exit Sub
             Dim xElement As XmlElement = CType(XmlNode, XmlElement)
